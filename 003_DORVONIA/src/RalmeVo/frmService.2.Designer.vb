@@ -1,0 +1,6 @@
+Namespace RalmeVo
+Partial Class frmService
+    Inherits System.Windows.Forms.Form
+
+End Class
+End Namespace

@@ -1,0 +1,70 @@
+Namespace RalmeVo
+Partial Class frmTabSetup
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmdSet3 As System.Windows.Forms.Button
+    Friend WithEvents cmdSet2 As System.Windows.Forms.Button
+    Friend WithEvents cmdSet1 As System.Windows.Forms.Button
+    Friend WithEvents cmdReset4 As System.Windows.Forms.Button
+    Friend WithEvents cmdReset3 As System.Windows.Forms.Button
+    Friend WithEvents cmdReset2 As System.Windows.Forms.Button
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmdReset1 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents NewHardware As System.Windows.Forms.ListBox
+    Friend WithEvents Unit4Modules As System.Windows.Forms.ListBox
+    Friend WithEvents Unit3Modules As System.Windows.Forms.ListBox
+    Friend WithEvents Unit2Modules As System.Windows.Forms.ListBox
+    Friend WithEvents Unit1Modules As System.Windows.Forms.ListBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents cmbLanguage As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdSetTime As System.Windows.Forms.Button
+    Friend WithEvents txtAMPM As System.Windows.Forms.TextBox
+    Friend WithEvents txtMins As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtHours As System.Windows.Forms.TextBox
+    Friend WithEvents txtYear As System.Windows.Forms.TextBox
+    Friend WithEvents txtDay As System.Windows.Forms.TextBox
+    Friend WithEvents txtMonth As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents optRedox As System.Windows.Forms.RadioButton
+    Friend WithEvents optDualpH As System.Windows.Forms.RadioButton
+    Friend WithEvents cmbVesselSize As System.Windows.Forms.ComboBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents txtUnitName As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents optO2Enrh As System.Windows.Forms.RadioButton
+    Friend WithEvents cmdDone As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents cmbSCADAMode As System.Windows.Forms.ComboBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents cmdSetSCADA As System.Windows.Forms.Button
+    Friend WithEvents cmdScanX As System.Windows.Forms.Button
+    Friend WithEvents cmdSet4X As System.Windows.Forms.Button
+    Friend WithEvents cmdSet3X As System.Windows.Forms.Button
+    Friend WithEvents cmdSet2X As System.Windows.Forms.Button
+    Friend WithEvents cmdSet1X As System.Windows.Forms.Button
+    Friend WithEvents cmdReset4X As System.Windows.Forms.Button
+    Friend WithEvents cmdReset3X As System.Windows.Forms.Button
+    Friend WithEvents cmdReset2X As System.Windows.Forms.Button
+    Friend WithEvents cmdReset1X As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents opt3GasCO2 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents opt3GasNH3 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdLoad As System.Windows.Forms.Button
+End Class
+End Namespace
