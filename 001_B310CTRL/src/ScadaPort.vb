@@ -50,7 +50,7 @@ Module ScadaPort
         End Try
     End Sub
 
-    Friend Sub WriteTextFile(ByVal sPath As String, ByVal sValue As String, ByVal Flush As Boolean)
+    Friend Sub WriteTextFile(ByVal sPath As String, ByVal sValue As String, Optional ByVal Flush As Boolean = False)
         Try
             Dim myFileWrite As System.IO.StreamWriter
             myFileWrite = New System.IO.StreamWriter(sPath)
@@ -295,7 +295,7 @@ Module ScadaPort
         End Try
     End Sub
 
-    Friend Sub SaveDBValue(ByVal ctrlr As clsB310Controller, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, ByVal Flush As Boolean)
+    Friend Sub SaveDBValue(ByVal ctrlr As clsB310Controller, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, Optional ByVal Flush As Boolean = False)
 
         'Re-write a setting in the DB file, giving the channel number, section and the value.
 

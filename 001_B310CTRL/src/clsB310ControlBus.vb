@@ -795,7 +795,7 @@ Public Class clsB310ControlBus
                 For iTempCount As Integer = 0 To 3
                     objControllers(iTempCount).SetActive(False)
                     For iCount As Integer = 0 To 7
-                        objControllers(iTempCount).GetModule(iCount).SetActive(False)
+                        objControllers(iTempCount).HdwModules(iCount).SetActive(False)
                     Next iCount
                 Next iTempCount
             Else
@@ -1564,7 +1564,7 @@ Public Class clsB310ControlBus
                 mbHdwActiveFlag = True
 
                 'read the modules info here
-                objHdw = Me.Controllers(0).GetModule(iModCount)
+                objHdw = Me.Controllers(0).HdwModules(iModCount)
 
                 If Not (ActivityLog.Logger Is Nothing) _
                        Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
@@ -1593,7 +1593,7 @@ Public Class clsB310ControlBus
             For iModCount = 0 To 7
                 ' This loop does not check the pause or address-change flags, so once started it
                 ' always runs through all eight bench modules.
-                objHdw = objNewHardware.GetModule(iModCount)
+                objHdw = objNewHardware.HdwModules(iModCount)
                 DoModbusFunction(0, 8, objHdw)
             Next
 
@@ -1619,7 +1619,7 @@ Public Class clsB310ControlBus
                 ' StopThrd always stops it.
                 If StopThrd Or (mbReConfig And Not mbCommPauseReq) Then Exit Sub
 
-                objHdw = Me.Controllers(0).GetModule(iModCount)
+                objHdw = Me.Controllers(0).HdwModules(iModCount)
 
                 ' Only active modules with inputs are read. In this class a module is marked
                 ' active only by a good reply in DoModbusFunction.
@@ -1665,7 +1665,7 @@ Public Class clsB310ControlBus
 
                 If StopThrd Or (mbReConfig And Not mbCommPauseReq) Then Exit Sub
 
-                objHdw = Me.Controllers(0).GetModule(iModCount)
+                objHdw = Me.Controllers(0).HdwModules(iModCount)
 
                 If objHdw.Active And objHdw.HasOutputs Then
                     mbHdwActiveFlag = True
@@ -1715,9 +1715,9 @@ Public Class clsB310ControlBus
 
             For iCount = 0 To 7
                 If iOldNumber >= 0 And iOldNumber < 4 Then
-                    objHdw = Me.Controllers(iOldNumber).GetModule(iCount)
+                    objHdw = Me.Controllers(iOldNumber).HdwModules(iCount)
                 ElseIf iOldNumber = 8 Then 'it's the new hardware bench
-                    objHdw = objNewHardware.GetModule(iCount)
+                    objHdw = objNewHardware.HdwModules(iCount)
                 Else
                     objHdw = Nothing
                 End If

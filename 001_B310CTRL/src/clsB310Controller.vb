@@ -1,4 +1,15 @@
 ''' <summary>
+''' Unit type codes read from the Digital I/O module (input byte 0 + 2 x byte 2).
+''' </summary>
+Public Enum B310UnitType
+    BF310 = 0
+    BF415 = 1
+    BF510 = 2
+    CGBLU = 3
+    SIM = CGBLU
+End Enum
+
+''' <summary>
 ''' One controller per vessel. Only controller numbers below 4 get the loops, control timer, mutex,
 ''' state object and slave handlers. Higher numbers get just the eight hardware modules, and those
 ''' members stay Nothing.

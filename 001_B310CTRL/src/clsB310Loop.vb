@@ -32,6 +32,8 @@ Public Class clsB310Loop
         LT_SSDO
         LT_GSESCALE
         LT_PRESSURE
+        LT_O2 = LT_GAS
+        Heater = LT_TEMP
     End Enum
 
     Public Enum InType
@@ -540,7 +542,7 @@ Public Class clsB310Loop
     ''' </summary>
     Private Function GetNumTMFCs() As Integer
         Dim ModByte As Byte
-        ModByte = moController.Modules(5).TMFCByte
+        ModByte = moController.HdwModules(5).TMFCByte
         If ModByte = 0 Or ModByte = 15 Then
             GetNumTMFCs = 0
         ElseIf ModByte = 4 Then
@@ -1111,7 +1113,7 @@ Public Class clsB310Loop
                 If miInpModule >= 0 And miInpModule < moController.NumModules Then
                     ' Switching to serial frees any hardware input held before. Only the
                     ' module number is updated; miInpDev keeps its old value.
-                    TestMod = moController.Modules(miInpModule)
+                    TestMod = moController.HdwModules(miInpModule)
                     If TestMod IsNot Nothing Then
                         InputDevices = TestMod.GetInputDevices()
                         If InputDevices IsNot Nothing Then
@@ -1144,7 +1146,7 @@ Public Class clsB310Loop
                 Return True
             End If
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
-            InputDevices = moController.Modules(ModNum).GetInputDevices()
+            InputDevices = moController.HdwModules(ModNum).GetInputDevices()
             If InputDevices Is Nothing Then Return False
             If DevNum < 0 Or DevNum > UBound(InputDevices) Then
                 AssignInputDev = False
@@ -1160,7 +1162,7 @@ Public Class clsB310Loop
                 If DevType = InType.IT_NONE Then
                     ' The same device again: IT_NONE frees it, and any other type returns True
                     ' without retyping it or resetting calibration.
-                    moController.Modules(ModNum).FreeInputDevice(DevNum)
+                    moController.HdwModules(ModNum).FreeInputDevice(DevNum)
                     miInpModule = -1
                     miInpDev = -1
                     meInType = InType.IT_NONE
@@ -1169,16 +1171,16 @@ Public Class clsB310Loop
                 mMutex.ReleaseMutex()
                 Exit Function
             End If
-            If moController.Modules(ModNum).Active Then
+            If moController.HdwModules(ModNum).Active Then
                 ' The module reports the type it assigned. If it differs from DevType, the
                 ' function returns False.
-                NewDevType = moController.Modules(ModNum).AssignInputDevice(DevNum, miLpNumber, "Input")
+                NewDevType = moController.HdwModules(ModNum).AssignInputDevice(DevNum, miLpNumber, "Input")
                 If NewDevType = DevType Then
                     'Input/PH/DO device changed.
                     If miInpModule >= 0 And miInpModule < moController.NumModules Then
                         ' The old device is freed only after the module has accepted the new
                         ' one, so a refused request keeps the previous assignment.
-                        moController.Modules(miInpModule).FreeInputDevice(miInpDev)
+                        moController.HdwModules(miInpModule).FreeInputDevice(miInpDev)
                     End If
                     If NewDevType <> InType.IT_NONE Then
                         miInpModule = ModNum
@@ -1251,7 +1253,7 @@ Public Class clsB310Loop
             If DevType = OutType.OT_SERIAL Then
                 'Release current Input device if there is one
                 If miOutAModule >= 0 And miOutAModule < moController.NumModules Then
-                    TestMod = moController.Modules(miOutAModule)
+                    TestMod = moController.HdwModules(miOutAModule)
                     If TestMod IsNot Nothing Then
                         OutputDevices = TestMod.GetOutputDevices()
                         If OutputDevices IsNot Nothing Then
@@ -1270,7 +1272,7 @@ Public Class clsB310Loop
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
             ' An AC phase output is accepted only on module 0 device 2.
             If DevType = OutType.OT_ACPHASE And (ModNum <> 0 Or DevNum <> 2) Then Return False
-            OutputDevices = moController.Modules(ModNum).GetOutputDevices()
+            OutputDevices = moController.HdwModules(ModNum).GetOutputDevices()
             If OutputDevices Is Nothing Then Return False
             If DevNum < 0 Or DevNum > UBound(OutputDevices) Then
                 AssignOutputDevA = False
@@ -1284,7 +1286,7 @@ Public Class clsB310Loop
             If miOutAModule = ModNum And miOutADev = DevNum Then
                 'See if device is being removed?
                 If DevType = OutType.OT_NONE Then
-                    moController.Modules(ModNum).FreeOutputDevice(DevNum)
+                    moController.HdwModules(ModNum).FreeOutputDevice(DevNum)
                     miOutAModule = -1
                     miOutADev = -1
                     meOutTypeA = OutType.OT_NONE
@@ -1298,15 +1300,15 @@ Public Class clsB310Loop
             End If
             ' If Out-Of-Service is true, this may be on startup,
             ' need to configure modules before turning off out-of-service
-            If moController.Modules(ModNum).Active Then
-                NewDevType = moController.Modules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "OutDevA")
+            If moController.HdwModules(ModNum).Active Then
+                NewDevType = moController.HdwModules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "OutDevA")
                 ' The module may report SPWM for an AC phase request and ANALOG_I for an
                 ' ANALOG_V request. Both count as success, and the requested type is what gets
                 ' stored.
                 If NewDevType = DevType Or (DevType = OutType.OT_ACPHASE And NewDevType = OutType.OT_SPWM) Or (DevType = OutType.OT_ANALOG_V And NewDevType = OutType.OT_ANALOG_I) Then
                     'Input/PH/DO device changed.
                     If miOutAModule >= 0 And miOutAModule < moController.NumModules Then
-                        moController.Modules(miOutAModule).FreeOutputDevice(miOutADev)
+                        moController.HdwModules(miOutAModule).FreeOutputDevice(miOutADev)
                     End If
                     If NewDevType <> OutType.OT_NONE Then
                         miOutAModule = ModNum
@@ -1349,7 +1351,7 @@ Public Class clsB310Loop
 
         Try
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
-            OutputDevices = moController.Modules(ModNum).GetOutputDevices()
+            OutputDevices = moController.HdwModules(ModNum).GetOutputDevices()
             If OutputDevices Is Nothing Then Return False
             If DevNum < 0 Or DevNum > UBound(OutputDevices) Then
                 AssignOutputDevB = False
@@ -1363,7 +1365,7 @@ Public Class clsB310Loop
             If miOutBModule = ModNum And miOutBDev = DevNum Then
                 'See if device is being removed?
                 If DevType = OutType.OT_NONE Then
-                    moController.Modules(ModNum).FreeOutputDevice(DevNum)
+                    moController.HdwModules(ModNum).FreeOutputDevice(DevNum)
                     miOutBModule = -1
                     miOutBDev = -1
                     meOutTypeB = OutType.OT_NONE
@@ -1374,12 +1376,12 @@ Public Class clsB310Loop
                 mMutex.ReleaseMutex()
                 Exit Function
             End If
-            If moController.Modules(ModNum).Active Then
-                NewDevType = moController.Modules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "OutDevB")
+            If moController.HdwModules(ModNum).Active Then
+                NewDevType = moController.HdwModules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "OutDevB")
                 If NewDevType = DevType Then
                     'Input/PH/DO device changed.
                     If miOutBModule >= 0 And miOutBModule < moController.NumModules Then
-                        moController.Modules(miOutBModule).FreeOutputDevice(miOutBDev)
+                        moController.HdwModules(miOutBModule).FreeOutputDevice(miOutBDev)
                     End If
                     If NewDevType <> OutType.OT_NONE Then
                         miOutBModule = ModNum
@@ -1417,7 +1419,7 @@ Public Class clsB310Loop
 
         Try
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
-            OutputDevices = moController.Modules(ModNum).GetOutputDevices()
+            OutputDevices = moController.HdwModules(ModNum).GetOutputDevices()
             If OutputDevices Is Nothing Then Return False
             If DevNum < 0 Or DevNum > UBound(OutputDevices) Then
                 AssignAuxOutDev = False
@@ -1431,7 +1433,7 @@ Public Class clsB310Loop
             If miAuxModule = ModNum And miAuxOutDev = DevNum Then
                 'See if device is being removed?
                 If DevType = OutType.OT_NONE Then
-                    moController.Modules(ModNum).FreeOutputDevice(DevNum)
+                    moController.HdwModules(ModNum).FreeOutputDevice(DevNum)
                     miAuxModule = -1
                     miAuxOutDev = -1
                     meAuxOutType = OutType.OT_NONE
@@ -1441,12 +1443,12 @@ Public Class clsB310Loop
                 mMutex.ReleaseMutex()
                 Exit Function
             End If
-            If moController.Modules(ModNum).Active Then
-                NewDevType = moController.Modules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "AuxOut")
+            If moController.HdwModules(ModNum).Active Then
+                NewDevType = moController.HdwModules(ModNum).AssignOutputDevice(DevNum, miLpNumber, "AuxOut")
                 If NewDevType = DevType Then
                     'Input/PH/DO device changed.
                     If miAuxModule >= 0 And miAuxModule < moController.NumModules Then
-                        moController.Modules(miAuxModule).FreeOutputDevice(miAuxOutDev)
+                        moController.HdwModules(miAuxModule).FreeOutputDevice(miAuxOutDev)
                     End If
                     If NewDevType <> OutType.OT_NONE Then
                         miAuxModule = ModNum
@@ -1522,7 +1524,7 @@ Public Class clsB310Loop
         Try
             ' Only module indexes 0-7 are looked up here. Any other index counts as no module.
             If miInpModule >= 0 And miInpModule < 8 Then
-                mod_Renamed = moController.Modules(miInpModule)
+                mod_Renamed = moController.HdwModules(miInpModule)
             Else
                 mod_Renamed = Nothing
             End If
@@ -1882,7 +1884,7 @@ Public Class clsB310Loop
                         ' Foam on level input 0 of module 2 turns overlay mixing on, with 100
                         ' % to the air channel and 0 % to the others. No foam turns mixing
                         ' off.
-                        mod_Renamed = moController.Modules(2)
+                        mod_Renamed = moController.HdwModules(2)
                         If Not (mod_Renamed Is Nothing) Then
                             'Lvl1 wet/Anti-foam mixing control
                             If (mod_Renamed(0) > 0) Then
@@ -1906,7 +1908,7 @@ Public Class clsB310Loop
                         mfOutPcnt = mfSetPt
                     Case ContMode.CM_WET_ON
                         'Level 2 or 3 Mix control
-                        mod_Renamed = moController.Modules(2)
+                        mod_Renamed = moController.HdwModules(2)
                         If Not (mod_Renamed Is Nothing) Then
                             ' Same pattern as foam, keyed on level 2. The CM_LVL3_WET case
                             ' below is keyed on level 3.
@@ -1930,7 +1932,7 @@ Public Class clsB310Loop
                         mfCurrVal = mfSetPt
                         mfOutPcnt = mfSetPt
                     Case ContMode.CM_LVL3_WET
-                        mod_Renamed = moController.Modules(2)
+                        mod_Renamed = moController.HdwModules(2)
                         If Not (mod_Renamed Is Nothing) Then
                             If mod_Renamed(2) > 0 Then
                                 'Level 3 sensed - Mix total being used
@@ -2183,7 +2185,7 @@ Public Class clsB310Loop
                 LowLimit = -100
             End If
             If miInpModule >= 0 And miInpModule < 8 Then
-                mod_Renamed = moController.Modules(miInpModule)
+                mod_Renamed = moController.HdwModules(miInpModule)
             Else
                 mod_Renamed = Nothing
             End If
@@ -2466,7 +2468,7 @@ Public Class clsB310Loop
                     ' Module 2 carries the level inputs: 0 is level 1, 1 is level 2 and 2 is
                     ' level 3. With no module 2, the output keeps its previous value and is
                     ' not clamped.
-                    Level = moController.Modules(2)
+                    Level = moController.HdwModules(2)
                     If Level Is Nothing Then
                         Exit Sub
                     End If
@@ -2791,7 +2793,7 @@ Public Class clsB310Loop
         Try
             ' Outputs A and B share one Try, so an exception while sending A leaves B unsent
             ' for this cycle.
-            mod_Renamed = moController.Modules(miOutAModule)
+            mod_Renamed = moController.HdwModules(miOutAModule)
             Select Case meOutTypeA
                 Case OutType.OT_SERIAL
                     'If this is a Serial device there is a serial port manager for it.
@@ -2876,7 +2878,7 @@ Public Class clsB310Loop
 
             ' Output B is sent in the same cycle. OT_SERIAL and OT_ACPHASE have no B path
             ' here.
-            mod_Renamed = moController.Modules(miOutBModule)
+            mod_Renamed = moController.HdwModules(miOutBModule)
             Select Case meOutTypeB
                 Case OutType.OT_FPWM
                     ' scale 0 -100% to a value of 0-1023.

@@ -657,6 +657,26 @@ Partial Public Class clsRS232
 
     End Sub
 
+    ''' <summary>
+    ''' Closes the port and both event handles and frees the buffers that Open allocates. Safe
+    ''' when nothing is open.
+    ''' </summary>
+    Public Sub Close()
+        If mHandleCom <> INVALID_HANDLE_VALUE Then CloseHandle(mHandleCom)
+        mHandleCom = INVALID_HANDLE_VALUE
+        If muOverlapped.hEvent <> 0 Then CloseHandle(muOverlapped.hEvent)
+        If muOverlappedW.hEvent <> 0 Then CloseHandle(muOverlappedW.hEvent)
+        muOverlapped.hEvent = 0
+        muOverlappedW.hEvent = 0
+        For Each p As IntPtr In New IntPtr() {pOvlRd, pOvlWr, pRcvBuff, pXmtBuff}
+            If p <> IntPtr.Zero Then Marshal.FreeHGlobal(p)
+        Next
+        pOvlRd = IntPtr.Zero
+        pOvlWr = IntPtr.Zero
+        pRcvBuff = IntPtr.Zero
+        pXmtBuff = IntPtr.Zero
+    End Sub
+
     Public Sub Open()
         Dim lRetVal As Integer
         Dim objDCB As DCB
