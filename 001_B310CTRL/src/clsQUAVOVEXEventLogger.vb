@@ -17,6 +17,7 @@ Public Class clsQUAVOVEXEventLogger
         SYSTEMERRORS = 1
         SYSERR = 1
         ERRORS = 2
+        [ERROR] = 2
         QUAVOVEX_ERROR = 2
         ERR = 2
         ERRMSG = 2

@@ -17,35 +17,35 @@ Partial Class BF510Synoptic
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(BF510Synoptic))
-        Me.synAir = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synO2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synN2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synCO2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.valPY7B = New DORVONIA.RalmeVo.BF510Valve
-        Me.synGasFlo = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synTemp = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synDO = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synDO2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synpH1 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synpH2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synRedox = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synP3 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synP2 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synP1 = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synVol = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synPress = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synExHtr = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.synAgit = New DORVONIA.RalmeVo.BF510SynCtrl
-        Me.valFY3A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5N = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY24A = New DORVONIA.RalmeVo.BF510Valve
+        Me.synAir = New DORVONIA.BF510SynCtrl
+        Me.synO2 = New DORVONIA.BF510SynCtrl
+        Me.synN2 = New DORVONIA.BF510SynCtrl
+        Me.synCO2 = New DORVONIA.BF510SynCtrl
+        Me.valPY7B = New DORVONIA.BF510Valve
+        Me.synGasFlo = New DORVONIA.BF510SynCtrl
+        Me.synTemp = New DORVONIA.BF510SynCtrl
+        Me.synDO = New DORVONIA.BF510SynCtrl
+        Me.synDO2 = New DORVONIA.BF510SynCtrl
+        Me.synpH1 = New DORVONIA.BF510SynCtrl
+        Me.synpH2 = New DORVONIA.BF510SynCtrl
+        Me.synRedox = New DORVONIA.BF510SynCtrl
+        Me.synP3 = New DORVONIA.BF510SynCtrl
+        Me.synP2 = New DORVONIA.BF510SynCtrl
+        Me.synP1 = New DORVONIA.BF510SynCtrl
+        Me.synVol = New DORVONIA.BF510SynCtrl
+        Me.synPress = New DORVONIA.BF510SynCtrl
+        Me.synExHtr = New DORVONIA.BF510SynCtrl
+        Me.synAgit = New DORVONIA.BF510SynCtrl
+        Me.valFY3A = New DORVONIA.BF510Valve
+        Me.valTY5N = New DORVONIA.BF510Valve
+        Me.valTY24A = New DORVONIA.BF510Valve
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.picMotor = New System.Windows.Forms.PictureBox
         Me.PictureBox3 = New System.Windows.Forms.PictureBox
-        Me.valTY5C = New DORVONIA.RalmeVo.BF510Valve
-        Me.valFY2B = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5E = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY4A = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY5C = New DORVONIA.BF510Valve
+        Me.valFY2B = New DORVONIA.BF510Valve
+        Me.valTY5E = New DORVONIA.BF510Valve
+        Me.valTY4A = New DORVONIA.BF510Valve
         Me.lblLv2 = New System.Windows.Forms.Label
         Me.lblLv1 = New System.Windows.Forms.Label
         Me.PictureBox4 = New System.Windows.Forms.PictureBox
@@ -56,8 +56,8 @@ Partial Class BF510Synoptic
         Me.picP3 = New System.Windows.Forms.PictureBox
         Me.PictureBox11 = New System.Windows.Forms.PictureBox
         Me.PictureBox12 = New System.Windows.Forms.PictureBox
-        Me.valTY17A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5B = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY17A = New DORVONIA.BF510Valve
+        Me.valTY5B = New DORVONIA.BF510Valve
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
@@ -66,33 +66,33 @@ Partial Class BF510Synoptic
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
         Me.Label8 = New System.Windows.Forms.Label
-        Me.valTY35A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY35B = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY35A = New DORVONIA.BF510Valve
+        Me.valTY35B = New DORVONIA.BF510Valve
         Me.Label9 = New System.Windows.Forms.Label
         Me.Label10 = New System.Windows.Forms.Label
         Me.lblTY4 = New System.Windows.Forms.Label
         Me.lblTY24 = New System.Windows.Forms.Label
         Me.Label13 = New System.Windows.Forms.Label
         Me.Label14 = New System.Windows.Forms.Label
-        Me.valTY5L = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY5L = New DORVONIA.BF510Valve
         Me.Label15 = New System.Windows.Forms.Label
         Me.Label16 = New System.Windows.Forms.Label
         Me.Label17 = New System.Windows.Forms.Label
         Me.Label18 = New System.Windows.Forms.Label
-        Me.valTY6A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valFY23B = New DORVONIA.RalmeVo.BF510Valve
-        Me.valFY23A = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5K = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY6A = New DORVONIA.BF510Valve
+        Me.valTY5A = New DORVONIA.BF510Valve
+        Me.valFY23B = New DORVONIA.BF510Valve
+        Me.valFY23A = New DORVONIA.BF510Valve
+        Me.valTY5K = New DORVONIA.BF510Valve
         Me.Label19 = New System.Windows.Forms.Label
         Me.Label20 = New System.Windows.Forms.Label
         Me.Label21 = New System.Windows.Forms.Label
         Me.Label22 = New System.Windows.Forms.Label
         Me.Label23 = New System.Windows.Forms.Label
         Me.picCircPump = New System.Windows.Forms.PictureBox
-        Me.valTY5M = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY35C = New DORVONIA.RalmeVo.BF510Valve
-        Me.valTY5H = New DORVONIA.RalmeVo.BF510Valve
+        Me.valTY5M = New DORVONIA.BF510Valve
+        Me.valTY35C = New DORVONIA.BF510Valve
+        Me.valTY5H = New DORVONIA.BF510Valve
         Me.Label24 = New System.Windows.Forms.Label
         Me.Label25 = New System.Windows.Forms.Label
         Me.Label26 = New System.Windows.Forms.Label
@@ -109,7 +109,7 @@ Partial Class BF510Synoptic
         Me.picAN4 = New System.Windows.Forms.PictureBox
         Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        Me.synOvlFlo = New DORVONIA.RalmeVo.BF510SynCtrl
+        Me.synOvlFlo = New DORVONIA.BF510SynCtrl
         Me.Label34 = New System.Windows.Forms.Label
         Me.lblOvlLine = New System.Windows.Forms.Label
         Me.lblO2PV = New System.Windows.Forms.Label
@@ -1467,16 +1467,16 @@ Partial Class BF510Synoptic
     Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox11 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox12 As System.Windows.Forms.PictureBox
-    Friend WithEvents synGasFlo As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synpH1 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synpH2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synP3 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synP2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synP1 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synVol As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synPress As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synExHtr As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synAgit As DORVONIA.RalmeVo.BF510SynCtrl
+    Friend WithEvents synGasFlo As DORVONIA.BF510SynCtrl
+    Friend WithEvents synpH1 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synpH2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP3 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP1 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synVol As DORVONIA.BF510SynCtrl
+    Friend WithEvents synPress As DORVONIA.BF510SynCtrl
+    Friend WithEvents synExHtr As DORVONIA.BF510SynCtrl
+    Friend WithEvents synAgit As DORVONIA.BF510SynCtrl
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -1516,37 +1516,37 @@ Partial Class BF510Synoptic
     Friend WithEvents picP3 As System.Windows.Forms.PictureBox
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents Label34 As System.Windows.Forms.Label
-    Friend WithEvents synO2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synN2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synCO2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synTemp As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synDO As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synDO2 As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synRedox As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents synOvlFlo As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents valPY7B As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valFY3A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5N As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY24A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5C As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valFY2B As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5E As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY4A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY17A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5B As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY35A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY35B As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5L As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5A As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valFY23B As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5K As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5M As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY35C As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents valTY5H As DORVONIA.RalmeVo.BF510Valve
-    Friend WithEvents synAir As DORVONIA.RalmeVo.BF510SynCtrl
-    Friend WithEvents valFY23A As DORVONIA.RalmeVo.BF510Valve
+    Friend WithEvents synO2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synN2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synCO2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synTemp As DORVONIA.BF510SynCtrl
+    Friend WithEvents synDO As DORVONIA.BF510SynCtrl
+    Friend WithEvents synDO2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synRedox As DORVONIA.BF510SynCtrl
+    Friend WithEvents synOvlFlo As DORVONIA.BF510SynCtrl
+    Friend WithEvents valPY7B As DORVONIA.BF510Valve
+    Friend WithEvents valFY3A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5N As DORVONIA.BF510Valve
+    Friend WithEvents valTY24A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5C As DORVONIA.BF510Valve
+    Friend WithEvents valFY2B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5E As DORVONIA.BF510Valve
+    Friend WithEvents valTY4A As DORVONIA.BF510Valve
+    Friend WithEvents valTY17A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5B As DORVONIA.BF510Valve
+    Friend WithEvents valTY35A As DORVONIA.BF510Valve
+    Friend WithEvents valTY35B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5L As DORVONIA.BF510Valve
+    Friend WithEvents valTY5A As DORVONIA.BF510Valve
+    Friend WithEvents valFY23B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5K As DORVONIA.BF510Valve
+    Friend WithEvents valTY5M As DORVONIA.BF510Valve
+    Friend WithEvents valTY35C As DORVONIA.BF510Valve
+    Friend WithEvents valTY5H As DORVONIA.BF510Valve
+    Friend WithEvents synAir As DORVONIA.BF510SynCtrl
+    Friend WithEvents valFY23A As DORVONIA.BF510Valve
     Friend WithEvents LabelFY23 As System.Windows.Forms.Label
-    Friend WithEvents valTY6A As DORVONIA.RalmeVo.BF510Valve
+    Friend WithEvents valTY6A As DORVONIA.BF510Valve
     Friend WithEvents picCircPump As System.Windows.Forms.PictureBox
     Friend WithEvents picMotor As System.Windows.Forms.PictureBox
     Friend WithEvents picGasOvlFilt As System.Windows.Forms.PictureBox

@@ -95,44 +95,44 @@ Partial Class BF610Synoptic
         Me.lblHdPlt = New System.Windows.Forms.Label
         Me.lblSealP = New System.Windows.Forms.Label
         Me.Label32 = New System.Windows.Forms.Label
-        Me.synOvlFlo = New B310CTRL.BF510SynCtrl
-        Me.valTY5H = New B310CTRL.BF510Valve
-        Me.valTY35C = New B310CTRL.BF510Valve
-        Me.valTY5M = New B310CTRL.BF510Valve
-        Me.valTY5K = New B310CTRL.BF510Valve
-        Me.valFY23A = New B310CTRL.BF510Valve
-        Me.valFY23B = New B310CTRL.BF510Valve
-        Me.valTY5A = New B310CTRL.BF510Valve
-        Me.valTY6A = New B310CTRL.BF510Valve
-        Me.valTY5L = New B310CTRL.BF510Valve
-        Me.valTY35B = New B310CTRL.BF510Valve
-        Me.valTY35A = New B310CTRL.BF510Valve
-        Me.valTY5B = New B310CTRL.BF510Valve
-        Me.valTY17A = New B310CTRL.BF510Valve
-        Me.valTY4A = New B310CTRL.BF510Valve
-        Me.valTY5E = New B310CTRL.BF510Valve
-        Me.valFY2B = New B310CTRL.BF510Valve
-        Me.valTY5C = New B310CTRL.BF510Valve
-        Me.valTY24A = New B310CTRL.BF510Valve
-        Me.valTY5N = New B310CTRL.BF510Valve
-        Me.valFY3A = New B310CTRL.BF510Valve
-        Me.synAgit = New B310CTRL.BF510SynCtrl
-        Me.synExHtr = New B310CTRL.BF510SynCtrl
-        Me.synPress = New B310CTRL.BF510SynCtrl
-        Me.synVol = New B310CTRL.BF510SynCtrl
-        Me.synP1 = New B310CTRL.BF510SynCtrl
-        Me.synP2 = New B310CTRL.BF510SynCtrl
-        Me.synP3 = New B310CTRL.BF510SynCtrl
-        Me.synRedox = New B310CTRL.BF510SynCtrl
-        Me.synpH2 = New B310CTRL.BF510SynCtrl
-        Me.synpH1 = New B310CTRL.BF510SynCtrl
-        Me.synDO2 = New B310CTRL.BF510SynCtrl
-        Me.synDO = New B310CTRL.BF510SynCtrl
-        Me.synTemp = New B310CTRL.BF510SynCtrl
-        Me.synGasFlo = New B310CTRL.BF510SynCtrl
-        Me.valPY7B = New B310CTRL.BF510Valve
-        Me.synAir = New B310CTRL.BF510SynCtrl
-        Me.synO2 = New B310CTRL.BF510SynCtrl
+        Me.synOvlFlo = New DORVONIA.BF510SynCtrl
+        Me.valTY5H = New DORVONIA.BF510Valve
+        Me.valTY35C = New DORVONIA.BF510Valve
+        Me.valTY5M = New DORVONIA.BF510Valve
+        Me.valTY5K = New DORVONIA.BF510Valve
+        Me.valFY23A = New DORVONIA.BF510Valve
+        Me.valFY23B = New DORVONIA.BF510Valve
+        Me.valTY5A = New DORVONIA.BF510Valve
+        Me.valTY6A = New DORVONIA.BF510Valve
+        Me.valTY5L = New DORVONIA.BF510Valve
+        Me.valTY35B = New DORVONIA.BF510Valve
+        Me.valTY35A = New DORVONIA.BF510Valve
+        Me.valTY5B = New DORVONIA.BF510Valve
+        Me.valTY17A = New DORVONIA.BF510Valve
+        Me.valTY4A = New DORVONIA.BF510Valve
+        Me.valTY5E = New DORVONIA.BF510Valve
+        Me.valFY2B = New DORVONIA.BF510Valve
+        Me.valTY5C = New DORVONIA.BF510Valve
+        Me.valTY24A = New DORVONIA.BF510Valve
+        Me.valTY5N = New DORVONIA.BF510Valve
+        Me.valFY3A = New DORVONIA.BF510Valve
+        Me.synAgit = New DORVONIA.BF510SynCtrl
+        Me.synExHtr = New DORVONIA.BF510SynCtrl
+        Me.synPress = New DORVONIA.BF510SynCtrl
+        Me.synVol = New DORVONIA.BF510SynCtrl
+        Me.synP1 = New DORVONIA.BF510SynCtrl
+        Me.synP2 = New DORVONIA.BF510SynCtrl
+        Me.synP3 = New DORVONIA.BF510SynCtrl
+        Me.synRedox = New DORVONIA.BF510SynCtrl
+        Me.synpH2 = New DORVONIA.BF510SynCtrl
+        Me.synpH1 = New DORVONIA.BF510SynCtrl
+        Me.synDO2 = New DORVONIA.BF510SynCtrl
+        Me.synDO = New DORVONIA.BF510SynCtrl
+        Me.synTemp = New DORVONIA.BF510SynCtrl
+        Me.synGasFlo = New DORVONIA.BF510SynCtrl
+        Me.valPY7B = New DORVONIA.BF510Valve
+        Me.synAir = New DORVONIA.BF510SynCtrl
+        Me.synO2 = New DORVONIA.BF510SynCtrl
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picMotor, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1519,16 +1519,16 @@ Partial Class BF610Synoptic
     Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox11 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox12 As System.Windows.Forms.PictureBox
-    Friend WithEvents synGasFlo As B310CTRL.BF510SynCtrl
-    Friend WithEvents synpH1 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synpH2 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synP3 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synP2 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synP1 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synVol As B310CTRL.BF510SynCtrl
-    Friend WithEvents synPress As B310CTRL.BF510SynCtrl
-    Friend WithEvents synExHtr As B310CTRL.BF510SynCtrl
-    Friend WithEvents synAgit As B310CTRL.BF510SynCtrl
+    Friend WithEvents synGasFlo As DORVONIA.BF510SynCtrl
+    Friend WithEvents synpH1 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synpH2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP3 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synP1 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synVol As DORVONIA.BF510SynCtrl
+    Friend WithEvents synPress As DORVONIA.BF510SynCtrl
+    Friend WithEvents synExHtr As DORVONIA.BF510SynCtrl
+    Friend WithEvents synAgit As DORVONIA.BF510SynCtrl
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -1568,35 +1568,35 @@ Partial Class BF610Synoptic
     Friend WithEvents picP3 As System.Windows.Forms.PictureBox
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents Label34 As System.Windows.Forms.Label
-    Friend WithEvents synO2 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synTemp As B310CTRL.BF510SynCtrl
-    Friend WithEvents synDO As B310CTRL.BF510SynCtrl
-    Friend WithEvents synDO2 As B310CTRL.BF510SynCtrl
-    Friend WithEvents synRedox As B310CTRL.BF510SynCtrl
-    Friend WithEvents synOvlFlo As B310CTRL.BF510SynCtrl
-    Friend WithEvents valPY7B As B310CTRL.BF510Valve
-    Friend WithEvents valFY3A As B310CTRL.BF510Valve
-    Friend WithEvents valTY5N As B310CTRL.BF510Valve
-    Friend WithEvents valTY24A As B310CTRL.BF510Valve
-    Friend WithEvents valTY5C As B310CTRL.BF510Valve
-    Friend WithEvents valFY2B As B310CTRL.BF510Valve
-    Friend WithEvents valTY5E As B310CTRL.BF510Valve
-    Friend WithEvents valTY4A As B310CTRL.BF510Valve
-    Friend WithEvents valTY17A As B310CTRL.BF510Valve
-    Friend WithEvents valTY5B As B310CTRL.BF510Valve
-    Friend WithEvents valTY35A As B310CTRL.BF510Valve
-    Friend WithEvents valTY35B As B310CTRL.BF510Valve
-    Friend WithEvents valTY5L As B310CTRL.BF510Valve
-    Friend WithEvents valTY5A As B310CTRL.BF510Valve
-    Friend WithEvents valFY23B As B310CTRL.BF510Valve
-    Friend WithEvents valTY5K As B310CTRL.BF510Valve
-    Friend WithEvents valTY5M As B310CTRL.BF510Valve
-    Friend WithEvents valTY35C As B310CTRL.BF510Valve
-    Friend WithEvents valTY5H As B310CTRL.BF510Valve
-    Friend WithEvents synAir As B310CTRL.BF510SynCtrl
-    Friend WithEvents valFY23A As B310CTRL.BF510Valve
+    Friend WithEvents synO2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synTemp As DORVONIA.BF510SynCtrl
+    Friend WithEvents synDO As DORVONIA.BF510SynCtrl
+    Friend WithEvents synDO2 As DORVONIA.BF510SynCtrl
+    Friend WithEvents synRedox As DORVONIA.BF510SynCtrl
+    Friend WithEvents synOvlFlo As DORVONIA.BF510SynCtrl
+    Friend WithEvents valPY7B As DORVONIA.BF510Valve
+    Friend WithEvents valFY3A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5N As DORVONIA.BF510Valve
+    Friend WithEvents valTY24A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5C As DORVONIA.BF510Valve
+    Friend WithEvents valFY2B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5E As DORVONIA.BF510Valve
+    Friend WithEvents valTY4A As DORVONIA.BF510Valve
+    Friend WithEvents valTY17A As DORVONIA.BF510Valve
+    Friend WithEvents valTY5B As DORVONIA.BF510Valve
+    Friend WithEvents valTY35A As DORVONIA.BF510Valve
+    Friend WithEvents valTY35B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5L As DORVONIA.BF510Valve
+    Friend WithEvents valTY5A As DORVONIA.BF510Valve
+    Friend WithEvents valFY23B As DORVONIA.BF510Valve
+    Friend WithEvents valTY5K As DORVONIA.BF510Valve
+    Friend WithEvents valTY5M As DORVONIA.BF510Valve
+    Friend WithEvents valTY35C As DORVONIA.BF510Valve
+    Friend WithEvents valTY5H As DORVONIA.BF510Valve
+    Friend WithEvents synAir As DORVONIA.BF510SynCtrl
+    Friend WithEvents valFY23A As DORVONIA.BF510Valve
     Friend WithEvents LabelFY23 As System.Windows.Forms.Label
-    Friend WithEvents valTY6A As B310CTRL.BF510Valve
+    Friend WithEvents valTY6A As DORVONIA.BF510Valve
     Friend WithEvents picCircPump As System.Windows.Forms.PictureBox
     Friend WithEvents picMotor As System.Windows.Forms.PictureBox
     Friend WithEvents picGasOvlFilt As System.Windows.Forms.PictureBox

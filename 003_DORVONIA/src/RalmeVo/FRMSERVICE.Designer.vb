@@ -1,3 +1,5 @@
+
+
 Namespace RalmeVo
 Partial Class frmService
     Inherits System.Windows.Forms.Form
@@ -129,6 +131,13 @@ Partial Class frmService
 
     Dim mMsgFlag As Boolean
     Dim TimerFlag As Boolean = False
+
+End Class
+End Namespace
+
+Namespace RalmeVo
+Partial Class frmService
+    Inherits System.Windows.Forms.Form
 
 End Class
 End Namespace

@@ -67,7 +67,7 @@ Public Class Frmalarm
     Private Sub Frmalarm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.MethodTrace, clsNBSEventLogger.LogTargets.File, "frmAlarm Load")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.MethodTrace, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarm Load")
             End If
             Me.BackColor = clrFormBack
             PositionScreen(Me)
@@ -91,7 +91,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-Load")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -159,7 +159,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillControls")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -289,7 +289,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillData")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -302,7 +302,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -323,7 +323,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdHistory")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -345,7 +345,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdCurrent")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -373,7 +373,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdBack")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -446,7 +446,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-AlmUpdate")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -461,7 +461,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -473,17 +473,17 @@ Public Class Frmalarm
             If TimerFlag = True Then Exit Sub
             TimerFlag = True
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.MethodTrace, clsNBSEventLogger.LogTargets.File, "frmAlarm Timer Tick")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.MethodTrace, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarm Timer Tick")
             End If
             AlmUpdate()
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.MethodTrace, clsNBSEventLogger.LogTargets.File, "frmAlarm Timer Tick Exit")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.MethodTrace, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarm Timer Tick Exit")
             End If
         Catch ex As System.Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:AlarmSettings-Timer")
 
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         End Try
         ' Reset after the Try, so an exception cannot leave the flag set and stop all later ticks.
@@ -506,7 +506,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-textLowLimitA")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -534,7 +534,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitA")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -559,7 +559,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextLowLimitD")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -585,7 +585,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitD")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -595,7 +595,7 @@ Public Class Frmalarm
 
     Private Sub Frmalarm_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If Not EvLogger Is Nothing Then
-            EvLogger.LogEvent(clsNBSEventLogger.LogType.MethodTrace, clsNBSEventLogger.LogTargets.File, "frmAlarm Activate")
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.MethodTrace, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarm Activate")
         End If
         ' Refreshes at once instead of waiting for the first 1000 ms tick, then polls while the
         ' form is active.
@@ -618,7 +618,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableA")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -637,7 +637,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckAudibleA")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -655,7 +655,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableD")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -673,7 +673,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CehckaudibleD")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -687,7 +687,7 @@ Public Class Frmalarm
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-DeActivate")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try

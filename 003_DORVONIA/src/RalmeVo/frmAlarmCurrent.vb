@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On 
 
-Imports B310CTRL.clsNBSEventLogger
+Imports B310CTRL.clsQUAVOVEXEventLogger
 
 Namespace RalmeVo
 ''' <summary>

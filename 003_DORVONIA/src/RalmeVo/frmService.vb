@@ -1,5 +1,11 @@
 Option Strict Off
 Option Explicit On 
+Imports NBSSerialDriver
+Imports B310CTRL
+Imports SequenceController
+Imports QUAVOVEXSerialDriver.clsQUAVOVEXDriver
+Imports B310CTRL.clsB310Loop
+
 Namespace RalmeVo
 Partial Public Class frmService
 	Inherits System.Windows.Forms.Form
@@ -1277,5 +1283,1670 @@ Partial Public Class frmService
 
     End Sub
 #End Region 
+End Class
+End Namespace
+
+
+Namespace RalmeVo
+Partial Public Class frmService
+	Inherits System.Windows.Forms.Form
+
+#Region "Module variables"
+
+#End Region
+
+#Region "Module properties"
+
+	Public Property Unit() As Integer
+		Get
+			Unit = mUnit
+		End Get
+		Set(ByVal Value As Integer)
+			mUnit = Value
+		End Set
+	End Property
+
+#End Region
+
+#Region "Class Event Handlers"
+
+	'--------------------------------------------------------------------------------
+	' procedure : ProcessButtonClick
+	' purpose   : Handles button up events for Off and On buttons of all outputs.
+	' inputs    : source button
+	' outputs   : None
+	' caveats   : None
+	'--------------------------------------------------------------------------------
+
+	Private Sub ProcessButtonClick(ByVal source As Object)
+
+		Dim TmpBtn As Object 'preferred button
+		Dim TmpType As Integer
+		Dim TmpDevice As Integer
+		Dim TmpTag As Integer
+		Dim TmpLoop As clsB310HdwModule
+		Dim TmpOutput As clsOutputCtrl
+		Dim TmpSeq As clsSequencer
+
+
+		If objController(mUnit) Is Nothing Then Exit Sub
+
+		'--- decode data -----------------
+		TmpType = CInt(source.Tag \ &H100)
+		TmpDevice = CInt(source.Tag Mod &H100)
+		'---------------------------------
+
+		If source.FlatStyle = FlatStyle.Standard Then
+
+			source.FlatStyle = FlatStyle.Flat
+
+			TmpTag = source.tag
+
+			' On and Off for one output share a tag. Only the button text tells them apart.
+			If source.text = "On" Then
+				source.BackColor = Color.LimeGreen
+				' False walks backwards in tab order to the Off button. This relies on each Off
+				' button sitting just before its On button in tab order.
+				TmpBtn = GetNextControl(source, False)
+				' Types below 80 are hardware module numbers taken from the loop configuration, so
+				' those module numbers must stay below 80.
+				If TmpType < 80 Then 'hardware module outputs
+					TmpLoop = objController(mUnit).HdwModules(TmpType)
+					If TmpLoop Is Nothing Then Exit Sub
+					' Forced on uses a third argument equal to the second (2000). Forced off
+					' passes 0.
+					TmpLoop.OverrideSPWM(TmpDevice, 2000, 2000)
+				ElseIf TmpType < 100 Then 'alarm outputs
+					' On this board type the alarm is forced through a flag: 1 means on, -1 means
+					' off and 0 means released. Other boards drive device 9 of hardware module 0.
+					If gSBCType = "PCM-9562" Then
+						AlmOverride = 1
+					Else
+						TmpLoop = objController(mUnit).HdwModules(0)
+						If TmpLoop Is Nothing Then Exit Sub
+						TmpLoop.OverrideSPWM(9, 2000, 2000)
+					End If
+				Else 'classic output
+					TmpSeq = objController(mUnit).SeqCtrlr
+					If TmpSeq Is Nothing Then Exit Sub
+					TmpOutput = TmpSeq.Output(TmpDevice)
+					If TmpOutput Is Nothing Then Exit Sub
+					' MaintMode 2 is forced on, 1 is forced off and 0 is released. FillSterOutputs
+					' repaints the buttons from these same values.
+					TmpOutput.MaintMode = 2
+				End If
+
+			Else
+				'--- turning Output off, disable button -----
+				source.BackColor = Color.Red
+				' True walks forward in tab order to the On button.
+				TmpBtn = GetNextControl(source, True)
+				If TmpType < 80 Then 'hardware module outputs
+					TmpLoop = objController(mUnit).HdwModules(TmpType)
+					If TmpLoop Is Nothing Then Exit Sub
+					TmpLoop.OverrideSPWM(TmpDevice, 2000, 0)
+				ElseIf TmpType < 100 Then
+					If gSBCType = "PCM-9562" Then
+						AlmOverride = -1
+					Else
+						TmpLoop = objController(mUnit).HdwModules(0)
+						If TmpLoop Is Nothing Then Exit Sub
+						TmpLoop.OverrideSPWM(9, 2000, 0)
+					End If
+				Else
+					TmpSeq = objController(mUnit).SeqCtrlr
+					If TmpSeq Is Nothing Then Exit Sub
+					TmpOutput = TmpSeq.Output(TmpDevice)
+					If TmpOutput Is Nothing Then Exit Sub
+					TmpOutput.MaintMode = 1
+				End If
+
+			End If
+
+			'-------- disable non-pressed button and enable both ------
+			TmpBtn.FlatStyle = FlatStyle.Standard
+			TmpBtn.BackColor = Color.MediumBlue
+		Else
+
+			source.FlatStyle = FlatStyle.Standard
+			source.BackColor = Color.MediumBlue
+
+			' Releasing uses the type decoded above, which was taken before the button style
+			' changed.
+			If TmpType < 80 Then 'hardware module outputs
+				TmpLoop = objController(mUnit).HdwModules(TmpType)
+				If TmpLoop Is Nothing Then Exit Sub
+				TmpLoop.ReleaseSPWM(TmpDevice)
+			ElseIf TmpType < 100 Then
+				If gSBCType = "PCM-9562" Then
+					AlmOverride = 0
+				Else
+					TmpLoop = objController(mUnit).HdwModules(0)
+					If TmpLoop Is Nothing Then Exit Sub
+					TmpLoop.ReleaseSPWM(9)
+				End If
+			Else
+				TmpSeq = objController(mUnit).SeqCtrlr
+				If TmpSeq Is Nothing Then Exit Sub
+				TmpOutput = TmpSeq.Output(TmpDevice)
+				If TmpOutput Is Nothing Then Exit Sub
+				TmpOutput.MaintMode = 0
+			End If
+
+		End If
+
+		' Moves focus off the pressed button.
+		lblFSP1Out.Select()
+
+	End Sub
+
+
+	''' <summary>
+	''' Load reads mUnit, so Unit must be set before the form is shown.
+	''' </summary>
+	Private Sub frmService_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+		PositionScreen(Me)
+		ConfigureServiceScreen()
+
+	End Sub
+
+
+#End Region
+
+#Region "Class Methods"
+
+	''' <summary>
+	''' Fills the rows and sets group visibility, then starts Timer1 only after all rows are set up.
+	''' </summary>
+	Private Sub ConfigureServiceScreen()
+
+		FillBuzzerOutputs()
+		FillFSPumps()
+
+		' More than one TMFC shows only the TMFC group. One TMFC, or a negative count, shows both
+		' groups. Zero shows only the gas mix group.
+		Select Case UnitIni(mUnit).NumTMFCs
+
+			Case Is > 1
+				grpGasMix.Visible = False
+				grpTMFC.Visible = True
+				FillTMFCs()
+
+			Case 1, Is < 0
+				grpGasMix.Visible = True
+				grpTMFC.Visible = True
+				FillTMFCs()
+
+			Case 0
+				grpGasMix.Visible = True
+				grpTMFC.Visible = False
+
+		End Select
+
+		grpOutput.Visible = True
+		cmdSterUp.Visible = True
+		cmdSterDn.Visible = True
+		FillSterOutputs()
+		FillBF510GasMix()
+
+		If UnitIni(mUnit).OvlyMix > 0 Then
+			grpOvlMix.Visible = True
+		Else
+			grpOvlMix.Visible = False
+		End If
+
+		FillVSPumps()
+
+		Timer1.Enabled = True
+
+	End Sub
+
+	''' <summary>
+	''' Assigns the first three flow loops, out of loops 0 to 31, to pump rows 1 to 3. Any later
+	''' flow loops get no row.
+	''' </summary>
+	Private Sub FillFSPumps()
+
+		Dim LoopIndex As Integer
+		Dim ctr As Integer
+
+		ctr = 0
+
+		For LoopIndex = 0 To 31
+
+			If goLoops(mUnit, LoopIndex).LoopType = clsB310Loop.LpType.Flow Then
+
+				ctr = ctr + 1
+				Select Case ctr
+
+					Case 1
+						lblFSP1.Text = goLoops(mUnit, LoopIndex).LpName
+						' The tag uses the same type/device packing that ProcessButtonClick
+						' decodes. OutputModuleA is the type.
+						lblFSP1.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP1Off.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP1On.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						lblFSP1Out.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+
+					Case 2
+						lblFSP2.Text = goLoops(mUnit, LoopIndex).LpName
+						lblFSP2.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP2Off.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP2On.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						lblFSP2Out.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+
+					Case 3
+						lblFSP3.Text = goLoops(mUnit, LoopIndex).LpName
+						lblFSP3.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP3Off.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						btnP3On.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+						lblFSP3Out.Tag = goLoops(mUnit, LoopIndex).OutputModuleA * &H100 + goLoops(mUnit, LoopIndex).OutputADevice
+
+				End Select
+
+				If ctr = 3 Then Exit For
+
+			End If
+		Next LoopIndex
+
+	End Sub
+
+	''' <summary>
+	''' &amp;H5000 decodes as type 80, which falls into the alarm branch of ProcessButtonClick.
+	''' </summary>
+	Private Sub FillBuzzerOutputs()
+
+		btnBuzzOff.Tag = &H5000
+		btnBuzzOn.Tag = &H5000
+
+	End Sub
+
+	''' <summary>
+	''' Fills up to eight sterilization rows from sequencer outputs 1 to 32, shifted by mSterOffset.
+	''' Missing outputs and OutMod 3 outputs are skipped and take no row.
+	''' </summary>
+	Private Sub FillSterOutputs()
+
+		Dim OutputIndex As Integer
+		Dim Output As clsOutputCtrl
+		Dim SterCnt As Integer
+		Dim Sequencer As clsSequencer
+
+		If objController(mUnit) Is Nothing Then Exit Sub
+
+		Sequencer = objController(mUnit).SeqCtrlr()
+
+		If Sequencer Is Nothing Then Exit Sub
+
+		OutputIndex = 1
+		SterCnt = 1
+
+		' SterCnt moves on every pass and OutputIndex only when a row is filled. The loop stops at
+		' eight rows or after output 32.
+		Do While OutputIndex < 9 And SterCnt < 33
+
+			Output = Sequencer.Output(SterCnt + mSterOffset)
+
+			If Output Is Nothing Then
+
+				SterCnt = SterCnt + 1
+
+			ElseIf Output.OutMod = 3 Then
+
+				SterCnt = SterCnt + 1
+
+			Else
+
+				'----- load labels and buttons -----------------------
+				Select Case OutputIndex
+
+					Case 1
+
+						lblSO1.Text = Output.Name
+						lblSO1.Tag = Output.OutMod * &H100 + Output.OutDev
+						' Type &H64 (100) routes these buttons to the sequencer output branch,
+						' with the output number as the device. Example: SterCnt 2 with offset 0
+						' gives &H6402.
+						btnS1Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS1On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO1Out.Tag = Output.OutMod * &H100 + Output.OutDev
+
+						ShowRow(lblSO1, True)
+
+						' Repaints the pair from the current MaintMode so that a forced state
+						' survives reopening the screen.
+						Select Case Output.MaintMode
+							Case 0
+								btnS1Off.BackColor = Color.MediumBlue
+								btnS1Off.FlatStyle = FlatStyle.Standard
+								btnS1On.BackColor = Color.MediumBlue
+								btnS1On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS1Off.BackColor = Color.Red
+								btnS1Off.FlatStyle = FlatStyle.Flat
+								btnS1On.BackColor = Color.MediumBlue
+								btnS1On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS1Off.BackColor = Color.MediumBlue
+								btnS1Off.FlatStyle = FlatStyle.Standard
+								btnS1On.BackColor = Color.LimeGreen
+								btnS1On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 2
+
+						lblSO2.Text = Output.Name
+						lblSO2.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS2Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS2On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO2Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO2, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS2Off.BackColor = Color.MediumBlue
+								btnS2Off.FlatStyle = FlatStyle.Standard
+								btnS2On.BackColor = Color.MediumBlue
+								btnS2On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS2Off.BackColor = Color.Red
+								btnS2Off.FlatStyle = FlatStyle.Flat
+								btnS2On.BackColor = Color.MediumBlue
+								btnS2On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS2Off.BackColor = Color.MediumBlue
+								btnS2Off.FlatStyle = FlatStyle.Standard
+								btnS2On.BackColor = Color.LimeGreen
+								btnS2On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 3
+
+						lblSO3.Text = Output.Name
+						lblSO3.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS3Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS3On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO3Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO3, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS3Off.BackColor = Color.MediumBlue
+								btnS3Off.FlatStyle = FlatStyle.Standard
+								btnS3On.BackColor = Color.MediumBlue
+								btnS3On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS3Off.BackColor = Color.Red
+								btnS3Off.FlatStyle = FlatStyle.Flat
+								btnS3On.BackColor = Color.MediumBlue
+								btnS3On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS3Off.BackColor = Color.MediumBlue
+								btnS3Off.FlatStyle = FlatStyle.Standard
+								btnS3On.BackColor = Color.LimeGreen
+								btnS3On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 4
+
+						lblSO4.Text = Output.Name
+						lblSO4.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS4Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS4On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO4Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO4, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS4Off.BackColor = Color.MediumBlue
+								btnS4Off.FlatStyle = FlatStyle.Standard
+								btnS4On.BackColor = Color.MediumBlue
+								btnS4On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS4Off.BackColor = Color.Red
+								btnS4Off.FlatStyle = FlatStyle.Flat
+								btnS4On.BackColor = Color.MediumBlue
+								btnS4On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS4Off.BackColor = Color.MediumBlue
+								btnS4Off.FlatStyle = FlatStyle.Standard
+								btnS4On.BackColor = Color.LimeGreen
+								btnS4On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 5
+
+						lblSO5.Text = Output.Name
+						lblSO5.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS5Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS5On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO5Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO5, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS5Off.BackColor = Color.MediumBlue
+								btnS5Off.FlatStyle = FlatStyle.Standard
+								btnS5On.BackColor = Color.MediumBlue
+								btnS5On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS5Off.BackColor = Color.Red
+								btnS5Off.FlatStyle = FlatStyle.Flat
+								btnS5On.BackColor = Color.MediumBlue
+								btnS5On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS5Off.BackColor = Color.MediumBlue
+								btnS5Off.FlatStyle = FlatStyle.Standard
+								btnS5On.BackColor = Color.LimeGreen
+								btnS5On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 6
+
+						lblSO6.Text = Output.Name
+						lblSO6.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS6Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS6On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO6Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						Select Case Output.MaintMode
+							Case 0
+								btnS6Off.BackColor = Color.MediumBlue
+								btnS6Off.FlatStyle = FlatStyle.Standard
+								btnS6On.BackColor = Color.MediumBlue
+								btnS6On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS6Off.BackColor = Color.Red
+								btnS6Off.FlatStyle = FlatStyle.Flat
+								btnS6On.BackColor = Color.MediumBlue
+								btnS6On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS6Off.BackColor = Color.MediumBlue
+								btnS6Off.FlatStyle = FlatStyle.Standard
+								btnS6On.BackColor = Color.LimeGreen
+								btnS6On.FlatStyle = FlatStyle.Flat
+						End Select
+						ShowRow(lblSO6, True)
+
+					Case 7
+
+						lblSO7.Text = Output.Name
+						lblSO7.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS7Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS7On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO7Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO7, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS7Off.BackColor = Color.MediumBlue
+								btnS7Off.FlatStyle = FlatStyle.Standard
+								btnS7On.BackColor = Color.MediumBlue
+								btnS7On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS7Off.BackColor = Color.Red
+								btnS7Off.FlatStyle = FlatStyle.Flat
+								btnS7On.BackColor = Color.MediumBlue
+								btnS7On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS7Off.BackColor = Color.MediumBlue
+								btnS7Off.FlatStyle = FlatStyle.Standard
+								btnS7On.BackColor = Color.LimeGreen
+								btnS7On.FlatStyle = FlatStyle.Flat
+						End Select
+
+					Case 8
+
+						lblSO8.Text = Output.Name
+						lblSO8.Tag = Output.OutMod * &H100 + Output.OutDev
+						btnS8Off.Tag = SterCnt + mSterOffset + &H6400
+						btnS8On.Tag = SterCnt + mSterOffset + &H6400
+						lblSO8Out.Tag = Output.OutMod * &H100 + Output.OutDev
+						ShowRow(lblSO8, True)
+						Select Case Output.MaintMode
+							Case 0
+								btnS8Off.BackColor = Color.MediumBlue
+								btnS8Off.FlatStyle = FlatStyle.Standard
+								btnS8On.BackColor = Color.MediumBlue
+								btnS8On.FlatStyle = FlatStyle.Standard
+							Case 1
+								btnS8Off.BackColor = Color.Red
+								btnS8Off.FlatStyle = FlatStyle.Flat
+								btnS8On.BackColor = Color.MediumBlue
+								btnS8On.FlatStyle = FlatStyle.Standard
+							Case 2
+								btnS8Off.BackColor = Color.MediumBlue
+								btnS8Off.FlatStyle = FlatStyle.Standard
+								btnS8On.BackColor = Color.LimeGreen
+								btnS8On.FlatStyle = FlatStyle.Flat
+						End Select
+
+				End Select
+
+				SterCnt = SterCnt + 1
+				OutputIndex = OutputIndex + 1
+
+			End If
+
+		Loop
+
+		'--- if we didn't fill all available labels, hide remaining rows -------------
+
+		If OutputIndex < 9 Then
+
+			' SterCnt is reused here as a row number, from the first unfilled row up to row 8.
+			For SterCnt = OutputIndex To 8
+
+				Select Case SterCnt
+					Case 1
+						ShowRow(lblSO1, False)
+					Case 2
+						ShowRow(lblSO2, False)
+					Case 3
+						ShowRow(lblSO3, False)
+					Case 4
+						ShowRow(lblSO4, False)
+					Case 5
+						ShowRow(lblSO5, False)
+					Case 6
+						ShowRow(lblSO6, False)
+					Case 7
+						ShowRow(lblSO7, False)
+					Case 8
+						ShowRow(lblSO8, False)
+				End Select
+
+			Next
+
+		End If
+
+	End Sub
+
+	''' <summary>
+	''' Tags each gas valve button with its sequencer output number. OutDev 0 to 3 feed the SG
+	''' buttons and 4 to 7 feed the OG buttons.
+	''' </summary>
+	Private Sub FillBF510GasMix()
+
+		Dim OutputIndex As Integer
+		Dim Output As clsOutputCtrl
+		Dim Sequencer As clsSequencer
+
+		If objController(mUnit) Is Nothing Then Exit Sub
+
+		Sequencer = objController(mUnit).SeqCtrlr()
+
+		If Sequencer Is Nothing Then Exit Sub
+
+		For OutputIndex = 1 To Sequencer.GetNumOutputs
+
+			Output = Sequencer.Output(OutputIndex)
+			' Scanning stops at the first missing output, so valves numbered after a gap are never
+			' tagged.
+			If Output Is Nothing Then Exit For
+
+			If Output.OutMod = 3 Then
+
+				Select Case Output.OutDev
+					Case 0   'CO2
+						btnSGCO2.Tag = OutputIndex
+					Case 1   'N2
+						btnSGN2.Tag = OutputIndex
+					Case 2   'O2
+						btnSGO2.Tag = OutputIndex
+					Case 3   'AIR
+						btnSGAir.Tag = OutputIndex
+					Case 4   'AIR
+						btnOGAir.Tag = OutputIndex
+					Case 5   'O2
+						btnOGO2.Tag = OutputIndex
+					Case 6   'N2
+						btnOGN2.Tag = OutputIndex
+					Case 7   'CO2
+						btnOGCO2.Tag = OutputIndex
+				End Select
+
+			End If
+
+		Next OutputIndex
+
+	End Sub
+
+	''' <summary>
+	''' Shows or hides a label and the three controls that follow it in tab order. Each row's
+	''' controls must be consecutive in tab order.
+	''' </summary>
+	Private Sub ShowRow(ByVal Lbl As System.Windows.Forms.Control, ByVal Show As Boolean)
+
+		If Lbl Is Nothing Then Exit Sub
+
+		Lbl.Visible = Show
+
+		Dim tempControl As Control
+
+		tempControl = GetNextControl(Lbl, True)
+
+
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+
+	End Sub
+
+	''' <summary>
+	''' Same as ShowRow, but covers four controls after the label.
+	''' </summary>
+	Private Sub ShowVSPRow(ByVal Lbl As System.Windows.Forms.Control, ByVal Show As Boolean)
+
+		If Lbl Is Nothing Then Exit Sub
+
+		Lbl.Visible = Show
+
+		Dim tempControl As Control
+
+		tempControl = GetNextControl(Lbl, True)
+
+
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+
+	End Sub
+
+	''' <summary>
+	''' Same as ShowRow, but covers six controls after the label.
+	''' </summary>
+	Private Sub ShowTMFCRow(ByVal Lbl As System.Windows.Forms.Control, ByVal Show As Boolean)
+
+		If Lbl Is Nothing Then Exit Sub
+
+		Lbl.Visible = Show
+
+		Dim tempControl As Control
+
+		tempControl = GetNextControl(Lbl, True)
+
+
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+		tempControl = GetNextControl(tempControl, True)
+		tempControl.Visible = Show
+
+	End Sub
+
+#End Region
+
+End Class
+End Namespace
+
+
+Namespace RalmeVo
+Partial Public Class frmService
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Maps up to four flow-controller loops onto the four screen rows, in loop-table order.
+    ''' </summary>
+    Private Sub FillTMFCs()
+        'Fill in the Top Manifold Flow Controller buttons and data labels
+        'with the Flow Controller names.
+        Dim I As Integer
+        Dim lCount As Integer
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        'Initialize the Top Manifold Flow Controller section to not show.
+        lCount = 0
+        ' All four rows are hidden first, so rows beyond the number of flow controllers found stay
+        ' hidden.
+        ShowTMFCRow(btnGS1, False)
+        ShowTMFCRow(btnGS2, False)
+        ShowTMFCRow(btnGS3, False)
+        ShowTMFCRow(btnGS4, False)
+
+        'Go through the fist 32 Loops finding TMFCs (Loop Type 6).
+        'Until there are no more TMFCs or there are 4 on screen.
+        For I = 0 To 31
+            If goLoops(mUnit, I).LoopType = LpType.MF Then
+                lCount += 1
+
+                Select Case lCount
+                    Case 1
+                        btnGS1.Text = goLoops(mUnit, I).LpName
+                        ' The button Tag holds the loop index and the mode together. A manual loop
+                        ' keeps its plain index (0-31), and any other mode stores index + 100.
+                        ' Loop 5 gives 5 in manual and 105 otherwise. The labels always get the
+                        ' plain index, which is what UpdateTMFCs and ChangeTMFCSetpoint read.
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnGS1.BackColor = Color.Red
+                            btnGS1.Tag = I
+                        Else
+                            btnGS1.BackColor = Color.LimeGreen
+                            btnGS1.Tag = I + 100
+                        End If
+                        lblG1PV.Tag = I
+                        lblG1SP.Tag = I
+                        lblG1OU.Tag = I
+                        ShowTMFCRow(btnGS1, True)
+                    Case 2
+                        btnGS2.Text = goLoops(mUnit, I).LpName
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnGS2.BackColor = Color.Red
+                            btnGS2.Tag = I
+                        Else
+                            btnGS2.BackColor = Color.LimeGreen
+                            btnGS2.Tag = I + 100
+                        End If
+                        lblG2PV.Tag = I
+                        lblG2SP.Tag = I
+                        lblG2OU.Tag = I
+                        ShowTMFCRow(btnGS2, True)
+                    Case 3
+                        btnGS3.Text = goLoops(mUnit, I).LpName
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnGS3.BackColor = Color.Red
+                            btnGS3.Tag = I
+                        Else
+                            btnGS3.BackColor = Color.LimeGreen
+                            btnGS3.Tag = I + 100
+                        End If
+                        lblG3PV.Tag = I
+                        lblG3SP.Tag = I
+                        lblG3OU.Tag = I
+                        ShowTMFCRow(btnGS3, True)
+                    Case 4
+                        btnGS4.Text = goLoops(mUnit, I).LpName
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnGS4.BackColor = Color.Red
+                            btnGS4.Tag = I
+                        Else
+                            btnGS4.BackColor = Color.LimeGreen
+                            btnGS4.Tag = I + 100
+                        End If
+                        lblG4PV.Tag = I
+                        lblG4SP.Tag = I
+                        lblG4OU.Tag = I
+                        ShowTMFCRow(btnGS4, True)
+                End Select
+
+                ' Only the first four flow-controller loops are shown, and any later ones in the
+                ' table are ignored.
+                If lCount = 4 Then Exit For
+
+            End If
+
+        Next I
+
+    End Sub
+
+    ''' <summary>
+    ''' Maps up to two variable-speed pump loops onto the two screen rows, in loop-table order.
+    ''' </summary>
+    Private Sub FillVSPumps()
+        'Fill in the Variable Speed Pump buttons and data labels
+        'with the VSPump names.
+        Dim I As Integer
+        Dim lCount As Integer
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        'Initialize the Variable Speed Pump section to not show.
+        lCount = 0
+        ShowVSPRow(btnVSP1, False)
+        ShowVSPRow(btnVSP2, False)
+
+
+        'Go through the fist 32 Loops finding VSPumps (Loop Type 10).
+        'Until there are no more VSPumps or there are 2 on screen.
+        For I = 0 To 31
+            If goLoops(mUnit, I).LoopType = LpType.VSPump Then
+                lCount += 1
+
+                Select Case lCount
+                    Case 1
+                        btnVSP1.Text = goLoops(mUnit, I).LpName
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnVSP1.BackColor = Color.Red
+                            btnVSP1.Tag = I
+                        Else
+                            btnVSP1.BackColor = Color.LimeGreen
+                            btnVSP1.Tag = I + 100
+                        End If
+                        lblVSSP1.Tag = I
+                        lblVSOU1.Tag = I
+                        ShowVSPRow(btnVSP1, True)
+                    Case 2
+                        btnVSP2.Text = goLoops(mUnit, I).LpName
+                        If goLoops(mUnit, I).ControlMode = ContMode.Manual Then
+                            btnVSP2.BackColor = Color.Red
+                            btnVSP2.Tag = I
+                        Else
+                            btnVSP2.BackColor = Color.LimeGreen
+                            btnVSP2.Tag = I + 100
+                        End If
+                        lblVSSP2.Tag = I
+                        lblVSOU2.Tag = I
+                        ShowVSPRow(btnVSP2, True)
+                End Select
+
+                ' Only two pump rows exist, so further variable-speed pump loops are ignored.
+                If lCount = 2 Then Exit For
+
+            End If
+
+        Next I
+
+        ' The group is hidden only when no pump was found. With one pump, the second row stays
+        ' hidden from the reset above.
+        If lCount = 0 Then
+            grpVSPumps.Visible = False
+        End If
+    End Sub
+
+    Private Sub btnP1Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP1Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnP1On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP1On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        ' A tick that arrives while the previous one is still running is skipped rather than
+        ' nested. The flag is cleared only after all four updates have run.
+        If TimerFlag Then Exit Sub
+        TimerFlag = True
+
+        UpdateFSPumps()
+        UpdateSterOuts()
+        UpdateTMFCs()
+        UpdateVSPumps()
+
+        TimerFlag = False
+    End Sub
+
+    Private Sub UpdateFSPumps()
+        Dim HdwMod As clsB310HdwModule
+        Dim sp As Integer
+        Dim hdw As Integer
+        Dim curranodevalue As Single
+
+        'If not on screen then get out of here.
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        ' The Tag packs module and output as module * 256 + output, so a Tag of 770 reads module
+        ' 3, output 2. A Tag of 0 is skipped, and an unset Tag also converts to 0, so output 0 of
+        ' module 0 cannot be shown here.
+        If CType(lblFSP1Out.Tag, Integer) > 0 Then
+            hdw = CType(lblFSP1Out.Tag, Integer) \ 256
+            sp = CType(lblFSP1Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            ' A missing module leaves the whole routine. The pumps after it keep their previous
+            ' text until a later tick finds the module.
+            If HdwMod Is Nothing Then Exit Sub
+            curranodevalue = HdwMod.GetSPWMOutPct(sp)
+            ' The label shows a scaled value, not the raw PWM percent. Up to 5 the value is
+            ' doubled, and above 5 it gets 5 added. Both branches give 10 at a raw value of 5. Raw
+            ' 3 shows 6.0, raw 40 shows 45.0, and raw 97 would give 102 and is capped at 100.0.
+            If curranodevalue <= 5 Then
+                curranodevalue = curranodevalue * 2.0F
+            Else
+                curranodevalue = curranodevalue + 5.0F
+            End If
+            If curranodevalue > 100.0 Then
+                curranodevalue = 100.0F
+            End If
+            lblFSP1Out.Text = Format(curranodevalue, "##0.0")
+        End If
+
+        If CType(lblFSP2Out.Tag, Integer) > 0 Then
+            hdw = CType(lblFSP2Out.Tag, Integer) \ 256
+            sp = CType(lblFSP2Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            curranodevalue = HdwMod.GetSPWMOutPct(sp)
+            If curranodevalue <= 5 Then
+                curranodevalue = curranodevalue * 2.0F
+            Else
+                curranodevalue = curranodevalue + 5.0F
+            End If
+            If curranodevalue > 100 Then
+                curranodevalue = 100.0F
+            End If
+            lblFSP2Out.Text = Format(curranodevalue, "##0.0")
+        End If
+
+        If CType(lblFSP3Out.Tag, Integer) > 0 Then
+            hdw = CType(lblFSP3Out.Tag, Integer) \ 256
+            sp = CType(lblFSP3Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            curranodevalue = HdwMod.GetSPWMOutPct(sp)
+            ' Pump 3 breaks at 1 instead of 5. Raw 0.5 shows 1.0, raw 1 shows 2.0 and raw 40 shows
+            ' 41.0. Both branches give 2 at the break point, so the scale has no jump.
+            If curranodevalue <= 1 Then
+                curranodevalue = curranodevalue * 2.0F
+            Else
+                curranodevalue = curranodevalue + 1.0F
+            End If
+
+            If curranodevalue > 100 Then
+                curranodevalue = 100.0F
+            End If
+            lblFSP3Out.Text = Format(curranodevalue, "##0.0")
+        End If
+
+    End Sub
+
+    Private Sub UpdateSterOuts()
+        Dim HdwMod As clsB310HdwModule
+        Dim sp As Integer
+        Dim hdw As Integer
+
+        ' Sterilizer outputs are read only while their group is visible. They show the raw PWM
+        ' percent without the pump scaling.
+        If grpOutput.Visible = False Then Exit Sub
+
+        'If not on screen then get out of here.
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        If CType(lblSO1Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO1Out.Tag, Integer) \ 256
+            sp = CType(lblSO1Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO1Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO2Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO2Out.Tag, Integer) \ 256
+            sp = CType(lblSO2Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO2Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO3Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO3Out.Tag, Integer) \ 256
+            sp = CType(lblSO3Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO3Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO4Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO4Out.Tag, Integer) \ 256
+            sp = CType(lblSO4Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO4Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO5Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO5Out.Tag, Integer) \ 256
+            sp = CType(lblSO5Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO5Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO6Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO6Out.Tag, Integer) \ 256
+            sp = CType(lblSO6Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO6Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO7Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO7Out.Tag, Integer) \ 256
+            sp = CType(lblSO7Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO7Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+        If CType(lblSO8Out.Tag, Integer) > 0 Then
+            hdw = CType(lblSO8Out.Tag, Integer) \ 256
+            sp = CType(lblSO8Out.Tag, Integer) Mod 256
+            HdwMod = objController(mUnit).HdwModules(hdw)
+            If HdwMod Is Nothing Then Exit Sub
+            lblSO8Out.Text = Format(HdwMod.GetSPWMOutPct(sp), "##0.0")
+        End If
+
+    End Sub
+
+    Private Sub UpdateTMFCs()
+        Dim lIndex As Integer
+
+        'If not on screen then get out of here.
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        ' Hidden rows are skipped, so slots that FillTMFCs did not fill are never read.
+        If btnGS1.Visible Then
+            lIndex = CType(lblG1PV.Tag, Integer)
+            ' The range check keeps a Tag outside the 32-entry loop table from indexing goLoops.
+            If lIndex >= 0 And lIndex < 32 Then
+                lblG1PV.Text = Format(goLoops(mUnit, lIndex).CurrValue, "##0.00")
+                lblG1SP.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.00")
+                lblG1OU.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+        If btnGS2.Visible Then
+            lIndex = CType(lblG2PV.Tag, Integer)
+            If lIndex >= 0 And lIndex < 32 Then
+                lblG2PV.Text = Format(goLoops(mUnit, lIndex).CurrValue, "##0.00")
+                lblG2SP.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.00")
+                lblG2OU.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+        If btnGS3.Visible Then
+            lIndex = CType(lblG3PV.Tag, Integer)
+            If lIndex >= 0 And lIndex < 32 Then
+                lblG3PV.Text = Format(goLoops(mUnit, lIndex).CurrValue, "##0.00")
+                lblG3SP.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.00")
+                lblG3OU.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+        If btnGS4.Visible Then
+            lIndex = CType(lblG4PV.Tag, Integer)
+            If lIndex >= 0 And lIndex < 32 Then
+                lblG4PV.Text = Format(goLoops(mUnit, lIndex).CurrValue, "##0.00")
+                lblG4SP.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.00")
+                lblG4OU.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+    End Sub
+
+    Private Sub UpdateVSPumps()
+        Dim lIndex As Integer
+
+        'If not on screen then get out of here.
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        ' Hidden rows are skipped, so slots that FillVSPumps did not fill are never read.
+        If btnVSP1.Visible Then
+            lIndex = CType(lblVSSP1.Tag, Integer)
+            If lIndex >= 0 And lIndex < 32 Then
+                lblVSSP1.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.0")
+                lblVSOU1.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+        If btnVSP2.Visible Then
+            lIndex = CType(lblVSSP2.Tag, Integer)
+            If lIndex >= 0 And lIndex < 32 Then
+                lblVSSP2.Text = Format(goLoops(mUnit, lIndex).SetPoint, "##0.0")
+                lblVSOU2.Text = Format(goLoops(mUnit, lIndex).OutPercent, "##0.0")
+            End If
+        End If
+
+    End Sub
+
+    Private Sub btnP2Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP2Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnP2On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP2On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnP3Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP3Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnP3On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnP3On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS1Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS1Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS1On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS1On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS2Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS2On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS3Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS3Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS3On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS3On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS4Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS4Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS4On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS4On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS5Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS5Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS5On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS5On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS6Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS6Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS6On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS6On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS7Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS7Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS7On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS7On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS8Off_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS8Off.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnS8On_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS8On.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub ReleaseAllOverrides()
+        ' ReleaseBuzzer, ReleaseFSPumps and ReleaseSter return early on a missing controller or
+        ' module instead of stopping this sequence, so the later release steps are still called.
+        ReleaseBuzzer()
+        ReleaseFSPumps()
+        ReleaseSter()
+        ReleaseSpargeGasOverrides()
+        ReleaseOverlayGasOverrides()
+    End Sub
+
+    Private Sub ReleaseBuzzer()
+        Dim hdwMod As clsB310HdwModule
+        Dim cIdx As Integer
+
+        'Release alarms for PCM-9562 based SBC
+        If gSBCType = "PCM-9562" Then
+            ' On this board type the alarm override is cleared through AlmOverride instead of a
+            ' hardware output.
+            AlmOverride = 0
+            'Release alarms for PCI-7248 based SBC 
+        Else
+            If objController(mUnit) Is Nothing Then Exit Sub
+            cIdx = 0
+            ' On other board types module 0 must exist, or nothing is released.
+            hdwMod = objController(mUnit).HdwModules(cIdx)
+            If hdwMod Is Nothing Then Exit Sub
+            hdwMod.ReleaseSPWM(9)
+        End If
+
+
+    End Sub
+
+    Private Sub ReleaseFSPumps()
+        Dim I As Integer
+        Dim sp As Integer
+        Dim HdwMod As clsB310HdwModule
+
+        'If not on screen then get out of here.
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        ' The Off button Tags use the same module * 256 + output packing as the display labels.
+        I = CType(btnP1Off.Tag, Integer) \ 256
+        sp = CType(btnP1Off.Tag, Integer) Mod 256
+        HdwMod = objController(mUnit).HdwModules(I)
+        If HdwMod IsNot Nothing Then HdwMod.ReleaseSPWM(sp)
+
+        I = CType(btnP2Off.Tag, Integer) \ 256
+        sp = CType(btnP2Off.Tag, Integer) Mod 256
+        HdwMod = objController(mUnit).HdwModules(I)
+        If HdwMod IsNot Nothing Then HdwMod.ReleaseSPWM(sp)
+
+        I = CType(btnP3Off.Tag, Integer) \ 256
+        sp = CType(btnP3Off.Tag, Integer) Mod 256
+        HdwMod = objController(mUnit).HdwModules(I)
+        If HdwMod IsNot Nothing Then HdwMod.ReleaseSPWM(sp)
+
+    End Sub
+
+    Private Sub ReleaseSter()
+        Dim I As Integer
+        Dim gSeq As clsSequencer
+        Dim StOut As clsOutputCtrl
+        Dim SterSelect As ContMode
+        Dim PumpActive As Boolean
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+        gSeq = objController(mUnit).SeqCtrlr
+        If gSeq Is Nothing Then Exit Sub
+        ' Only the first temperature loop found sets SterSelect. If none is found, SterSelect
+        ' keeps its default value.
+        For I = 0 To 31
+            If goLoops(0, I).LoopType = LpType.QUAVOVEXTemp Then
+                SterSelect = goLoops(0, I).ControlMode
+                Exit For
+            End If
+        Next I
+
+        ' The warning appears only while the sequencer is in maintenance mode. Once mMsgFlag is
+        ' set it is not shown again.
+        If gSeq.IsMaintMode() And mMsgFlag = False Then
+            mMsgFlag = True
+            MsgBox("All Service Mode Overrides will be canceled.", MsgBoxStyle.OkOnly, "Leaving Service Screen")
+        End If
+        ' Sequencer outputs are numbered 1 to 32, unlike the loop table, which is indexed 0 to 31.
+        For I = 1 To 32
+            StOut = gSeq.Output(I)
+            If StOut Is Nothing = False Then StOut.MaintMode = 0
+        Next
+        StOut = gobjSeq(0).GetOutDevByName("P-5A")
+        If StOut Is Nothing = False Then
+            ' This runs after the sweep above so the sweep does not overwrite it. P-5A stays in
+            ' maintenance mode 1 while the temperature loop is manual and is set to 0 otherwise.
+            If SterSelect <> ContMode.Manual Then StOut.MaintMode = 0 Else StOut.MaintMode = 1
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Opens the number entry dialog for the set point of the loop whose index is in the label Tag.
+    ''' </summary>
+    Private Sub ChangeTMFCSetpoint(ByVal source As Control)
+        Dim frmInNum As frmInNumber
+        Dim lName As String
+        Dim Index As Integer
+        Dim BottomLimit As Single
+        Dim TopLimit As Single
+
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+
+        ' The label Tag holds the plain loop index set in FillTMFCs, and this routine relies on
+        ' that.
+        Index = CType(source.Tag, Integer)
+        BottomLimit = goLoops(mUnit, Index).SPLowLimit
+        ' The loop's own set point limits are passed to the dialog as the allowed range.
+        TopLimit = goLoops(mUnit, Index).SPHighLimit
+        frmInNum = New frmInNumber
+        frmInNum.Visible = False
+        frmInNum.SetMasterCtl(source)
+        frmInNum.SetUnitLoop(mUnit, Index)
+        frmInNum.IsPump(False)
+        'Load the linked label "SP" and the set point
+        'into the frmInNumber screen.
+        lName = RM.Rs("SP") & " " & goLoops(mUnit, Index).Units
+        ' The current label text, already formatted with two decimals, is passed as the existing
+        ' value.
+        frmInNum.SetExistingValue(lName, source.Text)
+        'Load the change item to 0
+        frmInNum.SetChangeItem(0)
+        'Set the limits for the new value.
+        frmInNum.SetLimits(BottomLimit, TopLimit)
+        ' ShowDialog holds this handler until the dialog closes. Timer1 keeps ticking meanwhile,
+        ' because the modal loop still dispatches messages.
+        frmInNum.ShowDialog()
+    End Sub
+
+    Private Sub lblG1SP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblG1SP.Click
+        ChangeTMFCSetpoint(sender)
+    End Sub
+
+    Private Sub lblG2SP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblG2SP.Click
+        ChangeTMFCSetpoint(sender)
+    End Sub
+
+    Private Sub lblG3SP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblG3SP.Click
+        ChangeTMFCSetpoint(sender)
+    End Sub
+
+
+    Private Sub lblG4SP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblG4SP.Click
+        ChangeTMFCSetpoint(sender)
+    End Sub
+
+End Class
+End Namespace
+
+
+Namespace RalmeVo
+Partial Public Class frmService
+    Inherits System.Windows.Forms.Form
+
+    Private Sub ProcessGasMixClick(ByVal source As Object)
+        Dim ctrl As clsOutputCtrl
+        Dim seq As SequenceController.clsSequencer
+        Dim hdw As clsB310HdwModule
+
+        ' Every click puts module 0 into GasMixControl before any output is touched. Only the
+        ' release routines set it back to NormalFunction.
+        hdw = objController(mUnit).HdwModules(0) ' hdw module 0
+        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.GasMixControl
+
+        ' The button's FlatStyle is the only record of selection: Flat means selected, Standard
+        ' means not. So a click on a Standard button selects it, and a click on a Flat button
+        ' deselects it.
+        If source.FlatStyle = FlatStyle.Standard Then
+            ' Tag 124 is the sparge group's off button. It turns red and puts all four sparge
+            ' outputs in MaintMode 1, with no output in MaintMode 2.
+            If source.Tag = 124 Then
+                source.FlatStyle = FlatStyle.Flat
+                source.BackColor = Color.Red
+                Me.btnSGO2.FlatStyle = FlatStyle.Standard : Me.btnSGO2.BackColor = Color.MediumBlue
+                Me.btnSGN2.FlatStyle = FlatStyle.Standard : Me.btnSGN2.BackColor = Color.MediumBlue
+                Me.btnSGCO2.FlatStyle = FlatStyle.Standard : Me.btnSGCO2.BackColor = Color.MediumBlue
+                Me.btnSGAir.FlatStyle = FlatStyle.Standard : Me.btnSGAir.BackColor = Color.MediumBlue
+                seq = objController(mUnit).SeqCtrlr
+                If seq IsNot Nothing Then
+                    ctrl = seq.Output(Me.btnSGAir.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnSGO2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnSGN2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnSGCO2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                End If
+            ElseIf source.Tag = 128 Then
+                source.FlatStyle = FlatStyle.Flat
+                source.BackColor = Color.Red
+                Me.btnOGO2.FlatStyle = FlatStyle.Standard : Me.btnOGO2.BackColor = Color.MediumBlue
+                Me.btnOGN2.FlatStyle = FlatStyle.Standard : Me.btnOGN2.BackColor = Color.MediumBlue
+                Me.btnOGCO2.FlatStyle = FlatStyle.Standard : Me.btnOGCO2.BackColor = Color.MediumBlue
+                Me.btnOGAir.FlatStyle = FlatStyle.Standard : Me.btnOGAir.BackColor = Color.MediumBlue
+                seq = objController(mUnit).SeqCtrlr
+                If seq IsNot Nothing Then
+                    ctrl = seq.Output(Me.btnOGAir.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnOGO2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnOGN2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    ctrl = seq.Output(Me.btnOGCO2.Tag)
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                End If
+            Else
+                ' A gas button's group comes from its TabIndex, not its Tag: below 200 is sparge,
+                ' 200 and up is overlay. Changing the tab order can move a button into the wrong
+                ' group.
+                If source.TabIndex < 200 Then
+                    Me.btnSGOff.FlatStyle = FlatStyle.Standard : Me.btnSGOff.BackColor = Color.MediumBlue
+                    Me.btnSGO2.FlatStyle = FlatStyle.Standard : Me.btnSGO2.BackColor = Color.MediumBlue
+                    Me.btnSGN2.FlatStyle = FlatStyle.Standard : Me.btnSGN2.BackColor = Color.MediumBlue
+                    Me.btnSGCO2.FlatStyle = FlatStyle.Standard : Me.btnSGCO2.BackColor = Color.MediumBlue
+                    Me.btnSGAir.FlatStyle = FlatStyle.Standard : Me.btnSGAir.BackColor = Color.MediumBlue
+
+                    ' Every output in the group drops to MaintMode 1 before the clicked one is
+                    ' raised to 2. This keeps at most one gas per group in MaintMode 2.
+                    seq = objController(mUnit).SeqCtrlr
+                    If seq IsNot Nothing Then
+                        ctrl = seq.Output(Me.btnSGAir.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnSGO2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnSGN2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnSGCO2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    End If
+                Else
+                    Me.btnOGOff.FlatStyle = FlatStyle.Standard : Me.btnOGOff.BackColor = Color.MediumBlue
+                    Me.btnOGO2.FlatStyle = FlatStyle.Standard : Me.btnOGO2.BackColor = Color.MediumBlue
+                    Me.btnOGN2.FlatStyle = FlatStyle.Standard : Me.btnOGN2.BackColor = Color.MediumBlue
+                    Me.btnOGCO2.FlatStyle = FlatStyle.Standard : Me.btnOGCO2.BackColor = Color.MediumBlue
+                    Me.btnOGAir.FlatStyle = FlatStyle.Standard : Me.btnOGAir.BackColor = Color.MediumBlue
+                    seq = objController(mUnit).SeqCtrlr
+                    If seq IsNot Nothing Then
+                        ctrl = seq.Output(Me.btnOGAir.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnOGO2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnOGN2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                        ctrl = seq.Output(Me.btnOGCO2.Tag)
+                        If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                    End If
+
+
+                End If
+                source.FlatStyle = FlatStyle.Flat
+                source.BackColor = Color.LimeGreen
+                seq = objController(mUnit).SeqCtrlr
+                If seq IsNot Nothing Then
+                    ' Here the button's Tag is the output index passed to seq.Output.
+                    ctrl = seq.Output(CInt(source.Tag))
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 2
+                End If
+            End If
+        Else
+            source.FlatStyle = FlatStyle.Standard
+            source.BackColor = Color.MediumBlue
+
+            ' Deselecting an off button only changes its look. Deselecting a gas button drops its
+            ' output back to MaintMode 1, not 0. The override is cleared only by the release
+            ' routines.
+            If source.Tag <> 124 And source.Tag <> 128 Then
+                seq = objController(mUnit).SeqCtrlr
+                If seq IsNot Nothing Then
+                    ctrl = seq.Output(CInt(source.Tag))
+                    If ctrl IsNot Nothing Then ctrl.MaintMode = 1
+                End If
+            End If
+        End If
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Sets every sparge output to MaintMode 0 and returns module 0 to NormalFunction. It does
+    ''' nothing if the unit has no controller.
+    ''' </summary>
+    Private Sub ReleaseSpargeGasOverrides()
+        Dim ctrl As clsOutputCtrl
+        Dim seq As SequenceController.clsSequencer
+        Dim hdw As clsB310HdwModule
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+        seq = objController(mUnit).SeqCtrlr
+        If seq IsNot Nothing Then
+            ctrl = seq.Output(Me.btnSGAir.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnSGO2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnSGN2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnSGCO2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+        End If
+        hdw = objController(mUnit).HdwModules(0) ' hdw module 0
+        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.NormalFunction
+    End Sub
+
+    ''' <summary>
+    ''' Overlay counterpart of ReleaseSpargeGasOverrides. It also returns module 0 to
+    ''' NormalFunction.
+    ''' </summary>
+    Private Sub ReleaseOverlayGasOverrides()
+        Dim ctrl As clsOutputCtrl
+        Dim seq As SequenceController.clsSequencer
+        Dim hdw As clsB310HdwModule
+
+        If objController(mUnit) Is Nothing Then Exit Sub
+        seq = objController(mUnit).SeqCtrlr
+        If seq IsNot Nothing Then
+            ctrl = seq.Output(Me.btnOGAir.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnOGO2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnOGN2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+            ctrl = seq.Output(Me.btnOGCO2.Tag)
+            If ctrl IsNot Nothing Then ctrl.MaintMode = 0
+        End If
+        hdw = objController(mUnit).HdwModules(0) ' hdw module 0
+        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.NormalFunction
+    End Sub
+
+    Private Sub btnSGAir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGAir.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnSGOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGOff.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnSGO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGO2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnSGN2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGN2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnSGCO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGCO2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnOGOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOGOff.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnOGO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOGO2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnOGN2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOGN2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnOGCO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOGCO2.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub btnOGAir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOGAir.Click
+        ProcessGasMixClick(sender)
+    End Sub
+
+    Private Sub lblTMFC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    End Sub
+
+    Private Sub btnGS1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGS1.Click
+        ProcessTMFCClick(sender)
+    End Sub
+
+    ''' <summary>
+    ''' Tag holds both the channel and the state: above 100 means on, and the channel is Tag minus
+    ''' 100. For example, Tag 3 goes to mode 11 and Tag becomes 103 (green). The next click turns it
+    ''' back to 3 and mode 0 (red). Channel numbers must stay at 100 or below.
+    ''' </summary>
+    Private Sub ProcessTMFCClick(ByVal source As Object)
+        If source.Tag > 100 Then
+            source.Tag = source.Tag - 100
+            source.BackColor = Color.Red
+            ChangeControlMode(mUnit, CInt(source.Tag), 0)
+        Else
+            ' ChangeControlMode runs before 100 is added, so it receives the bare channel.
+            ChangeControlMode(mUnit, CInt(source.Tag), 11)
+            source.Tag = source.Tag + 100
+            source.BackColor = Color.LimeGreen
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same Tag scheme as ProcessTMFCClick, but switching on uses mode 2.
+    ''' </summary>
+    Private Sub ProcessVSPumpClick(ByVal source As Object)
+        If source.Tag > 100 Then
+            source.Tag = source.Tag - 100
+            source.BackColor = Color.Red
+            ChangeControlMode(mUnit, CInt(source.Tag), 0)
+        Else
+            ChangeControlMode(mUnit, CInt(source.Tag), 2)
+            source.Tag = source.Tag + 100
+            source.BackColor = Color.LimeGreen
+        End If
+    End Sub
+
+    Private Sub btnGS2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGS2.Click
+        ProcessTMFCClick(sender)
+    End Sub
+
+    Private Sub btnGS3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGS3.Click
+        ProcessTMFCClick(sender)
+    End Sub
+
+    Private Sub btnGS4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGS4.Click
+        ProcessTMFCClick(sender)
+    End Sub
+
+    Private Sub btnVSP1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVSP1.Click
+        ProcessVSPumpClick(sender)
+    End Sub
+
+    Private Sub btnVSP2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVSP2.Click
+        ProcessVSPumpClick(sender)
+    End Sub
+
+    Private Sub btnBuzzOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuzzOff.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub btnBuzzOn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuzzOn.Click
+        ProcessButtonClick(sender)
+    End Sub
+
+    Private Sub cmdSterUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSterUp.Click
+        ' Paging up is allowed only while lblSO8 is shown. Paging down has no such check.
+        If lblSO8.Visible = False Then Exit Sub
+        ' Pages start at 0, 8, 16 and 24. Anything past 24 is clamped back to 24.
+        mSterOffset += 8
+        If mSterOffset > 24 Then mSterOffset = 24
+
+        FillSterOutputs()
+    End Sub
+
+    Private Sub cmdSterDn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSterDn.Click
+        mSterOffset -= 8
+        If mSterOffset < 0 Then mSterOffset = 0
+
+        FillSterOutputs()
+    End Sub
+
+    Private Sub frmService_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' Hiding the screen, not just closing it, releases every override. This stops forced
+        ' outputs from outliving the service screen.
+        If Me.Visible = False Then ReleaseAllOverrides()
+    End Sub
+
+    Private Sub frmService_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+
+        ' Cleared on every activation, including each return to this form.
+        mMsgFlag = False
+
+    End Sub
+
 End Class
 End Namespace
