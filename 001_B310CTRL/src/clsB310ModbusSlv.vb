@@ -728,7 +728,7 @@ Friend Class clsB310ModbusSlv
                 'Current Value
                 Lp = Addr \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).CurrValue)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -740,7 +740,7 @@ Friend Class clsB310ModbusSlv
                 'Current Value plus faceplates
                 Lp = (Addr - 2560) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).CurrValue)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -752,7 +752,7 @@ Friend Class clsB310ModbusSlv
                 'Setpoint
                 Lp = (Addr - 64) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).SetPoint)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -764,7 +764,7 @@ Friend Class clsB310ModbusSlv
                 'Output Percent
                 Lp = (Addr - 128) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).OutPercent)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -776,7 +776,7 @@ Friend Class clsB310ModbusSlv
                 'I Variable
                 Lp = (Addr - 192) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).Integral)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -788,7 +788,7 @@ Friend Class clsB310ModbusSlv
                 'Calibration Span Gain
                 Lp = (Addr - 384) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).CalSpanGain)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -800,7 +800,7 @@ Friend Class clsB310ModbusSlv
                 'Calibration Zero Knob Standard
                 Lp = (Addr - 448) \ 2
                 Mem8 = System.BitConverter.GetBytes(moController.Loops(Lp).ZeroStandard)
-                If Not Addr = Addr \ 2 * 2 Then
+                If Not Addr = (Addr \ 2) * 2 Then
                     'odd address (low word)
                     ReadRegister = Mem8(0) + (&H100 * Mem8(1))
                 Else
@@ -1019,7 +1019,7 @@ Friend Class clsB310ModbusSlv
             ElseIf Addr >= 64 And Addr < 64 + 64 Then
                 'Setpoint
                 Lp = (Addr - 64) \ 2
-                If Addr = Addr \ 2 * 2 Then
+                If Addr = (Addr \ 2) * 2 Then
                     'even address, hold data for next address
                     WrRegData = Data
                     WrRegAddr = Addr
@@ -1289,7 +1289,7 @@ Friend Class clsB310ModbusSlv
                 'Additional Loop data
                 Lp = (Addr - 2816) \ &H28
                 Fld = ((Addr - 2816) Mod &H28) \ 2
-                If Addr = Addr \ 2 * 2 Then
+                If Addr = (Addr \ 2) * 2 Then
                     'even address, hold data for next address
                     WrRegData = Data
                     WrRegAddr = Addr

@@ -32,6 +32,9 @@ Public Class Frmalarm
     ''' means it is not.
     ''' </summary>
     Dim bShut(31) As Integer
+    Enum CtlEnableFlags
+        Disabled = 0
+    End Enum
 
     Public Sub New()
         MyBase.New()
@@ -429,7 +432,7 @@ Public Class Frmalarm
                     ' Single-unit systems, judged from unit 0 alone, drop the unit prefix. The
                     ' first 7 characters are cut, so "Unit 1, Temp --- x" becomes " Temp --- x",
                     ' keeping the space that followed the comma.
-                    If Strings.Left(sAlm, 4) = "Unit" And UnitIni(0).UnitType = clsB310Unit.UnitTypes.SingleUnit Then
+                    If Strings.Left(sAlm, 4) = "Unit" And UnitIni(0).UnitType = UnitTypes.SingleUnit Then
                         sAlm = Strings.Right(sAlm, Len(sAlm) - 7)
                     End If
                     ' The button reappears only when the text goes from empty to an alarm. After

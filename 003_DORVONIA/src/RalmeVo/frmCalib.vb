@@ -292,8 +292,8 @@ Public Class frmCalib
                         oController = objController(m_UnitNumber)
 
 
-                        If Not oController.HdwModules(cIPCTYPE) Is Nothing Then
-                            With oController.HdwModules(cIPCTYPE)
+                        If Not oController.HdwModules(2) Is Nothing Then
+                            With oController.HdwModules(2)
                                 Select Case m_LoopNumber
                                     '32-3A virt 1 LP 1, vitr2 LP 2,3  virt 3  LP 1-15
                                     Case 32 To 34

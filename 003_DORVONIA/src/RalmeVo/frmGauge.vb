@@ -1512,17 +1512,17 @@ Partial Public Class frmGauge
                     O2Value = objController(m_UnitNumber).O2Out
 
                     Select Case goLoops(m_UnitNumber, m_LoopNumber).OutputADevice
-                        Case clsB310Loop.DevTypes.Air
+                        Case Air
                             ' The gas outputs must not total more than 100. For example, with O2
                             ' at 30 and N2 at 20, an Air setpoint of 60 is cut to 50. A value
                             ' within the remainder is left unchanged.
                             If SPValue > (100 - O2Value - N2Value) Then ChangeSetPoint(m_UnitNumber, m_LoopNumber, 100 - O2Value - N2Value)
-                        Case clsB310Loop.DevTypes.CO2
+                        Case CarbonDioxide
                             If SPValue > (100 - O2Value - CO2Value) Then ChangeSetPoint(m_UnitNumber, m_LoopNumber, 100 - O2Value - CO2Value)
-                        Case clsB310Loop.DevTypes.O2
+                        Case Oxygen
                             If SPValue > (100 - CO2Value - N2Value) Then ChangeSetPoint(m_UnitNumber, m_LoopNumber, 100 - CO2Value - N2Value)
                         ' An N2 setpoint is never cut back.
-                        Case clsB310Loop.DevTypes.N2
+                        Case Nitrogen
                             'do nothing
                     End Select
                 End If
@@ -3059,7 +3059,7 @@ Partial Public Class frmGauge
 
                 ' Select the proper control loop to display based on the gas variable
                 Select Case iGas
-                    Case clsB310ICIB.eMixGas.meMixGasCO2
+                    Case CarbonDioxide
                         chkCO2.Enabled = True
                         ' Set the checkbox depending on the mode of the objLoops loop
                         If iMode = clsB310Loop.ContMode.cmModeMixSlave Then
@@ -3068,7 +3068,7 @@ Partial Public Class frmGauge
                             chkCO2.Checked = False
                         End If
 
-                    Case clsB310ICIB.eMixGas.meMixGasN2
+                    Case Nitrogen
                         chkN2.Enabled = True
 
                         ' Set the checkbox depending on the mode of the objLoops loop
@@ -3078,7 +3078,7 @@ Partial Public Class frmGauge
                             chkN2.Checked = False
                         End If
 
-                    Case clsB310ICIB.eMixGas.meMixGasO2
+                    Case Oxygen
                         chkO2.Enabled = True
 
                         ' Set the checkbox depending on the mode of the objLoops loop
@@ -3088,7 +3088,7 @@ Partial Public Class frmGauge
                             chkO2.Checked = False
                         End If
 
-                    Case clsB310ICIB.eMixGas.meMixGasAir
+                    Case Air
                         chkAir.Enabled = True
 
                         ' Set the checkbox depending on the mode of the objLoops loop
@@ -3117,13 +3117,13 @@ Partial Public Class frmGauge
         chkCO2.Checked = False
 
         Select Case eMixMode
-            Case clsB310ICIB.eGasMixMode.meMixModeAir
+            Case 1
                 chkAir.Checked = True
-            Case clsB310ICIB.eGasMixMode.meMixModeO2
+            Case 3
                 chkO2.Checked = True
-            Case clsB310ICIB.eGasMixMode.meMixModeN2
+            Case 4
                 chkN2.Checked = True
-            Case clsB310ICIB.eGasMixMode.meMixModeCO2
+            Case 5
                 chkCO2.Checked = True
         End Select
     End Sub
@@ -3864,7 +3864,7 @@ Partial Public Class frmGauge
             frmInput.Visible = False
             frmInput.SetMasterCtl(Me.txtSetHigh)
             frmInput.SetUnitLoop(m_UnitNumber, m_LoopNumber)
-            frmInput.SetChangeItem(ctlFld_SetPtHigh)
+            frmInput.SetChangeItem(2)
             sText = lblSetHigh.Text
 
             frmInput.SetExistingValue(sText, txtSetHigh.Text)
@@ -3875,7 +3875,7 @@ Partial Public Class frmGauge
                 ChangeCO2Multiplier(m_UnitNumber, m_LoopNumber, goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit)
             End If
             TMFCCh1Mode = objController(m_UnitNumber).GasMixMode
-            TmfcByte = objController(m_UnitNumber).HdwModules(moduleType_TMFC).TMFCByte
+            TmfcByte = objController(m_UnitNumber).HdwModules(5).TMFCByte
             ' Channel 1 mode from the TMFC byte: 0 and 15 give 0, 4 is kept as 4, and anything
             ' else is integer-divided by 4 plus 1, so 2 gives 1, 8 gives 3 and 13 gives 4.
             If TmfcByte = 0 Or TmfcByte = 15 Then
@@ -4019,7 +4019,7 @@ Partial Public Class frmGauge
             UpdateBar(Me.pnlCV, CInt(setPt))
 
             'update ouput bar
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = 7 And (iCtlMode <> CtlModeValue.ctlMode_Manual) Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = 7 And (iCtlMode <> ctlMode_Manual) Then
                 ' Convert large outputs to 0-100%.
                 If Val(lblSetHighLim.Text) - Val(lblSetLowLim.Text) > 1 Then
                     ' For loop type 7 outside manual, the output is scaled against the set-point
@@ -4383,7 +4383,7 @@ Partial Public Class frmGauge
         Dim gasCtrlModule As clsB310HdwModule
         gasCtrlModule = Nothing
 
-        If objController(m_UnitNumber) IsNot Nothing Then gasCtrlModule = objController(m_UnitNumber).HdwModules(HdwModuleType.SPWMOutputModule)
+        If objController(m_UnitNumber) IsNot Nothing Then gasCtrlModule = objController(m_UnitNumber).HdwModules(3)
 
         ' Releasing all four outputs happens only when every gas is unchecked. Otherwise each
         ' output is overridden: a checked gas gets 2000 for both values, an unchecked one gets
@@ -4462,7 +4462,7 @@ Partial Public Class frmGauge
                 ' Checking the box puts the gas loop in Cascade and unchecking it sets it to Idle.
                 ' The buttons are recoloured only when that gas loop is the one on this screen.
                 If chkAir.Checked = True Then 'This is good
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Cascade)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmModeMixSlave)
 
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control to auto
@@ -4475,7 +4475,7 @@ Partial Public Class frmGauge
 
                     End If
                 Else
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Idle)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmOff)
 
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control To OFF ?
@@ -4522,7 +4522,7 @@ Partial Public Class frmGauge
                 ' Checking the box puts the CO2 loop in Cascade and unchecking it sets it to Idle.
                 ' The buttons are recoloured only when that loop is shown here.
                 If chkCO2.Checked = True Then 'This is good
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Cascade)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmModeMixSlave)
 
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control to auto
@@ -4535,7 +4535,7 @@ Partial Public Class frmGauge
 
                     End If
                 Else
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Idle)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmOff)
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control To OFF ?
                         cmdOFF.ForeColor = clrCmdFore
@@ -4580,7 +4580,7 @@ Partial Public Class frmGauge
                 ' Checking the box puts the N2 loop in Cascade and unchecking it sets it to Idle.
                 ' The buttons are recoloured only when that loop is shown here.
                 If chkN2.Checked = True Then 'This is good
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Cascade)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmModeMixSlave)
 
                     If lpChildLoop = m_LoopNumber Then
                         cmdOFF.ForeColor = clrCmdFore
@@ -4592,7 +4592,7 @@ Partial Public Class frmGauge
 
                     End If
                 Else
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Idle)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmOff)
 
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control To OFF ?
@@ -4638,7 +4638,7 @@ Partial Public Class frmGauge
                 ' Checking the box puts the O2 loop in Cascade and unchecking it sets it to Idle.
                 ' The buttons are recoloured only when that loop is shown here.
                 If chkO2.Checked = True Then 'This is good
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Cascade)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmModeMixSlave)
 
                     If lpChildLoop = m_LoopNumber Then
                         cmdOFF.ForeColor = clrCmdFore
@@ -4650,7 +4650,7 @@ Partial Public Class frmGauge
 
                     End If
                 Else
-                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ControlModeEnum.Idle)
+                    ChangeControlMode(m_UnitNumber, lpChildLoop, clsB310Loop.ContMode.cmOff)
 
                     If lpChildLoop = m_LoopNumber Then
                         'Set Control To OFF ?

@@ -1,9 +1,11 @@
 Option Strict Off
 Option Explicit On
+Imports B310CTRL
 Imports B310CTRL.clsQUAVOVEXEventLogger
 Imports B310CTRL.clsB310ControlBus
 Imports B310CTRL.clsB310Loop
 Imports B310CTRL.clsB310HdwModule
+Imports SequenceController
 Imports SequenceController.clsSequencer
 Imports QUAVOVEXSerialDriver.Driver
 Imports B310CTRL.clsGSE_Output

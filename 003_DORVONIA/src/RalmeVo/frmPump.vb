@@ -1913,7 +1913,7 @@ Partial Public Class frmPump
                         If iControlMode = 0 Then
                             PumpData(j).ControlMode = iControlMode
                         Else
-                            PumpData(j).ControlMode = clsB310Loop.ControlMode.Manual
+                            PumpData(j).ControlMode = Point.PumpModes.Manual
                         End If
                         PumpData(j).CalFlowRate = AutoFormat(dCalFlowRate)
                         PumpData(j).LoopName = sLoopName
@@ -2012,15 +2012,15 @@ Partial Public Class frmPump
                     txtPWM1.Visible = True
                 End If
                 Select Case PumpData(k).ControlMode
-                    Case clsB310Loop.ControlMode.Off
+                    Case Point.PumpModes.Off
                         cmdOff1.BackColor = clrOFFBack
                         cmdOff1.ForeColor = clrOFFFore
                         iControlMode = 0
-                    Case clsB310Loop.ControlMode.PrimeTotalize
+                    Case Point.PumpModes.PrimeTotalize
                         cmdPrime1.BackColor = clrPrimeBack
                         cmdPrime1.ForeColor = clrPrimeFore
                         iControlMode = 0
-                    Case clsB310Loop.ControlMode.Manual
+                    Case Point.PumpModes.Manual
                         cmdManual1.BackColor = clrManualBack
                         cmdManual1.ForeColor = clrManualFore
                         iControlMode = 2
@@ -2159,15 +2159,15 @@ Partial Public Class frmPump
                 End If
 
                 Select Case PumpData(k + 1).ControlMode
-                    Case clsB310Loop.ControlMode.Off
+                    Case Point.PumpModes.Off
                         cmdOff2.BackColor = clrOFFBack
                         cmdOff2.ForeColor = clrOFFFore
                         iControlMode = 0
-                    Case clsB310Loop.ControlMode.PrimeTotalize
+                    Case Point.PumpModes.PrimeTotalize
                         cmdPrime2.BackColor = clrPrimeBack
                         cmdPrime2.ForeColor = clrPrimeFore
                         iControlMode = 0
-                    Case clsB310Loop.ControlMode.Manual
+                    Case Point.PumpModes.Manual
                         cmdManual2.BackColor = clrManualBack
                         cmdManual2.ForeColor = clrManualFore
                         iControlMode = 2
@@ -2301,13 +2301,13 @@ Partial Public Class frmPump
                     txtPWM3.Visible = True
                 End If
                 Select Case PumpData(k + 2).ControlMode
-                    Case clsB310Loop.ControlMode.Off
+                    Case Point.PumpModes.Off
                         cmdOff3.BackColor = clrOFFBack
                         cmdOff3.ForeColor = clrOFFFore
-                    Case clsB310Loop.ControlMode.PrimeTotalize
+                    Case Point.PumpModes.PrimeTotalize
                         cmdPrime3.BackColor = clrPrimeBack
                         cmdPrime3.ForeColor = clrPrimeFore
-                    Case clsB310Loop.ControlMode.Manual
+                    Case Point.PumpModes.Manual
                         cmdManual3.BackColor = clrManualBack
                         cmdManual3.ForeColor = clrManualFore
                     Case Else
@@ -5404,6 +5404,29 @@ Partial Public Class frmPump
         Dim Setpoint As Double
         Dim PWM As Integer
         Dim LpType As Integer
+        ' Loop control modes a pump is put in; Manual with an assignment of 3 to 7 gives that
+        ' assignment's own mode (the numbers FillControls maps Manual to).
+        Public Enum PumpModes
+            OFF = clsB310Loop.ContMode.CM_OFF
+            Manual = clsB310Loop.ContMode.CM_MANUAL
+            PrimeTotalize = 8
+            CoolerOutlet = clsB310Loop.ContMode.CM_FOAM
+            CoolerFan = clsB310Loop.ContMode.CM_WET_ON
+            CoolerInlet = clsB310Loop.ContMode.CM_LVL2_DRY
+            CoolerAerator = clsB310Loop.ContMode.CM_VOLADD
+            DrainPump = clsB310Loop.ContMode.CM_VOLHRV
+        End Enum
+        ' PumpAsgn values (the assignment buttons' Tags: None, Acid, Base, Foam, Lv2Wet, Lv2Dry, Lv3Wet, Lv3Dry).
+        Public Enum PumpType
+            Pump1 = 0
+            Pump2
+            Pump3
+            CoolerOutlet
+            CoolerFan
+            CoolerInlet
+            CoolerAerator
+            DrainPump
+        End Enum
     End Structure
 
 #End Region

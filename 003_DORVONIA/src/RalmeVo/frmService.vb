@@ -2782,7 +2782,7 @@ Partial Public Class frmService
             If ctrl IsNot Nothing Then ctrl.MaintMode = 0
         End If
         hdw = objController(mUnit).HdwModules(0) ' hdw module 0
-        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.NormalFunction
+        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.DOUT_GasMix8
     End Sub
 
     ''' <summary>
@@ -2807,7 +2807,7 @@ Partial Public Class frmService
             If ctrl IsNot Nothing Then ctrl.MaintMode = 0
         End If
         hdw = objController(mUnit).HdwModules(0) ' hdw module 0
-        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.NormalFunction
+        If hdw IsNot Nothing Then hdw.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.DOUT_GasMix8
     End Sub
 
     Private Sub btnSGAir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSGAir.Click

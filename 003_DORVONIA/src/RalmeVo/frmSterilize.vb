@@ -880,7 +880,7 @@ Namespace RalmeVo
                 FrmInNum.SetUnitLoop(0, 1)
                 FrmInNum.IsPump(False)
                 FrmInNum.SetExistingValue(RM.Rs("SP") & " Deg C", txtGrowthSP.Text)
-                FrmInNum.SetChangeItem(ChangeItem.ChangeGrowTemp)
+                FrmInNum.SetChangeItem(ChangeItems.Setpoint)
                 FrmInNum.SetLimits(lLowLimit, LHighLimit)
                 FrmInNum.ShowDialog()
                 ' Shows the setpoint the loop now holds, not the typed text.

@@ -4325,7 +4325,7 @@ Partial Public Class frmTabSetup
 
             Try
                 For Each drive As String In drives
-                    If Module1.GetDriveType(drive) = Module1.DRIVE_REMOVABLE Then
+                    If Module1.GetDriveType(drive) = DRIVE_REMOVABLE Then
                         'other drive checks to exlcude default floopy drive
                         If (drive <> "C:\") And (drive <> "D:\") And (drive <> "A:\") Then
                             Try
@@ -4686,7 +4686,7 @@ NextIt:
     Private Sub btnClrErrs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClrErrs.Click
         Dim i As Integer
         Dim j As Integer
-        For i = 0 To QUAVOVEX_MAXUNITS - 1
+        For i = 0 To UBound(objController)
             If objController(i) IsNot Nothing Then
                 For j = 0 To 7
                     If objController(i).HdwModules(j) IsNot Nothing Then

@@ -112,7 +112,7 @@ Public Class frmTrend
         Dim lpnum As Integer = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, LoopPos)
 
         If lpnum >= 0 And lpnum < 20 Then
-            Dim lp As clsB310Loop = moLogger.loop(miUnitNumber, lpnum)
+            Dim lp As clsB310Loop = moLogger.TrendLp(miUnitNumber, lpnum)
             Dim HorizPos As Integer
             Dim VertPos As Integer
             If lp.Active Then
@@ -135,7 +135,7 @@ Public Class frmTrend
                 End If
 
                 If Not mbSearchMode Then
-                    MaxScale = moLogger.TrendSettings.Scalehigh(miUnitNumber, LoopPos)
+                    MaxScale = moLogger.TrendSettings.DisplayHigh(miUnitNumber, LoopPos)
                     MinScale = moLogger.TrendSettings.DisplayLow(miUnitNumber, LoopPos)
                 Else
                     MaxScale = msZoomMax(miUnitNumber, LoopPos)
@@ -249,9 +249,9 @@ Public Class frmTrend
                 lpnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp)
 
                 If moLogger.TrendSettings.TrendParam(miUnitNumber, lp) = 0 Then
-                    stHeadings = stHeadings & "Time" & vbTab & moLogger.loop(miUnitNumber, lpnum).LpName & vbTab
+                    stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & vbTab
                 Else
-                    stHeadings = stHeadings & "Time" & vbTab & moLogger.loop(miUnitNumber, lpnum).LpName & ".SP" & vbTab
+                    stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & ".SP" & vbTab
                 End If
                 TrendRate(lp) = moLogger.GetLogInterval(miUnitNumber, lpnum)
                 strLine = strLine & "Smpl Rate" & vbTab & TrendRate(lp) & vbTab
@@ -423,7 +423,7 @@ Public Class frmTrend
         For index = 0 To 7
             lnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, index)
             If lnum >= 0 And lnum < 32 Then
-                Dim logarr As clsB310Loop = moLogger.loop(miUnitNumber, lnum)
+                Dim logarr As clsB310Loop = moLogger.TrendLp(miUnitNumber, lnum)
                 If logarr IsNot Nothing Then
 
                     If moLogger.TrendSettings.TrendParam(miUnitNumber, index) = 0 Then
@@ -1060,7 +1060,7 @@ Public Class frmTrend
         LogInterval = moLogger.GetLogInterval(miUnitNumber, LpNum)
 
         If Not mbSearchMode Then
-            MaxScale = moLogger.TrendSettings.Scalehigh(miUnitNumber, LpPos)
+            MaxScale = moLogger.TrendSettings.DisplayHigh(miUnitNumber, LpPos)
             MinScale = moLogger.TrendSettings.DisplayLow(miUnitNumber, LpPos)
         Else
             MaxScale = msZoomMax(miUnitNumber, LpPos)
@@ -1177,7 +1177,7 @@ Public Class frmTrend
         ' update.
         If TrendXPos > LastX(LpPos) Then
             If Not mbSearchMode Then
-                MaxScale = moLogger.TrendSettings.Scalehigh(miUnitNumber, LpPos)
+                MaxScale = moLogger.TrendSettings.DisplayHigh(miUnitNumber, LpPos)
                 MinScale = moLogger.TrendSettings.DisplayLow(miUnitNumber, LpPos)
             Else
                 MaxScale = msZoomMax(miUnitNumber, LpPos)
@@ -1394,7 +1394,7 @@ Public Class frmTrend
             ' never the stored TrendSettings.
             For index = 0 To 3
                 For jndex = 0 To 7
-                    msZoomMax(index, jndex) = moLogger.TrendSettings.Scalehigh(index, jndex)
+                    msZoomMax(index, jndex) = moLogger.TrendSettings.DisplayHigh(index, jndex)
                     msZoomMin(index, jndex) = moLogger.TrendSettings.DisplayLow(index, jndex)
                 Next
 
