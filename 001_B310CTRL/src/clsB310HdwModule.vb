@@ -32,6 +32,7 @@ Public Class clsB310HdwModule
         DOUT_GasMix8 = 0
         DOUT_GasMix4
         DOUT_32Out
+        GasMixControl = DOUT_32Out  'Service screen drives the gas outputs one by one.
     End Enum
 
     Private mbActive As Boolean

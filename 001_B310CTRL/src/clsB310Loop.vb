@@ -34,6 +34,87 @@ Public Class clsB310Loop
         LT_PRESSURE
         LT_O2 = LT_GAS
         Heater = LT_TEMP
+        TEMPERATURE = LT_TEMP
+        Temp = LT_TEMP
+        TempLp = LT_TEMP
+        TmprLp = LT_TEMP
+        cLpTempCntl = LT_TEMP
+        QUAVOVEXTemp = LT_TEMP
+        AGITATION = LT_AGIT
+        Stirrer = LT_AGIT
+        HeaterLp3 = LT_AGIT         'Non-linear cascade target, as agitation from DO.
+        cLoopTypePID = LT_AGIT      'Shows the cascade linearity, used by agitation from DO.
+        pHLp = LT_AGIT              'Low limit floor of 50, as the agitation setpoint.
+        PUMP = LT_FS_PUMP
+        PumpLp = LT_FS_PUMP
+        FLOW = LT_FS_PUMP           'Fixed speed pump rows of the service screen.
+        TotalSolute = LT_FS_PUMP    'Pump total reset.
+        Vacuum = LT_FS_PUMP
+        PH = LT_PH
+        ODLp = LT_PH                'Low limit floor of 2; LT_SSPH is mapped onto it.
+        LevelLoop = LT_PH           'Primary loop cascading the acid and base pumps.
+        Pid = LT_PH
+        AirLp = LT_PH               'Primary pairs: AirLp/N2Lp are the pH pair, CO2Lp/O2Lp the DO pair.
+        N2Lp = LT_SSPH
+        DO_LOOP = LT_DO
+        CO2Lp = LT_DO
+        O2Lp = LT_SSDO
+        O2Lp3 = LT_DO
+        ChannelB = LT_DO
+        Airlift = LT_DO             'LT_SSDO is mapped onto it.
+        MixGas = LT_GAS
+        GASLOWFLO = LT_GAS
+        GAS_MIX_LOOP = LT_GAS
+        cLoopTypeMFC = LT_GAS
+        FLOWO2 = LT_GAS
+        O2 = LT_GAS
+        eASP = LT_GAS
+        N2_Loop = LT_GAS
+        C02_Loop = LT_GAS
+        CH4_Loop = LT_GAS
+        GASMIXFLO = LT_ANALOG
+        O2Enrh = LT_ANALOG
+        MIXER = LT_ANALOG
+        MF = LT_ANALOG
+        WANG = LT_ANALOG
+        GasFlow = LT_ANALOG
+        GENERAL_FLOW_LOOP = LT_ANALOG
+        cLoopTypeRPD = LT_ANALOG
+        Carb = LT_ANALOG            'TMFC loops, whose CalFlowRate follows the range.
+        ChannelP = LT_ANALOG        'TMFC flow as a cascade source (GasFlo).
+        CONTROL_IO = LT_SERIAL
+        CalController = LT_SERIAL
+        CONTROLLER_MOUNTED_POSITIONER = LT_SERIAL
+        lpMixCrlLp = LT_SERIAL      'User loop types, kept across a rebuild.
+        LEVEL = LT_LEVEL
+        VSPump = LT_VSPUMP
+        MultiOutput = LT_VSPUMP
+        lpMagDrvLp = LT_VSPUMP
+        Mikropor = LT_VSPUMP
+        ExtndTmpr = LT_AUXANALOG
+        lpTMFCLp = LT_AUXANALOG
+        EXHTHTR = LT_AUXOUT
+        ExtHtrLp3 = LT_AUXOUT
+        lpCrtlLp = LT_AUXOUT
+        UsrCntrlLp = LT_AUXOUT
+        cLoopTypeSTI = LT_AUXOUT    'Setpoint limits are the range, setpoint is computed.
+        HeadCoverTemperature = LT_AUXOUT
+        Always = LT_AUXOUT
+        OVL_OUTPUT = LT_GASOVLY
+        FourGas = LT_GASOVLY
+        Override = LT_GASOVLY
+        REDOX = LT_REDOX
+        RedoxLp = LT_REDOX
+        GASINTEG = LT_GSESCALE
+        PH_LOOP = LT_GSESCALE       'Factory gains of the volume (scale) loop.
+        PRESS = LT_PRESSURE
+        PressureLp3 = LT_PRESSURE
+        TorchLoop = LT_PRESSURE     'Factory gains of the pressure loop.
+        AlcLp = LT_PRESSURE         'Low limit floor of 1, as the pressure setpoint.
+        NOT_ACTIVE = LT_NONE
+        CONF_NO_CNTL = LT_NONE
+        Invalid = LT_NONE
+        lpCaliInSvc = LT_NONE
     End Enum
 
     Public Enum InType
@@ -49,6 +130,18 @@ Public Class clsB310Loop
         IT_SSPH
         IT_SSDO
         IT_GSESCALE
+        TACH_INPUT = IT_TACH
+        PTD_INPUT = IT_RTD
+        PH_INPUT = IT_PH
+        DO_INPUT = IT_DO
+        TMFC = IT_ANALOG
+        PRESSURE_TRANS_bar = IT_ANALOG
+        BFIO4 = IT_COND
+        DigIn = IT_DIGITAL
+        SERIAL8 = IT_SERIAL
+        VOLUME = IT_GSESCALE
+        TYPE_NONE = IT_NONE
+        IsAnalog = IT_NONE          'Pump totaliser: loops without input count OutPercent.
     End Enum
 
     Public Enum OutType
@@ -59,6 +152,17 @@ Public Class clsB310Loop
         OT_ANALOG_I
         OT_ACPHASE
         OT_SERIAL
+        PWM = OT_SPWM
+        OTypeVP = OT_SPWM
+        Relay = OT_SPWM
+        Jet_DAC = OT_FPWM           'Module 0 channel 0, the agitator drive.
+        JET = OT_ANALOG_V           'TMFC setpoint outputs on module 5.
+        Sensor = OT_ANALOG_V
+        PRESS = OT_ANALOG_I
+        Puttable = OT_ANALOG_I
+        SERIAL6 = OT_SERIAL
+        Output = OT_SERIAL
+        BCD4 = OT_NONE
     End Enum
 
     ''' <summary>
@@ -91,6 +195,51 @@ Public Class clsB310Loop
         CM_COASPG
         CM_VOLADD
         CM_VOLHRV
+        OFF_MODE = CM_OFF
+        OFFMode = CM_OFF
+        OFF = CM_OFF
+        cmOff = CM_OFF
+        AutoMode = CM_AUTO
+        Auto = CM_AUTO
+        Autom = CM_AUTO
+        MAN = CM_MANUAL
+        Manual = CM_MANUAL
+        ManualMode = CM_MANUAL
+        MAN_MODE = CM_MANUAL
+        cmMan = CM_MANUAL
+        FoamMode = CM_FOAM
+        WASHF = CM_FOAM
+        WtrOnMode = CM_WET_ON
+        WASHL2 = CM_WET_ON
+        WtrOffMode = CM_WET_OFF
+        WASHL3 = CM_LVL3_WET
+        AirEnrichMode = CM_O2_ENRH
+        O2sense = CM_O2_ENRH
+        TestMode = CM_4GAS          'Gas mix mode 5.
+        Air = CM_4GAS
+        FOURGS = CM_4GAS
+        cmModeGasMix = CM_4GAS
+        Cascade = CM_4GAS           'Overlay mixing driven by the pH and DO outputs.
+        SpargeMode = CM_SPARGE
+        Sparge = CM_SPARGE
+        WASHSO = CM_SPARGE          'Overlay air wash in the on part of the mix cycle.
+        SubTM910Mode = CM_NOA       'Gas mix mode 4.
+        N2 = CM_NOA
+        SubTM926Mode = CM_COA       'Gas mix mode 1.
+        Co2ins = CM_COA
+        SoftAuto = CM_ON
+        cmModeOperate = CM_ON
+        FlwRatioMode = CM_NH3OA     'Gas mix mode 2.
+        Co2Ovrlay = CM_NH3OA
+        MixFlwMode = CM_MIX
+        cmMix = CM_MIX
+        cmModeMixSlave = CM_MIX
+        cmModeMixRT = CM_MIX
+        FlowCO2Mix = CM_MIX
+        PrctRatioMode = CM_O2N2     'Gas mix mode 3.
+        Co2ext = CM_O2N2
+        SubTM910Sparge = CM_NOASPG
+        SubTM926Sparge = CM_COASPG
     End Enum
 
     ''' <summary>
@@ -105,6 +254,24 @@ Public Class clsB310Loop
         AC_2CH_DIRECT
         AC_2CH_COMP
         AC_2CH_OVERLP
+        INCREASE = AC_DIRECT
+        Digital = AC_DIRECT
+        Disabled = AC_DIRECT
+        DECREASE = AC_DIRECT_W_EN   'Agitator: speed on A, enable on B.
+        BATCH_COOL = AC_2CH_DIRECT
+        PRESS_POS_NEG_BOTH = AC_CENTER_OFF
+    End Enum
+
+    ''' <summary>
+    ''' Controller GasMixMode values, as GetMixLoopGas and TMFCMix read them.
+    ''' </summary>
+    Public Enum GasMixType
+        SubTM926 = 1
+        Pct910 = 3
+        SubTM910 = 4
+        ABMent900 = 5
+        FLOWCO2 = SubTM926
+        FLOWCO2MIX = ABMent900
     End Enum
     ''' <summary>
     ''' Gas indexes as used for LT_GAS output A channels and for GetMixLoopGas results.

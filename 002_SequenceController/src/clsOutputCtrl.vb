@@ -2,6 +2,15 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
+''' MaintMode values: AUTO leaves the output to the sequence, OFF and ON force it.
+''' </summary>
+Public Enum MODEDEFS
+  AUTO = 0
+  OFF = 1
+  [ON] = 2
+End Enum
+
+''' <summary>
 ''' Drives one PWM device on one hardware module. An OutMod or OutDev of -1 means unassigned, and
 ''' all hardware calls are skipped.
 ''' </summary>

@@ -198,7 +198,7 @@ Partial Public Class clsSequencer
         End If
         'Special case: AlarmLow on phase STERIL
         'This will abort sequence if WTH is below set-point
-        AlarmStr = UCase(mPhases(mPhaseNum - 1).Name)
+        AlarmStr = If(mPhaseNum >= 1 And mPhaseNum <= UBound(mPhases) + 1, UCase(mPhases(mPhaseNum - 1).Name), "")
         If AlarmStr = "STERIL" Then
           ' With no heater loop among loops 0 to 31, Lp stays -1 and the check is skipped.
           Lp = -1
@@ -514,6 +514,68 @@ Partial Public Class clsSequencer
       End Select
     Next
   End Sub
+
+  'Read the sequence config file that WriteSeqConfig writes, and build the output and phase
+  ' objects from it. A file that is not a sequence leaves mOutputs and mPhases Nothing.
+  Private Sub ReadSeqConfig(ByVal SeqCfgFile As String)
+    Dim XmlDoc As New XmlDocument
+    Dim NumOut As Integer, np As Integer, sPh As String, sLoop As String
+    Try
+      XmlDoc.Load(SeqCfgFile)
+      NumOut = CInt(GetXMLItem(XmlDoc, "OUTPUTLIST", "NumOutputs"))
+      np = CInt(GetXMLItem(XmlDoc, "PHASELIST", "NumPhases"))
+      ReDim mOutputs(NumOut - 1)
+      For I = 0 To NumOut - 1
+        sPh = "OUTPUTLIST/Output" & CType(I + 1, String)
+        mOutputs(I) = New clsOutputCtrl
+        With mOutputs(I)
+          .Name = GetXMLItem(XmlDoc, sPh, "OutName")
+          .OutMod = CInt(GetXMLItem(XmlDoc, sPh, "Module"))
+          .OutDev = CInt(GetXMLItem(XmlDoc, sPh, "Device"))
+          .CtrlLoop = CInt(GetXMLItem(XmlDoc, sPh, "CtrlLp"))
+          .CtrlSP = CSng(GetXMLItem(XmlDoc, sPh, "CtrlSP"))
+          .Period = CInt(GetXMLItem(XmlDoc, sPh, "Period"))
+          .Ctrlr = mCtrlrObj
+        End With
+      Next
+      ReDim mPhases(np - 1)
+      For I = 0 To np - 1
+        sPh = "PHASELIST/Phase" & CType(I + 1, String)
+        mPhases(I) = New clsPhase(NumOut)
+        With mPhases(I)
+          .Name = GetXMLItem(XmlDoc, sPh, "PhaseName")
+          .PhaseTime = CInt(GetXMLItem(XmlDoc, sPh, "PhaseTime"))
+          ' The trigger loop is saved by name; it stays -1 for "None" or a name no loop has.
+          sLoop = GetXMLItem(XmlDoc, sPh, "TriggerLoop")
+          If Not mCtrlrObj Is Nothing And sLoop <> "None" Then
+            For J = 0 To mCtrlrObj.NumLoops - 1
+              If mCtrlrObj.Loops(J).LpName = sLoop Then
+                .TrigLoop = J
+                Exit For
+              End If
+            Next
+          End If
+          .TrigValue = CSng(GetXMLItem(XmlDoc, sPh, "TriggerValue"))
+          .TrigMode = GetXMLItem(XmlDoc, sPh, "TriggerMode")
+          .NextPhase = CInt(GetXMLItem(XmlDoc, sPh, "NextPhase"))
+          .AbortPhase = CInt(GetXMLItem(XmlDoc, sPh, "AbortPhase"))
+          For J = 1 To NumOut
+            .OutMode(J) = GetXMLItem(XmlDoc, sPh & "/OutputPattern", "OutMode" & CType(J, String))
+            .OutPct(J) = CSng(GetXMLItem(XmlDoc, sPh & "/OutputPattern", "OutPct" & CType(J, String)))
+          Next
+        End With
+      Next
+      mPhaseNum = CInt(GetXMLItem(XmlDoc, "STATUS", "CurrentPhase"))
+      mSeqFile = SeqCfgFile
+    Catch ex As Exception
+      mOutputs = Nothing
+      mPhases = Nothing
+    End Try
+  End Sub
+  'Return the value of the XML item with key Key in section Section of the config document.
+  Private Function GetXMLItem(ByVal XmlDoc As XmlDocument, ByVal Section As String, ByVal Key As String) As String
+    Return XmlDoc.SelectSingleNode("/SEQUENCE_CONTROLLER_CONFIG/" & Section & "/item[@key='" & Key & "']/@value").Value
+  End Function
 
   Public Sub WriteSeqConfig(ByVal SeqCfgFile As String)
     Dim mFilePath As String, p As Integer, oldPtr As Integer

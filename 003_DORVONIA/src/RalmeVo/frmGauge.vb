@@ -3890,9 +3890,9 @@ Partial Public Class frmGauge
             ' with a TMFC byte of 4 or 2. VB And and Or evaluate every operand, so goLoops is read
             ' for every group even after one is already true.
             If (LoopType = clsB310Loop.LpType.FLOWO2 And goLoops(m_UnitNumber, m_LoopNumber).OutputADevice = 0) _
-                Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixModes.FLOWCO2MIX And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) _
-            Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixModes.FLOWCO2 And TmfcByte = &H4 And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) _
-            Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixModes.FLOWCO2 And TmfcByte = &H2 And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) Then
+                Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixType.FLOWCO2MIX And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) _
+            Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixType.FLOWCO2 And TmfcByte = &H4 And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) _
+            Or (LoopType = clsB310Loop.LpType.MIXER And TMFCCh1Mode = clsB310Loop.GasMixType.FLOWCO2 And TmfcByte = &H2 And goLoops(m_UnitNumber, m_LoopNumber).InputDevice = clsB310Loop.LpType.FLOW) Then
                 goLoops(m_UnitNumber, m_LoopNumber).OutputMult = goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit
             End If
         Catch ex As Exception
