@@ -755,7 +755,7 @@ Partial Public Class clsRS232
                         System.GC.Collect()
 
                         ' create thread events
-                        muOverlapped.hEvent = CreateEvent(0, 1, 0, vbNullString)
+                        muOverlapped.hEvent = CreateEvent(0, 1, 0, "")
                         System.GC.Collect()
                         ' The event is manual-reset, starts unsignalled and has no name. ReadFile
                         ' and WriteFile reset it when an overlapped operation begins. A zero
@@ -764,7 +764,7 @@ Partial Public Class clsRS232
                             Throw New ApplicationException("Error creating event for overlapped read.")
                         End If
 
-                        muOverlappedW.hEvent = CreateEvent(0, 1, 0, vbNullString)
+                        muOverlappedW.hEvent = CreateEvent(0, 1, 0, "")
                         System.GC.Collect()
                         If muOverlappedW.hEvent = 0 Then
                             Throw New ApplicationException("Error creating event for overlapped write.")

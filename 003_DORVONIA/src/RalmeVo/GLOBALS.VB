@@ -21,6 +21,7 @@ Module Globals
     Public objControlBus As clsB310ControlBus
     Public objController(3) As clsB310Controller
     Public goLoops(3, 31) As clsB310Loop
+    Public Const cMAX_LOOPS As Integer = 32
     Public gobjPHoldSeq As clsSequencer
 
     Public gobjLogger As clsDataLogger
@@ -131,6 +132,17 @@ Module Globals
     Public gHdPltAlm As AlarmStatus
     Public gLowSealAlm As AlarmStatus
 
+    'AlarmStatus state 16: the alarm is active and not yet acknowledged (48 once acknowledged)
+    Public Enum AlmAckInt
+        ActUnAck = 16
+    End Enum
+
+    Public Class AlmFlags
+        Public Enum AlarmState
+            Active = AlmAckInt.ActUnAck
+        End Enum
+    End Class
+
     Public ControllerStatus(3) As Integer   '-1-not used 0-disabled 1-enabled
     Public UserLoops(31) As clsLoopConfig
 
@@ -145,6 +157,11 @@ Module Globals
     Public gShutMask(3, 32, 31) As Boolean
 
     Public CurrentScreen As Integer = -1
+
+    Public Enum Screens
+        nowhere = -1
+        csDiagnostic = 10
+    End Enum
 
     Public bHasHdw As Boolean = False
     Public Structure structAlarm
@@ -196,6 +213,11 @@ Module Globals
     Public giFormUp As Integer = 255
 
     Public UnitIni(3) As TypUnit
+
+    Public Enum UnitTypes
+        I610 = B310UnitType.BF415
+        SingleUnit = B310UnitType.BF510
+    End Enum
 
     Public Const PL_ADMIN As Integer = 0                 'Level 0 privileges
     Public Const PL_SUPV As Integer = 10                 'Level 10 privileges
@@ -304,6 +326,63 @@ Module Globals
     'Gas mixing 2 gas modes
     Public Const CM_MIX As Integer = 15
     Public Const CM_O2N2 As Integer = 16
+
+    Public Const ctlMode_Manual As Integer = CM_MANUAL
+
+    'Pump loop control modes: Off, the Prime button's mode, and the modes the Manual button gives
+    Public Enum ePumpState
+        PumpStateOff = CM_OFF
+        PumpStatePrime = 8
+        PumpStateDosing = CM_MANUAL
+        PumpStateSleeping = CM_FOAM
+        PumpStateRunMinOff = CM_WET_ON
+        PumpStateLL = CM_LVL2_DRY
+        PumpStateRec = ContMode.CM_VOLADD
+        PumpStateNotSchedule = ContMode.CM_VOLHRV
+    End Enum
+
+    'Pump loop PumpAsgn values
+    Public Enum ePumpAssignments
+        PumpAssignment = 0
+        Acid
+        Base
+        Foam
+        Level2Wet
+        Level2Dry
+        Level3Wet
+        Level3Dry
+    End Enum
+
+    'frmInNumber change items
+    Public Enum ValueChangeEnum
+        vchSetpoint = 0
+        vchCalAmount = 70
+    End Enum
+
+    Public Enum ChangeItems
+        Setpoint = 0
+        PWM = 5
+    End Enum
+
+    'Gas codes returned by GetMixLoopGas
+    Public Enum GMBLoops
+        CO2Loop = 0
+        N2Loop = 1
+        O2Loop = 2
+        AIRLoop = 3
+    End Enum
+
+    'Loop types whose P and I gains come from GetDefGain (GetFSValue)
+    Public Class ProgramController
+        Public Enum enumLoopType
+            ltPID = LpType.LT_DO
+            ltPI = LpType.LT_PH
+            ltPD = LpType.LT_TEMP
+            ltFuzzyInput = LpType.LT_REDOX
+            ltMulti = LpType.LT_SSDO
+            ltFuzzy = LpType.LT_SSPH
+        End Enum
+    End Class
 
     Public Const SND_SYNC As Integer = &H0 ' play synchronously (default)
     Public Const SND_ASYNC As Integer = &H1 ' play asynchronously

@@ -75,7 +75,7 @@ Module modForms
             MsgBox(excep.Message & vbNewLine & vbNewLine _
                            & excep.StackTrace, MsgBoxStyle.Critical, "ERROR:ModForms-ShowSplash")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_, _
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
                 clsQUAVOVEXEventLogger.LogTargets.File_Only, _
                 excep.Message & excep.StackTrace)
             End If
@@ -114,7 +114,7 @@ Module modForms
             MsgBox(excep.Message & vbNewLine & vbNewLine _
                 & excep.StackTrace, MsgBoxStyle.Critical, "ERROR:ModForms-SetMainDir")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_, _
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
                 clsQUAVOVEXEventLogger.LogTargets.File_Only, _
                 excep.Message & excep.StackTrace)
             End If
@@ -212,7 +212,7 @@ Module modForms
             MsgBox(excep.Message & vbNewLine & vbNewLine _
                 & excep.StackTrace, MsgBoxStyle.Critical, "ERROR:ModForms-ChgToFerm")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_, _
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
                 clsQUAVOVEXEventLogger.LogTargets.File_Only, _
                 excep.Message & excep.StackTrace)
             End If
@@ -309,7 +309,7 @@ Module modForms
             MsgBox(excep.Message & vbNewLine & vbNewLine _
                 & excep.StackTrace, MsgBoxStyle.Critical, "ERROR:ModForms-ChgToCell")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_, _
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
                 clsQUAVOVEXEventLogger.LogTargets.File_Only, _
                 excep.Message & excep.StackTrace)
             End If

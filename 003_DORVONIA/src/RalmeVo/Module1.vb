@@ -2203,7 +2203,7 @@ Partial Module Module1
                 FlushFileToDisk(strFil)
             End If
             ' Read after any restore, so the buffer holds the file now on disk.
-            strFileBuffer = LoadIniFile(strFil)
+            strFileBuffer = ReadTextFile(strFil)
 
             'Search for beginning of [Main] section in file
             strMain = "[NBSMAIN]"
@@ -2341,7 +2341,7 @@ Partial Module Module1
                 End If
                 'Default loading of config file.
                 FileCopy(Globals.gsDefFile, "D:\Active\" + strFile)
-                ' Flushed before the backup routines and LoadIniFile below work on the same file.
+                ' Flushed before the backup routines and ReadTextFile below work on the same file.
                 FlushFileToDisk("D:\Active\" + strFile)
             Else
                 'Validate the file content for missing entries
@@ -2376,7 +2376,7 @@ Partial Module Module1
             End If
 
             'Load configuration file into buffer to output in function call
-            strFileBuffer = LoadIniFile("D:\Active\" + strFile)
+            strFileBuffer = ReadTextFile("D:\Active\" + strFile)
 
             'Search for beginning of [CONTROLLER] section in file
             strUnit = "[CONTROLLER]"
@@ -3365,7 +3365,7 @@ Partial Module Module1
                 sFilename = "C:\DORVONIA\Locked\DORVONIA.DEF"
             End If
 
-            rawfile = LoadIniFile(sFilename)
+            rawfile = ReadTextFile(sFilename)
             Remainder = Sitem
             ' InStr is 1-based and returns 0 when there is no match. It takes the first match
             ' anywhere in the file, so a key that also appears inside an earlier key, section name
@@ -3453,7 +3453,7 @@ Partial Module Module1
             End If
 
 
-            rawfile = LoadIniFile("D:\Active\" & sFilename)
+            rawfile = ReadTextFile("D:\Active\" & sFilename)
             Remainder = Sitem
             ' Takes the first match in the file, so the same rules as SaveIniValue apply. A key
             ' that also appears earlier inside other text changes that earlier line.
@@ -5051,6 +5051,138 @@ Partial Module Module1
         End Try
     End Sub
 
+    Public Sub SendFileDBtoDLL(ByVal iUnit As Integer, _
+                               ByVal iLoop As Integer)
+        'This function sends one loop's settings from the unit's file database
+        '(D:\Active\CONTROLn.CFG, written by LpCfgString) to the DLL loop.
+        Try
+            Dim sPath As String = "D:\Active\CONTROL" & CStr(iUnit) & ".CFG"
+            Dim sLoopData As String = GetLoopSection(ReadTextFile(sPath), iLoop)
+            Dim sData As String
+            Dim iMod As Integer
+            Dim iPos As Integer
+
+            With goLoops(iUnit, iLoop)
+                .LpName = GetString(sLoopData, "Loopname")
+                .Units = GetString(sLoopData, "Units")
+                .DisplayNumber = CInt(GetString(sLoopData, "Dispnum"))
+                ' A CalController loop carries its serial configuration file path in LoopType.
+                sData = GetString(sLoopData, "LoopType")
+                If IsNumeric(sData) Then
+                    .LoopType = CInt(sData)
+                Else
+                    .LoopType = clsB310Loop.LpType.LT_SERIAL
+                End If
+
+                ' Module 255 releases the device, as in ChangeLoopInputAssignment and
+                ' ChangeLoopOutputAssignment.
+                iMod = CInt(GetString(sLoopData, "InputModule"))
+                If iMod = 255 Then
+                    .ReleaseInputDevice()
+                Else
+                    .AssignInputDev(iMod, CInt(GetString(sLoopData, "InputDevice")), CInt(GetString(sLoopData, "InputType")))
+                End If
+                iMod = CInt(GetString(sLoopData, "OutputModuleA"))
+                If iMod = 255 Then
+                    .ReleaseOutputDevA()
+                Else
+                    .AssignOutputDevA(iMod, CInt(GetString(sLoopData, "OutputADevice")), CInt(GetString(sLoopData, "OutputTypeA")))
+                End If
+                iMod = CInt(GetString(sLoopData, "OutputModuleB"))
+                If iMod = 255 Then
+                    .ReleaseOutputDevB()
+                Else
+                    .AssignOutputDevB(iMod, CInt(GetString(sLoopData, "OutputBDevice")), CInt(GetString(sLoopData, "OutputTypeB")))
+                End If
+                iMod = CInt(GetString(sLoopData, "AuxOutputModule"))
+                If iMod = 255 Then
+                    .ReleaseAuxOutDev()
+                Else
+                    .AssignAuxOutDev(iMod, CInt(GetString(sLoopData, "AuxOutputDevice")), CInt(GetString(sLoopData, "AuxOutType")))
+                End If
+                If Not IsNumeric(sData) Then .SerialConfigFile = sData
+
+                .OutputAction = CInt(GetString(sLoopData, "OutputAction"))
+                .AuxOutAction = CInt(GetString(sLoopData, "AuxOutAction"))
+                .SPLowLimit = CSng(GetString(sLoopData, "SetpointLowLimit"))
+                .SPHighLimit = CSng(GetString(sLoopData, "SetpointHighLimit"))
+                .SetPoint = CSng(GetString(sLoopData, "Setpoint"))
+                .DisplayLowLimit = CDbl(GetString(sLoopData, "DisplayLowLimit"))
+                .DisplayHighLimit = CDbl(GetString(sLoopData, "DisplayHighLimit"))
+                .PGain = CSng(GetString(sLoopData, "PGain"))
+                .IGain = CSng(GetString(sLoopData, "IGain"))
+                .DGain = CSng(GetString(sLoopData, "DGain"))
+                .DeadBand = CSng(GetString(sLoopData, "Deadband"))
+                .NormConst = CSng(GetString(sLoopData, "NormConst"))
+                .FilterBand = CSng(GetString(sLoopData, "FilterBand"))
+                .FilterGain = CSng(GetString(sLoopData, "FilterGain"))
+                .OutputMult = CSng(GetString(sLoopData, "OutputMult"))
+                .OnModeScale = CSng(GetString(sLoopData, "OnModeScale"))
+                .AgitBoostStart = CSng(GetString(sLoopData, "AgitBoostStart"))
+                .AgitBoostInc = CSng(GetString(sLoopData, "AgitBoostInc"))
+                .mAmp0To20 = (CInt(GetString(sLoopData, "mAmp0To20")) = 1)
+                .PWMPeriod = CInt(GetString(sLoopData, "PWMPeriod"))
+                .DecimalPlaces = CInt(GetString(sLoopData, "DecimalPlaces"))
+                .Sensitivity = CSng(GetString(sLoopData, "Sensitivity"))
+                .EnableCalibration = (CInt(GetString(sLoopData, "EnableCalibration")) > 0)
+                .CalSpanGain = CSng(GetString(sLoopData, "CalSpanGain"))
+                .InputOffset = CInt(GetString(sLoopData, "InputOffset"))
+                .ZeroStandard = CSng(GetString(sLoopData, "ZeroStandard"))
+                .PumpAssign = CInt(GetString(sLoopData, "PumpAsgn"))
+                .PumpMode = CInt(GetString(sLoopData, "PumpMode"))
+                .PumpCalFlowRate = CDbl(GetString(sLoopData, "CalFlowRate"))
+                .PumpTotalFlowRate = CDbl(GetString(sLoopData, "TotalFlowRate"))
+                .Primary = (CInt(GetString(sLoopData, "Primary1")) <> 0)
+                .CascadeFrom = CInt(GetString(sLoopData, "CascadeFrom"))
+                .CascadeGain = CSng(GetString(sLoopData, "CascadeGain"))
+                .CascadeOffset = CSng(GetString(sLoopData, "CascadeOffset"))
+                .CascadeLoLim = CSng(GetString(sLoopData, "CascadeLowLimit"))
+                .CascadeHiLim = CSng(GetString(sLoopData, "CascadeHighLimit"))
+                .CascLinear = (CInt(GetString(sLoopData, "CascadeLinear")) <> 0)
+                .CascadeEnable = (CInt(GetString(sLoopData, "CascadeEnable")) <> 0)
+                .ABSLowLimit = CDbl(GetString(sLoopData, "ABSLow"))
+                .ABSHighLimit = CDbl(GetString(sLoopData, "ABSHigh"))
+                .ABSEnable = (CInt(GetString(sLoopData, "ABSEnable")) <> 0)
+                .ABSAudible = (CInt(GetString(sLoopData, "ABSAudible")) <> 0)
+                .DEVEnable = (CInt(GetString(sLoopData, "DEVEnable")) <> 0)
+                .DEVAudible = (CInt(GetString(sLoopData, "DEVAudible")) <> 0)
+                .DEVLowLimit = CDbl(GetString(sLoopData, "DEVLow"))
+                .DEVHighLimit = CDbl(GetString(sLoopData, "DEVHigh"))
+
+                ' Trend position 0 to 7 puts the loop on that trend of the unit; 255 is none.
+                .TrendColor = CInt(GetString(sLoopData, "TrendColor"))
+                .TrendHighLimit = CDbl(GetString(sLoopData, "TrendHigh"))
+                .TrendLowLimit = CDbl(GetString(sLoopData, "TrendLow"))
+                iPos = CInt(GetString(sLoopData, "TrendPosition"))
+                If iPos >= 0 And iPos < 8 Then
+                    gobjLogger.TrendSettings.SelectedLoopNumber(iUnit, iPos) = iLoop
+                    gobjLogger.TrendSettings.DisplayColor(iUnit, iPos) = Color.FromKnownColor(.TrendColor)
+                    gobjLogger.TrendSettings.DisplayHigh(iUnit, iPos) = .TrendHighLimit
+                    gobjLogger.TrendSettings.DisplayLow(iUnit, iPos) = .TrendLowLimit
+                    gobjLogger.TrendSettings.SampleRate(iUnit, iPos) = CInt(GetString(sLoopData, "TrendSampleRate"))
+                End If
+
+                .ControlMode = CInt(GetString(sLoopData, "ControlMode"))
+                .Active = (CInt(GetString(sLoopData, "Active")) <> 0)
+            End With
+
+        Catch ex As Exception
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Errors, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, ex.Message & ex.StackTrace)
+        End Try
+    End Sub
+
+    'The main form is fixed at 800 x 600; its screens sit between the top panels (to y = 78)
+    'and the button bar (from y = 518), and its dialogs are centred on it.
+    Public Sub PositionScreen(ByVal frm As Form)
+        frm.StartPosition = FormStartPosition.Manual
+        frm.Location = New Point(2, 78)
+    End Sub
+
+    Public Sub PositionDialog(ByVal frm As Form)
+        frm.StartPosition = FormStartPosition.Manual
+        frm.Location = New Point((800 - frm.Width) \ 2, (600 - frm.Height) \ 2)
+    End Sub
+
 End Module
 End Namespace
 
@@ -5065,7 +5197,7 @@ Partial Module Module1
   ''' Replaces the value of one key inside one loop section of the unit's configuration file. Any
   ''' lookup that fails exits silently without writing.
   ''' </summary>
-  Public Sub SaveDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, ByVal Flush As Boolean)
+  Public Sub SaveDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, Optional ByVal Flush As Boolean = True)
     Dim a0, a1, a2, a3, a4 As Long
     Dim sFileLoc, sLoop, sNewLine As String
     Dim sItem(10) As String
@@ -6186,7 +6318,7 @@ Partial Module Module1
             ' The resume mode must be saved before the switch, or it would record Shutdown itself.
             If objController(iUnit).HeadplateOpen Then
                 'If headplate is open, just put ambient as resumed control mode
-                gAlmResumeMode(iUnit, iLoop) = CInt(eControlMode.Ambient)
+                gAlmResumeMode(iUnit, iLoop) = CInt(ContMode.CM_OFF)
             Else
                 'Headplate is closed, put any prev mode aside only if the active alarm is called
                 'during normal operation (i.e not on PowerUP)
@@ -6194,7 +6326,7 @@ Partial Module Module1
             End If
 
             'Now, put the loop in shutdown mode
-            ChangeControlMode(iUnit, iLoop, eControlMode.Shutdown)
+            ChangeControlMode(iUnit, iLoop, ContMode.CM_OFF)
         ElseIf bShutDn = False And gIsShutDown(iUnit, iLoop) = True Then    'Alarm removed shutdown with no previous shutdown
             ' Once the alarms clear and the headplate is closed, the loop goes back to the mode
             ' saved when it shut down.
@@ -6233,17 +6365,17 @@ Partial Module Module1
 
                 'Keep for quick local access
                 'Set the temperature limits for the selected series in the Log Resolution setup screen
-                goLoops(iUnit, iLoop).TrendHighLimit = gobjLogger.TrendSettings.DisplayHigh(Unit:=iUnit, Series:=iPosition)
-                goLoops(iUnit, iLoop).TrendLowLimit = gobjLogger.TrendSettings.DisplayLow(Unit:=iUnit, Series:=iPosition)
+                goLoops(iUnit, iLoop).TrendHighLimit = gobjLogger.TrendSettings.DisplayHigh(Unit:=iUnit, Position:=iPosition)
+                goLoops(iUnit, iLoop).TrendLowLimit = gobjLogger.TrendSettings.DisplayLow(Unit:=iUnit, Position:=iPosition)
 
                 'Set data
                 DataValue(0) = CType(iPosition, String)
                 ' The color is saved as a KnownColor value; a color that is not a known color
                 ' gives 0.
-                DataValue(1) = CType(gobjLogger.TrendSettings.DisplayColor(Unit:=iUnit, Series:=iPosition).ToKnownColor(), String)
-                DataValue(2) = CType(gobjLogger.TrendSettings.DisplayHigh(Unit:=iUnit, Series:=iPosition), String)
-                DataValue(3) = CType(gobjLogger.TrendSettings.DisplayLow(Unit:=iUnit, Series:=iPosition), String)
-                DataValue(4) = CType(gobjLogger.TrendSettings.SampleRate(Unit:=iUnit, Series:=iPosition), String)
+                DataValue(1) = CType(gobjLogger.TrendSettings.DisplayColor(Unit:=iUnit, Position:=iPosition).ToKnownColor(), String)
+                DataValue(2) = CType(gobjLogger.TrendSettings.DisplayHigh(Unit:=iUnit, Position:=iPosition), String)
+                DataValue(3) = CType(gobjLogger.TrendSettings.DisplayLow(Unit:=iUnit, Position:=iPosition), String)
+                DataValue(4) = CType(gobjLogger.TrendSettings.SampleRate(Unit:=iUnit, Position:=iPosition), String)
 
                 'Save to database
                 SaveDBValue(iUnit, iLoop, ColumnName(0), DataValue(0), False)
@@ -8408,16 +8540,16 @@ Partial Module Module1
         End If
 
         Str = Str & Gain & "="
-        Ambr = LoadIniFile("C:\DORVONIA\Locked\DefGains.DEF")
+        Ambr = ReadTextFile("C:\DORVONIA\Locked\DefGains.DEF")
         i = InStr(Ambr, Str)
         If i > 0 Then
             ' i now points at the "=", so Right keeps everything after it.
             i = i + Len(Str) - 1
-            Ambr = Right$(Ambr, Len(Ambr) - i)
+            Ambr = Strings.Right(Ambr, Len(Ambr) - i)
             i = InStr(Ambr, vbCr)
             ' A value that is empty, runs to end of file with no CR, or is not numeric gives 0.
             If i > 1 Then
-                Ambr = Left$(Ambr, i - 1)
+                Ambr = Strings.Left(Ambr, i - 1)
                 If IsNumeric(Ambr) Then
                     GetDefGain = Ambr
                     Exit Function
@@ -8695,7 +8827,7 @@ Partial Module Module1
                         ' For "Device Name: X7" found at 1, 15 - 12 = 3 characters " X7" remain,
                         ' and LTrim gives "X7". From here Op holds only that remainder for the
                         ' port tests.
-                        Op = Right(Op, Len(Op) - (i + 11))
+                        Op = Strings.Right(Op, Len(Op) - (i + 11))
                         EPName = LTrim(Op)
                     End If
                     ' A "Port 05:" line marks a device with more than four ports.
@@ -8895,7 +9027,7 @@ Partial Module Module1
                     'See if this line is a [Section title]
                     i = InStr(Str2, "]")
                     If i > 1 Then
-                        If (Left(Str2, i) = Left(Str1, i)) Then
+                        If (Strings.Left(Str2, i) = Strings.Left(Str1, i)) Then
                             'File format matches- get the next line - possible new section with new int or string values
                             'check for parameters already in the Active file to see if they pre-exist - use the correct value
                             sConfig = sConfig & Str1 & ControlChars.NewLine
@@ -8908,7 +9040,7 @@ Partial Module Module1
                     End If
                 Else
                     'This can either be an integer or a string Param=ParValue, or [Section Title]
-                    If (Left(Str2, i) = Left(Str1, i)) Then
+                    If (Strings.Left(Str2, i) = Strings.Left(Str1, i)) Then
                         'Parameter matches - read next Act file line
                         sConfig = sConfig & Str1 & ControlChars.NewLine
                         Str1 = ActiveFile.ReadLine()
@@ -9047,7 +9179,7 @@ Partial Module Module1
         If i = 1 Then
             Return ""
         ElseIf i > 1 Then
-            Str = Left$(Str, i - 1)
+            Str = Strings.Left(Str, i - 1)
         End If
 
         TstStr = GetString(Str, Item)
@@ -9192,7 +9324,7 @@ Partial Module Module1
 
         Dim nOvl As Integer
         Dim FileName As String = "CONTROL" & Unit & ".CFG"
-        Dim CalibrationFileString As String = LoadIniFile("D:\Active\" & FileName)
+        Dim CalibrationFileString As String = ReadTextFile("D:\Active\" & FileName)
         Dim OvLSTR As String
         Dim OvLValue As String
 
@@ -9230,7 +9362,7 @@ Partial Module Module1
     Private Sub CopyBF510ToBackup(ByVal Unit As Integer)
 
         Dim FileName As String = "CONTROL" & Unit & ".CFG"
-        Dim CalibrationFileString As String = LoadIniFile("D:\Active\" & FileName)
+        Dim CalibrationFileString As String = ReadTextFile("D:\Active\" & FileName)
         Dim tmpString As String
 
         tmpString = GetString(CalibrationFileString, "PressureControl")
@@ -9319,7 +9451,7 @@ Partial Module Module1
 
         Dim nOvl As Integer
         Dim FileName As String = "CONTROL" & Unit & ".CFG"
-        Dim CalibrationFileString As String = LoadIniFile("D:\Active\" & FileName)
+        Dim CalibrationFileString As String = ReadTextFile("D:\Active\" & FileName)
         Dim OvLSTR As String
         Dim OvLValue As String, CalOvLValue As String
 
@@ -9369,7 +9501,7 @@ Partial Module Module1
     Private Sub RetrieveBF510Backup(ByVal Unit As Integer)
 
         Dim FileName As String = "CONTROL" & Unit & ".CFG"
-        Dim CalibrationFileString As String = LoadIniFile("D:\Active\" & FileName)
+        Dim CalibrationFileString As String = ReadTextFile("D:\Active\" & FileName)
         Dim CalValue As String, IniValue As String
 
         CalValue = GetCalibrationItem(Unit, "CONTROLLER", "PressureControl")
@@ -9528,7 +9660,7 @@ Partial Module Module1
 
 
         If gobjSeq(0) IsNot Nothing Then
-            If gobjSeq(0).CurrentPhase <> B310CTRL.clsB310Seq.SeqPhase.eOGreen Then
+            If gobjSeq(0).CurrentPhase <> 1 Then
                 ' Outside eOGreen the counter is held at 1, so the decrement below reaches 0 and
                 ' the outputs are switched off on every call.
                 gPrimeCount = 1
@@ -9732,6 +9864,33 @@ Partial Module Module1
 
     End Function
 
+
+    'Windows API
+    Public Declare Function GetCurrentProcess Lib "kernel32" () As Integer
+    Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Boolean
+    Public Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Integer) As Boolean
+    Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
+    Public Declare Function GetComputerName Lib "kernel32" Alias "GetComputerNameA" (ByVal lpBuffer() As Byte, ByRef nSize As Integer) As Boolean
+    Public Declare Function SetComputerName Lib "kernel32" Alias "SetComputerNameA" (ByVal lpComputerName As String) As Boolean
+    Public Declare Function OpenProcessToken Lib "advapi32" (ByVal ProcessHandle As Integer, ByVal DesiredAccess As Integer, ByRef TokenHandle As Integer) As Boolean
+    Public Declare Function LookupPrivilegeValue Lib "advapi32" Alias "LookupPrivilegeValueA" (ByVal lpSystemName As String, ByVal lpName As String, ByRef lpLuid As LUID) As Boolean
+    Public Declare Function AdjustTokenPrivileges Lib "advapi32" (ByVal TokenHandle As Integer, ByVal DisableAllPrivileges As Integer, ByRef NewState As TOKEN_PRIVILEGES, ByVal BufferLength As Integer, ByVal PreviousState As Integer, ByVal ReturnLength As Integer) As Boolean
+    Public Declare Function ExitWindowsEx Lib "user32" (ByVal uFlags As Integer, ByVal dwReserved As Integer) As Boolean
+    Public Declare Function SystemParametersInfo Lib "user32" Alias "SystemParametersInfoA" (ByVal uAction As Integer, ByVal uParam As Integer, ByVal lpvParam As Integer, ByVal fuWinIni As Integer) As Boolean
+    Public Declare Function PlaySound Lib "winmm" Alias "PlaySoundA" (ByVal pszSound As String, ByVal hmod As Integer, ByVal fdwSound As Integer) As Integer
+    Public Declare Function waveOutSetVolume Lib "winmm" (ByVal hwo As Integer, ByVal dwVolume As Integer) As Integer
+    Public Declare Function auxSetVolume Lib "winmm" (ByVal uDeviceID As Integer, ByVal dwVolume As Integer) As Integer
+    'Enhanced Write Filter; the volume name is a zero-terminated Unicode byte array (BuildUnicodeArray)
+    Public Declare Function EwfMgrOpenProtected Lib "ewfapi.dll" (ByVal lpVolume() As Byte) As Integer
+    Public Declare Function EwfMgrGetProtectedVolumeConfig Lib "ewfapi.dll" (ByVal hDevice As Integer) As IntPtr
+    Public Declare Function EwfMgrCommit Lib "ewfapi.dll" (ByVal hDevice As Integer) As Boolean
+    Public Declare Function EwfMgrEnable Lib "ewfapi.dll" (ByVal hDevice As Integer) As Boolean
+    Public Declare Function EwfMgrClose Lib "ewfapi.dll" (ByVal hDevice As Integer) As Boolean
+    'SUSI GPIO
+    Public Declare Function SusiDllInit Lib "Susi.dll" () As Boolean
+    Public Declare Function SusiIOAvailable Lib "Susi.dll" () As Boolean
+    Public Declare Function SusiIOSetDirection Lib "Susi.dll" (ByVal PinNum As Byte, ByVal IO As Byte, ByRef PinDirMask As Integer) As Boolean
+    Public Declare Function SusiIOWriteEx Lib "Susi.dll" (ByVal PinNum As Byte, ByVal Status As Boolean) As Boolean
 
     '----------------------------------------------------------
     'TokPriv1Luid structure

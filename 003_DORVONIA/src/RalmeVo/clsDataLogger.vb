@@ -122,6 +122,27 @@ Partial Public Class clsDataLogger
     End Sub
 
     ''' <summary>
+    ''' Gives the unit's 32 loops new, empty PV and setpoint buffers and leaves its eight trend
+    ''' positions showing no loop (-1). SendFileDBtoDLL then puts each loop's saved trend back.
+    ''' </summary>
+    Public Sub InitializeTrendSettings(ByVal Unit As Integer)
+        Dim iL As Integer
+        mMutex.WaitOne()
+        For iL = 0 To 31
+            moDataArray(Unit, iL) = New clsDataArray(moLoops)
+            moDataArray(Unit, iL).UnitNumber = Unit
+            moDataArray(Unit, iL).LoopNumber = iL
+            moSPArray(Unit, iL) = New clsDataArray(moLoops)
+            moSPArray(Unit, iL).UnitNumber = Unit
+            moSPArray(Unit, iL).LoopNumber = iL
+        Next iL
+        mMutex.ReleaseMutex()
+        For iL = 0 To 7
+            moSettings.SelectedLoopNumber(Unit, iL) = -1
+        Next iL
+    End Sub
+
+    ''' <summary>
     ''' Out-of-range unit or loop gives 0.
     ''' </summary>
     Public Function GetLoggedTime(ByVal Unit As Integer, ByVal LoopNum As Integer) As Long

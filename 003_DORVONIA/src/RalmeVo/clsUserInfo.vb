@@ -1,6 +1,12 @@
 Namespace RalmeVo
 Public Class clsUserInfo
 
+	Public Enum UserType
+		Admin = PL_ADMIN
+		Supervisor = PL_SUPV
+		[Operator] = PL_OPER
+	End Enum
+
 	Private m_Name As String
 	Private m_PW As String
 	Private m_PL As Integer

@@ -304,7 +304,7 @@ Public Class frmCalib
                                     Case 35 To 57
                                         ' Numbers 35 to 57 map to RawFrequency index 0 to 22, e.g.
                                         ' 40 reads RawFrequency(5).
-                                        lblRawCnt.Text = CStr(.RawFrequency(m_LoopNumber - 35))
+                                        lblRawCnt.Text = CStr(.DigitalIn(m_LoopNumber - 35))
                                         txtCV.Text = Format(.ProbeSensitivity(m_LoopNumber - 35), "##0.0")
                                 End Select
                             End With
