@@ -137,8 +137,9 @@ Partial Public Class clsSequencer
     mPhaseNum = 1
   End Sub
   Public Sub Abort()
-    ' mPhaseNum must be between 1 and the phase count here. The timer is not reset.
+    ' mPhaseNum must be between 1 and the phase count here. The abort phase is timed from now.
     mPhaseNum = mPhases(mPhaseNum - 1).AbortPhase
+    mPhaseTimer = 0
     If mSeqFile <> "" Then
       WriteSeqConfig(mSeqFile)
     End If
