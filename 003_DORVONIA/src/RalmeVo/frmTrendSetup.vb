@@ -60,6 +60,27 @@ Public Class frmTrendSetup
     End Sub
 
     ''' <summary>
+    ''' Puts the chosen loop, colour, range, sample rate and PV/SP choice on this trend position and
+    ''' saves them with the loop. A loop that leaves the position has its trend disabled. The trend
+    ''' screen rereads the settings when the dialog closes.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+        With moLogger.TrendSettings
+            If miPrevSel >= 0 And miPrevSel < 32 And miPrevSel <> miSelLp Then ChangeTrendSettings(miUnit, miPrevSel, -1)
+            .SelectedLoopNumber(miUnit, miLoop) = miSelLp
+            If miSelLp >= 0 Then
+                .DisplayColor(miUnit, miLoop) = lblColor.BackColor
+                .DisplayHigh(miUnit, miLoop) = CSng(txtMax.Text)
+                .DisplayLow(miUnit, miLoop) = CSng(txtMin.Text)
+                .SampleRate(miUnit, miLoop) = CInt(lblSmpRate.Text)
+                .TrendParam(miUnit, miLoop) = If(optSP.Checked, 1, 0)
+                ChangeTrendSettings(miUnit, miSelLp, miLoop)
+            End If
+        End With
+        Me.Hide()
+    End Sub
+
+    ''' <summary>
     ''' Rebuilds the dialog for one unit and trend position. Logger must be set first. The loop list
     ''' only holds active loops after a leading "none" entry, so list indexes do not match loop
     ''' numbers.
