@@ -1,6 +1,8 @@
 /*
  * Stand-in for Windows' kernel32 serial, timer and memory calls, for running the
- * program on Linux (Mono).  It provides only the entry points 001_B310CTRL declares.
+ * program on Linux (Mono).  It provides only the entry points 001_B310CTRL declares,
+ * and those DORVONIA declares from kernel32, advapi32, user32, winmm, ewfapi.dll (EWF)
+ * and Susi.dll (GPIO); DORVONIA.exe.config maps those DLL names to this library.
  *
  * Build: gcc -shared -fPIC -O2 -o <outdir>/libkernel32.so stubs/kernel32.c -lpthread
  * Use:   LD_PRELOAD=<outdir>/libkernel32.so LD_LIBRARY_PATH=<outdir> mono Prog.exe
@@ -14,13 +16,26 @@
  *   whoever waits for it (WaitForSingleObject on its event, GetOverlappedResult),
  *   with the COMMTIMEOUTS in force when ReadFile was called.  Writes finish inside
  *   WriteFile (bounded by the write timeouts) and signal the event at once.
+ *
+ * DORVONIA's calls answer as a PC without EWF (no protected volume) and without GPIO
+ * (SusiDllInit succeeds, SusiIOAvailable is false).  They never touch this machine:
+ * - GetDriveType: no root dir unless the path (e.g. the folder "E:\" in the working
+ *   folder) is a directory; removable when it lies under /media or /run/media or on a
+ *   block device that sysfs calls removable; fixed otherwise.
+ * - GetComputerName: the name held here, at first $COMPUTERNAME or else this machine's
+ *   host name (as a NetBIOS name); SetComputerName only replaces the name held here.
+ * - The reboot (ExitWindowsEx, once the token holds SeShutdownPrivilege), computer name,
+ *   screensaver (SystemParametersInfo, kept here) and sound calls are only recorded:
+ *   one line each, appended to the file $STANDIN_LOG, or to stderr when it is unset.
  */
 #define _GNU_SOURCE
 #include <ctype.h>
 #include <errno.h>
 #include <fcntl.h>
+#include <limits.h>
 #include <poll.h>
 #include <pthread.h>
+#include <stdarg.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -29,6 +44,7 @@
 #include <sys/file.h>
 #include <sys/ioctl.h>
 #include <sys/stat.h>
+#include <sys/sysmacros.h>
 #include <termios.h>
 #include <time.h>
 #include <unistd.h>
@@ -71,10 +87,13 @@ _Static_assert(sizeof(OVL) == 20, "OVERLAPPED as clsRS232 lays it out");
 #define ERROR_HANDLE_EOF 38
 #define ERROR_FILE_EXISTS 80
 #define ERROR_INVALID_PARAMETER 87
+#define ERROR_BUFFER_OVERFLOW 111
 #define ERROR_OPERATION_ABORTED 995
 #define ERROR_IO_INCOMPLETE 996
 #define ERROR_IO_PENDING 997
 #define ERROR_NOACCESS 998
+#define ERROR_NO_SUCH_PRIVILEGE 1313
+#define ERROR_PRIVILEGE_NOT_HELD 1314
 /* NTSTATUS values kept in OVERLAPPED.Internal */
 #define ST_OK 0
 #define ST_PENDING 0x103
@@ -85,6 +104,8 @@ _Static_assert(sizeof(OVL) == 20, "OVERLAPPED as clsRS232 lays it out");
 #define EV_RXCHAR 0x1
 #define EV_TXEMPTY 0x4
 #define EV_BASE 0x40000000
+#define PROCESS_H (-1)       /* GetCurrentProcess' pseudo handle */
+#define TOKEN_H 0x50000000   /* the one process token handle */
 #define WAIT_TIMEOUT 258
 #define WAIT_FAILED (-1)
 #define INF INT64_MAX
@@ -117,6 +138,8 @@ static int nports;
 static struct event **evs;
 static int nevs;
 static __thread int last_error;
+static char computer_name[16];
+static int shutdown_priv, ss_timeout = 600, ss_active;
 
 __attribute__((constructor)) static void k32_init(void)
 {
@@ -124,6 +147,12 @@ __attribute__((constructor)) static void k32_init(void)
     pthread_condattr_init(&a);
     pthread_condattr_setclock(&a, CLOCK_MONOTONIC);
     pthread_cond_init(&C, &a);
+    const char *n = getenv("COMPUTERNAME");
+    char host[256] = "";
+    if (n && *n) snprintf(computer_name, sizeof computer_name, "%s", n);
+    else if (gethostname(host, sizeof host - 1) == 0)
+        for (int i = 0; i < 15 && host[i] && host[i] != '.'; i++)
+            computer_name[i] = (char)toupper((unsigned char)host[i]);
 }
 
 static int64_t now_ns(void)
@@ -330,6 +359,7 @@ static void rd_abort(struct port *p) /* lock held; ends the pending read as canc
 
 int CloseHandle(int h)
 {
+    if (h == PROCESS_H || h == TOKEN_H) return 1;
     pthread_mutex_lock(&L);
     struct event *e = ev_get(h);
     if (e) {
@@ -958,3 +988,171 @@ void RtlMoveMemory(void *dst, const void *src, int64_t len)
 }
 
 __attribute__((noreturn)) void ExitProcess(int code) { exit(code); }
+
+/* ---- DORVONIA: processes, reboot and machine settings ---- */
+static void note(const char *fmt, ...)
+{
+    const char *f = getenv("STANDIN_LOG");
+    FILE *o = f && *f ? fopen(f, "a") : stderr;
+    if (!o) return;
+    va_list a;
+    va_start(a, fmt);
+    vfprintf(o, fmt, a);
+    va_end(a);
+    fputc('\n', o);
+    if (o != stderr) fclose(o);
+}
+
+int GetCurrentProcess(void) { return PROCESS_H; }
+
+int OpenProcessToken(int process, int access, int *token)
+{
+    (void)access;
+    if (process != PROCESS_H) return fail(ERROR_INVALID_HANDLE);
+    *token = TOKEN_H;
+    last_error = 0;
+    return 1;
+}
+
+#pragma pack(push, 1)
+typedef struct { uint32_t LowPart; int32_t HighPart; } LUID;
+typedef struct { uint32_t PrivilegeCount; LUID Luid; uint32_t Attributes; } TOKEN_PRIVILEGES1;
+#pragma pack(pop)
+#define SE_SHUTDOWN_PRIVILEGE 19
+
+int LookupPrivilegeValueA(const char *system, const char *name, LUID *luid)
+{
+    (void)system;
+    if (!name || strcasecmp(name, "SeShutdownPrivilege")) return fail(ERROR_NO_SUCH_PRIVILEGE);
+    *luid = (LUID){ SE_SHUTDOWN_PRIVILEGE, 0 };
+    last_error = 0;
+    return 1;
+}
+
+int AdjustTokenPrivileges(int token, int disable_all, TOKEN_PRIVILEGES1 *ps, int len, int prev, int ret_len)
+{
+    (void)len; (void)prev; (void)ret_len;
+    if (token != TOKEN_H) return fail(ERROR_INVALID_HANDLE);
+    if (disable_all) shutdown_priv = 0;
+    else if (ps && ps->PrivilegeCount && ps->Luid.LowPart == SE_SHUTDOWN_PRIVILEGE && !ps->Luid.HighPart)
+        shutdown_priv = (ps->Attributes & 2) != 0; /* SE_PRIVILEGE_ENABLED */
+    last_error = 0;
+    return 1;
+}
+
+/* Shutdown, reboot and power-off (not log-off) need the privilege enabled. */
+int ExitWindowsEx(int flags, int reason)
+{
+    if ((flags & 0xB) && !shutdown_priv) return fail(ERROR_PRIVILEGE_NOT_HELD);
+    note("ExitWindowsEx %d %d", flags, reason);
+    last_error = 0;
+    return 1;
+}
+
+int GetComputerNameA(char *buf, int *size)
+{
+    if (!size) return fail(ERROR_INVALID_PARAMETER);
+    pthread_mutex_lock(&L);
+    int n = (int)strlen(computer_name);
+    if (!buf || *size <= n) {
+        *size = n + 1;
+        pthread_mutex_unlock(&L);
+        return fail(ERROR_BUFFER_OVERFLOW);
+    }
+    memcpy(buf, computer_name, n + 1);
+    pthread_mutex_unlock(&L);
+    *size = n;
+    last_error = 0;
+    return 1;
+}
+
+/* At most 15 characters: letters, digits and ! @ # $ % ^ & ' ) ( . - _ { } ~ */
+int SetComputerNameA(const char *name)
+{
+    size_t n = name ? strlen(name) : 0;
+    if (!n || n > 15) return fail(ERROR_INVALID_PARAMETER);
+    for (size_t i = 0; i < n; i++)
+        if (!isalnum((unsigned char)name[i]) && !strchr("!@#$%^&')(.-_{}~", name[i]))
+            return fail(ERROR_INVALID_PARAMETER);
+    pthread_mutex_lock(&L);
+    memcpy(computer_name, name, n + 1);
+    pthread_mutex_unlock(&L);
+    note("SetComputerName %s", name);
+    last_error = 0;
+    return 1;
+}
+
+/* The screensaver timeout (seconds) and on/off switch, kept here. */
+int SystemParametersInfoA(int action, int param, void *pv, int winini)
+{
+    switch (action) {
+    case 14: if (!pv) return fail(ERROR_INVALID_PARAMETER); *(int *)pv = ss_timeout; break; /* SPI_GETSCREENSAVETIMEOUT */
+    case 15: ss_timeout = param; break;                                                    /* SPI_SETSCREENSAVETIMEOUT */
+    case 16: if (!pv) return fail(ERROR_INVALID_PARAMETER); *(int *)pv = ss_active; break;  /* SPI_GETSCREENSAVEACTIVE */
+    case 17: ss_active = param != 0; break;                                                /* SPI_SETSCREENSAVEACTIVE */
+    default: return fail(ERROR_INVALID_PARAMETER);
+    }
+    if (action == 15 || action == 17) note("SystemParametersInfo %d %d %d", action, param, winini);
+    last_error = 0;
+    return 1;
+}
+
+#define DRIVE_NO_ROOT_DIR 1
+#define DRIVE_REMOVABLE 2
+#define DRIVE_FIXED 3
+static int sys_removable(const char *fmt, dev_t d)
+{
+    char path[96], c = 0;
+    snprintf(path, sizeof path, fmt, major(d), minor(d));
+    FILE *f = fopen(path, "r");
+    if (f) { c = (char)fgetc(f); fclose(f); }
+    return c == '1';
+}
+int GetDriveTypeA(const char *root)
+{
+    const char *p = root && *root ? root : ".";
+    struct stat st;
+    char real[PATH_MAX];
+    if (stat(p, &st) || !S_ISDIR(st.st_mode) || !realpath(p, real)) return DRIVE_NO_ROOT_DIR;
+    if (!strncmp(real, "/media/", 7) || !strncmp(real, "/run/media/", 11)
+        || sys_removable("/sys/dev/block/%u:%u/removable", st.st_dev)
+        || sys_removable("/sys/dev/block/%u:%u/../removable", st.st_dev)) /* a partition's disk */
+        return DRIVE_REMOVABLE;
+    return DRIVE_FIXED;
+}
+
+/* ---- DORVONIA: sound (winmm), accepted and recorded ---- */
+int PlaySoundA(const char *sound, int hmod, int flags)
+{
+    (void)hmod;
+    note("PlaySound %s 0x%x", sound ? sound : "(null)", flags);
+    return 1;
+}
+int waveOutSetVolume(int hwo, int volume)
+{
+    note("waveOutSetVolume %d 0x%08x", hwo, volume);
+    return 0; /* MMSYSERR_NOERROR */
+}
+int auxSetVolume(int device, int volume)
+{
+    note("auxSetVolume %d 0x%08x", device, volume);
+    return 0;
+}
+
+/* ---- DORVONIA: Enhanced Write Filter (ewfapi.dll); this PC has no protected volume ---- */
+int EwfMgrOpenProtected(const uint16_t *volume)
+{
+    (void)volume;
+    last_error = ERROR_FILE_NOT_FOUND;
+    return -1; /* INVALID_HANDLE_VALUE */
+}
+void *EwfMgrGetProtectedVolumeConfig(int h) { (void)h; last_error = ERROR_INVALID_HANDLE; return NULL; }
+int EwfMgrCommit(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
+int EwfMgrEnable(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
+int EwfMgrClose(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
+
+/* ---- DORVONIA: SUSI GPIO (Susi.dll); the library loads, this PC has no GPIO ---- */
+int SusiDllInit(void) { return 1; }
+int SusiIOAvailable(void) { return 0; }
+int SusiIOSetDirection(uint8_t pin, uint8_t io, int *mask) { (void)pin; (void)io; (void)mask; return 0; }
+int SusiIOWriteEx(uint8_t pin, int status) { (void)pin; (void)status; return 0; }
