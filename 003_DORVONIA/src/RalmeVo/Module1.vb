@@ -677,7 +677,7 @@ Partial Module Module1
 
 	''' <summary>
 	''' Looks up "label=value" in text built like SaveConfigFile's output and returns the value. It
-	''' returns "" when no "=" is left to examine.
+	''' returns "No match" when no line has the label, and "" when the text holds no "=".
 	''' </summary>
 	Public Function GetString(ByVal sStream As String, ByVal sLabel As String) As String
 		Dim i As Int32
@@ -738,7 +738,7 @@ Partial Module Module1
 					Exit Do
 				End If
 
-			Loop While sStrInp = ""
+			Loop While sStrInp = "No match"
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace,MsgBoxStyle.Critical ,"ERROR:Module1-GetString")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EventLog, ex.Message & ex.StackTrace)
@@ -2192,10 +2192,10 @@ Partial Module Module1
             'Main INI File Location and load
             strFil = "D:\Active\DORVONIA.CFG"
 
-            ' Dir returns the bare file name when the file exists and nothing otherwise; UCase
-            ' makes the comparison ignore case.
+            ' Dir returns the file name when the file exists and nothing otherwise (under Mono
+            ' with its folder part), so only an empty result means the file is missing.
             strTmp = UCase$(Dir(strFil))
-            If strTmp <> "DORVONIA.CFG" Then
+            If strTmp = "" Then
                 MsgBox("Main INI file Not Found. Defaulting to Original Settings...", MsgBoxStyle.Critical, "ERROR-Loading INI File")
                 ' If the locked default is missing too, FileCopy throws and the Catch below ends
                 ' the load with no settings read.
@@ -2332,8 +2332,8 @@ Partial Module Module1
             'If missing, then copy the default settings into the active directory
             strTmp = UCase$(Dir("D:\Active\" + strFile))
             ' Only an existing file is passed to ValidateConfigFile; a freshly copied default is
-            ' not.
-            If strTmp <> UCase(strFile) Then
+            ' not. An empty Dir result means the file is missing.
+            If strTmp = "" Then
                 'Display and error message if legacy file is missing: this is different from first time startup
                 If Not MsgFlag Then
                     MsgBox("Starting up without previous configuration file. Defaulting to Original Settings...", MsgBoxStyle.Information, "Restoring Default Configuration")
@@ -2830,7 +2830,7 @@ Partial Module Module1
             End If
 
             'Configure the sequence if forced or if the file is missing
-            If ForceCopy Or UCase$(Dir$("D:\Active\" + strBF510sterCfgFile)) <> UCase(strBF510sterCfgFile) Then
+            If ForceCopy Or Dir$("D:\Active\" + strBF510sterCfgFile) = "" Then
 
                 'Display and error message if legacy file is missing: this is different from first time startup
                 If (Not ForceCopy) And (Not MsgFlag) Then
@@ -2849,7 +2849,7 @@ Partial Module Module1
             If Globals.UnitIni(0).UnitType = 1 And Globals.UnitIni(0).PressureCtrl = 1 Then
 
                 'Copy the file if forced or if it is missing
-                If ForceCopy Or UCase$(Dir$("D:\Active\" + strBF510sterPHoldCfgFile)) <> UCase(strBF510sterPHoldCfgFile) Then
+                If ForceCopy Or Dir$("D:\Active\" + strBF510sterPHoldCfgFile) = "" Then
 
                     'Display and error message if legacy file is missing: this is different from first time startup
                     If (Not ForceCopy) And (Not MsgFlag) Then
@@ -3359,9 +3359,9 @@ Partial Module Module1
             'determine configuration file to read from
             sFilename = "D:\Active\DORVONIA.CFG"
 
-            ' Dir returns the bare file name only when the file exists. When the CFG is missing,
-            ' both the read and the write go to the DEF file under Locked.
-            If UCase(Dir(sFilename)) <> "DORVONIA.CFG" Then
+            ' Dir returns nothing when the file is missing. When the CFG is missing, both the read
+            ' and the write go to the DEF file under Locked.
+            If Dir(sFilename) = "" Then
                 sFilename = "C:\DORVONIA\Locked\DORVONIA.DEF"
             End If
 
@@ -3443,10 +3443,9 @@ Partial Module Module1
             'determine configuration file to read from
             sFilename = "CONTROL" & CStr(Unit) & ".CFG"
 
-            ' The name is built from digits and upper-case text, so it compares directly with the
-            ' upper-cased Dir result. A missing per-unit file is copied from CONTROL.DEF and
-            ' flushed before it is edited.
-            If UCase(Dir("D:\Active\" & sFilename)) <> sFilename Then
+            ' Dir returns nothing for a missing file. A missing per-unit file is copied from
+            ' CONTROL.DEF and flushed before it is edited.
+            If Dir("D:\Active\" & sFilename) = "" Then
                 FileCopy("C:\DORVONIA\Locked\CONTROL.DEF", "D:\Active\" & sFilename)
                 FlushFileToDisk("D:\Active\" & sFilename)
 
@@ -8473,10 +8472,12 @@ Partial Module Module1
                 If blnStatus = False Then
                     MsgBox("Flush To Disk failed")
                 End If
+                ' The stream is closed before its handle: under Mono, closing the handle first
+                ' leaves the file locked against every later writer.
+                fs.Close()
                 If Not physicalFileHandle.IsClosed Then
                     physicalFileHandle.Close()
                 End If
-                fs.Close()
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)

@@ -1,0 +1,77 @@
+#!/usr/bin/env bash
+# Starts DORVONIA.exe as on the vessel's PC, on this Linux machine: builds what is missing, lays
+# out the working folder run/ that stands for the PC's drives, starts the hardware stand-in on a
+# serial pair linked as COM1 there, and runs the program under Mono with the Windows API stand-in.
+# Closing the program stops the stand-ins. UNIT_TYPE=2 makes the hardware report a 510.
+set -uo pipefail
+root=$(cd "$(dirname "$0")" && pwd)
+run=$root/run
+exe=$root/003_DORVONIA/src/bin/Release/net48/DORVONIA.exe
+sim=$root/stubs/HardwareSim/bin/Release/net48/HardwareSim.exe
+
+need=""
+for t in mono:mono-complete xvfb-run:xvfb socat:socat gcc:gcc; do
+    command -v "${t%%:*}" >/dev/null 2>&1 || need="$need ${t#*:}"
+done
+if [ -n "$need" ]; then
+    export DEBIAN_FRONTEND=noninteractive
+    apt-get update -q && apt-get install -y -q $need </dev/null || exit 1
+fi
+mkdir -p "$root/build"
+if [ ! "$root/build/libkernel32.so" -nt "$root/stubs/kernel32.c" ]; then
+    gcc -shared -fPIC -O2 -o "$root/build/libkernel32.so" "$root/stubs/kernel32.c" -lpthread || exit 1
+fi
+for p in 003_DORVONIA/src/DORVONIA.vbproj stubs/HardwareSim/HardwareSim.vbproj; do
+    out=$(dotnet build "$root/$p" -c Release -nologo -v q 2>&1) || { echo "$out"; echo "build failed: $p"; exit 1; }
+done
+
+# Under Mono on Linux a backslash is an ordinary file-name character: the PC's C:\DORVONIA\x is
+# the file "C:\DORVONIA\x" in the working folder. The shipped files (003_DORVONIA/Drive/C/... and
+# the built screen strings in the build's Drive/C/...) are copied to those names; D:\Active, the
+# writable flash, gets what the PC's installation put there (the settings from their locked
+# defaults) unless it already has them.
+mkdir -p "$run/D:\\Active\\"
+for drive in "$root/003_DORVONIA/Drive" "$(dirname "$exe")/Drive"; do
+    cd "$drive" || exit 1
+    find . -type f ! -name .gitattributes | while read -r f; do
+        w=${f#./}
+        w=${w/\//:\\}
+        cp "$f" "$run/${w//\//\\}"
+    done
+done
+cd "$run" || exit 1
+seed() { [ -e "D:\\Active\\$2" ] || cp "C:\\DORVONIA\\Locked\\$1" "D:\\Active\\$2"; }
+seed DORVONIA.DEF DORVONIA.CFG
+seed BF610CONTROL.DEF CONTROL0.CFG
+if [ "${UNIT_TYPE:-1}" = 2 ]; then seed BF510SterSeq.DEF 510STERCFG0.XML; else seed BF610SterSeq.DEF 610STERCFG0.XML; fi
+# The PC's registry (Mono keeps it in files): Windows' own DevicePath key, with the Edgeport
+# drivers' folder the program adds to it on first start.
+export MONO_REGISTRY_PATH=$run/registry
+key=$MONO_REGISTRY_PATH/LocalMachine/software/microsoft/windows/currentversion
+if [ ! -e "$key/values.xml" ]; then
+    mkdir -p "$key"
+    printf '<values>\n<value name="DevicePath"\ntype="expand">%%SystemRoot%%\\inf;&quot;C:\\Edgeport Drivers&quot;</value>\n</values>\n' >"$key/values.xml"
+fi
+# Stand-in for the PC's RdEPName.bat, which the program runs to list the Edgeport USB serial
+# device into D:\ACTIVE\EPConfig.txt: there is none here, so nothing to remap.
+printf '#!/bin/sh\n: >%s\n' "'D:\\ACTIVE\\EPConfig.txt'" >RdEPName.bat && chmod +x RdEPName.bat
+
+rm -f COM1 HW
+socat -d -d pty,raw,echo=0,link=COM1 pty,raw,echo=0,link=HW 2>socat.log &
+pids=$!
+trap 'kill $pids 2>/dev/null' EXIT
+trap 'exit 130' INT TERM
+for _ in $(seq 50); do [ -e COM1 ] && [ -e HW ] && break; sleep 0.1; done
+mono "$sim" HW --unit-type "${UNIT_TYPE:-1}" >hardware.log 2>&1 &
+pids="$pids $!"
+
+export LD_LIBRARY_PATH="$root/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+# What the program asks of the PC itself (screensaver, computer name, reboot) lands on the API
+# stand-in, which records it here.
+export STANDIN_LOG=$run/standin.log
+app=(env LD_PRELOAD="$root/build/libkernel32.so" mono "$exe")
+if [ -n "${DISPLAY:-}" ]; then
+    "${app[@]}"
+else
+    xvfb-run -a -s "-screen 0 800x600x24" "${app[@]}"
+fi
