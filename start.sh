@@ -5,7 +5,7 @@
 # Closing the program stops the stand-ins. UNIT_TYPE=2 makes the hardware report a 510.
 set -uo pipefail
 root=$(cd "$(dirname "$0")" && pwd)
-run=$root/run
+run=${RUN_DIR:-$root/run}
 exe=$root/003_DORVONIA/src/bin/Release/net48/DORVONIA.exe
 sim=$root/stubs/HardwareSim/bin/Release/net48/HardwareSim.exe
 
