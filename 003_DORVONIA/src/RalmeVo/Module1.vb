@@ -5147,6 +5147,8 @@ Partial Module Module1
                 .DEVAudible = (CInt(GetString(sLoopData, "DEVAudible")) <> 0)
                 .DEVLowLimit = CDbl(GetString(sLoopData, "DEVLow"))
                 .DEVHighLimit = CDbl(GetString(sLoopData, "DEVHigh"))
+                gAlmShut(iUnit, iLoop) = GetString(sLoopData, "ShutDown")
+                BuildShutDnMask(iUnit, iLoop)
 
                 ' Trend position 0 to 7 puts the loop on that trend of the unit; 255 is none.
                 .TrendColor = CInt(GetString(sLoopData, "TrendColor"))
@@ -6104,8 +6106,8 @@ Partial Module Module1
                     ' The invariant culture keeps English month abbreviations on any locale, with
                     ' three spaces between date and time.
                     AlarmsCur(n).TimeOfAck = TempTime.ToString("dd MMM yyyy   HH:mm:ss", Globalization.DateTimeFormatInfo.InvariantInfo)
-                    Temp = AlarmStructToString(AlarmsCur(n))
-                    AddHISData(iunit, Temp)
+                    Lines = AlarmStructToString(AlarmsCur(n))
+                    AddHISData(iunit, Lines)
 
                     LoopName = AlarmsCur(n).Description
                     Lpnum = AlarmsCur(n).Lpnum
@@ -9663,7 +9665,7 @@ Partial Module Module1
         If gobjSeq(0) IsNot Nothing Then
             If gobjSeq(0).CurrentPhase <> 1 Then
                 ' Outside eOGreen the counter is held at 1, so the decrement below reaches 0 and
-                ' the outputs are switched off on every call.
+                ' the outputs are handed back to the sequence on every call.
                 gPrimeCount = 1
                 gPrevTempLpMd = 0
             Else
@@ -9764,8 +9766,8 @@ Partial Module Module1
         outDev = gobjSeq(0).GetOutDevByName("P-5A")
         If outDev IsNot Nothing Then
 
-            ' While the Temp loop runs, P-5A is forced off. With the loop Off, P-5A is handed back
-            ' to AUTO.
+            ' While the Temp loop runs, P-5A is handed back to the sequence. With the loop Off,
+            ' P-5A is forced off (AUTO), as the loop's own mode change does.
             If CntrlMode <> B310CTRL.clsB310Loop.ContMode.Off Then
                 outDev.MaintMode = SequenceController.MODEDEFS.OFF
             Else

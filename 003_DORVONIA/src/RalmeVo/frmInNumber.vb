@@ -28,7 +28,7 @@ Namespace RalmeVo
     ''' </summary>
     Private sNum(15) As String
     Private sFont As Font
-    Private m_Location As Point
+    Private m_Location As Point = New Point(25, 140)
     Private m_Control As Control
     Private m_ValueString As String
     Private m_LabelString As String
@@ -46,9 +46,9 @@ Namespace RalmeVo
     ''' FillLabel writes the loop name only when this is -1. Any other value keeps the text Cascade
     ''' put in lblLoopName.
     ''' </summary>
-    Private m_ICascade As Integer
-    Private m_HighLim As Double
-    Private m_LowLim As Double
+    Private m_ICascade As Integer = -1
+    Private m_HighLim As Double = -1
+    Private m_LowLim As Double = -1
     Private m_CascMin As Double
     Private m_CascMax As Double
 
