@@ -1082,6 +1082,19 @@ int SetComputerNameA(const char *name)
     return 1;
 }
 
+/* The clock is only recorded, never set: SYSTEMTIME year, month, day of week, day, hour, minute,
+   second, milliseconds. */
+int SetLocalTime(const uint16_t *st)
+{
+    static const int days[] = { 31, 29, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31 };
+    if (!st || st[0] < 1601 || st[0] > 30827 || st[1] < 1 || st[1] > 12 || st[3] < 1 ||
+        st[3] > days[st[1] - 1] || st[4] > 23 || st[5] > 59 || st[6] > 59 || st[7] > 999)
+        return fail(ERROR_INVALID_PARAMETER);
+    note("SetLocalTime %04u-%02u-%02u %02u:%02u:%02u", st[0], st[1], st[3], st[4], st[5], st[6]);
+    last_error = 0;
+    return 1;
+}
+
 /* The screensaver timeout (seconds) and on/off switch, kept here. */
 int SystemParametersInfoA(int action, int param, void *pv, int winini)
 {

@@ -1513,8 +1513,12 @@ Public Class clsB310ControlBus
                     'every 40th time through the loop,
                     If mbScanFlag Then
                         miLoopCnt = 0
-                        If mbReConfig = False And mbCommPauseReq = False Then Call GetModInfo()
-                        mbScanFlag = False
+                        ' The request is taken before the scan, so one made during the scan (or
+                        ' held back by an address change) is not lost but runs on a later tick.
+                        If mbReConfig = False And mbCommPauseReq = False Then
+                            mbScanFlag = False
+                            Call GetModInfo()
+                        End If
                     End If
 
                     'Get Inputs

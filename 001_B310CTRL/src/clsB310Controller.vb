@@ -867,6 +867,10 @@ Exit001:
                     objHdwModule(3).SetSPWM(1, miGasMixPer, miN2Duty)
                     objHdwModule(3).SetSPWM(2, miGasMixPer, miO2Duty)
                     objHdwModule(3).SetSPWM(3, miGasMixPer, miAirDuty)
+                    objHdwModule(3).SetSPWM(4, miGasOvlyMixPer, miAirOvlyDuty)
+                    objHdwModule(3).SetSPWM(5, miGasOvlyMixPer, miO2OvlyDuty)
+                    objHdwModule(3).SetSPWM(6, miGasOvlyMixPer, miN2OvlyDuty)
+                    objHdwModule(3).SetSPWM(7, miGasOvlyMixPer, miCO2OvlyDuty)
                 End If
 
                 If ActivityLog.Logger IsNot Nothing Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "Updating GasMix Outputs Complete")

@@ -2,11 +2,11 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' MaintMode values: AUTO leaves the output to the sequence, OFF and ON force it.
+''' MaintMode values: OFF leaves the output to the sequence, AUTO forces it off, ON forces it on.
 ''' </summary>
 Public Enum MODEDEFS
-  AUTO = 0
-  OFF = 1
+  OFF = 0
+  AUTO = 1
   [ON] = 2
 End Enum
 

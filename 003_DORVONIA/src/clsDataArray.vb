@@ -203,7 +203,9 @@ Friend Class clsDataArray
                 ' Distance d = 8640 - iCounter runs from 8639 down to 1, so the source at d \
                 ' iMult, never further back than d, is read before it is overwritten. Example: 10
                 ' to 5 s gives iMult 2, and slot 7 back (35 s) takes old slot 3 back (30 s). Each
-                ' old value fills iMult new slots, and the oldest old values drop out.
+                ' old value fills iMult new slots, and the oldest old values drop out. The newest
+                ' slots, under one old interval back, take old slot 1: slot 0 is the write
+                ' position, which holds the oldest value.
                 For iCounter = 1 To 8639
 
                     'To move values from the greater log interval to the
@@ -213,7 +215,7 @@ Friend Class clsDataArray
                     If iOldPos < 0 Then iOldPos = iOldPos + 8640
                     ' Integer division binds before subtraction, so the offset is (8640 -
                     ' iCounter) \ iMult.
-                    iNewPos = miLogPosition - ((8639 + 1) - iCounter) \ iMult
+                    iNewPos = miLogPosition - Math.Max(1, ((8639 + 1) - iCounter) \ iMult)
                     If iNewPos < 0 Then iNewPos = iNewPos + 8640
                     masDataArray(iOldPos) = masDataArray(iNewPos)
 

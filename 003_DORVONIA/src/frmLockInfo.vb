@@ -38,7 +38,8 @@ Public Class frmLockInfo
 	End Sub
 
 	Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-		' Hides rather than closes, so the same instance can be relabeled and shown again.
-		Hide()
+		' Close ends ShowDialog (Hide does not under Mono); a dialog is only hidden by it, so the same
+		' instance can be relabeled and shown again.
+		Close()
 	End Sub
 End Class

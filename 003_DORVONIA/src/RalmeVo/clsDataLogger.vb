@@ -123,7 +123,8 @@ Partial Public Class clsDataLogger
 
     ''' <summary>
     ''' Gives the unit's 32 loops new, empty PV and setpoint buffers and leaves its eight trend
-    ''' positions showing no loop (-1). SendFileDBtoDLL then puts each loop's saved trend back.
+    ''' positions showing no loop (-1), on a 240 min time axis. SendFileDBtoDLL then puts each loop's
+    ''' saved trend back.
     ''' </summary>
     Public Sub InitializeTrendSettings(ByVal Unit As Integer)
         Dim iL As Integer
@@ -140,6 +141,7 @@ Partial Public Class clsDataLogger
         For iL = 0 To 7
             moSettings.SelectedLoopNumber(Unit, iL) = -1
         Next iL
+        moSettings.TimeAxisMins(Unit) = 240
     End Sub
 
     ''' <summary>

@@ -529,6 +529,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtZero)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
 
             sVariable = RM.Rs("CALZ")
             ic.SetExistingValue(sVariable, txtZero.Text)
@@ -551,6 +552,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtSpan)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = RM.Rs("CALSP")
 
             ic.SetExistingValue(sVariable, txtSpan.Text)
@@ -757,6 +759,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtCV)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             'put lblLoop text in variable
             sVariable = lblLoop.Text
             ic.SetExistingValue(sVariable, txtCV.Text)
@@ -908,6 +911,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtIMax)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "I max"
             ic.SetExistingValue(sVariable, txtIMax.Text)
             ic.SetChangeItem(-1)
@@ -930,6 +934,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtIMin)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "I min"
             ic.SetExistingValue(sVariable, txtIMin.Text)
             ic.SetChangeItem(-1)
@@ -952,6 +957,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtdpH)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "dpH"
             ic.SetExistingValue(sVariable, txtdpH.Text)
             ic.SetChangeItem(-1)
@@ -974,6 +980,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtpH0)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "pH0"
             ic.SetExistingValue(sVariable, txtpH0.Text)
             ic.SetChangeItem(-1)
@@ -1155,6 +1162,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtOff)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "Input Offset"
             ic.SetExistingValue(sVariable, txtOff.Text)
             ic.SetChangeItem(-1)
@@ -1180,6 +1188,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtZStd)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "Calibration Zero Standard"
             ic.SetExistingValue(sVariable, txtZStd.Text)
             ic.SetChangeItem(-1)
@@ -1205,6 +1214,7 @@ Public Class frmCalib
             ic.SetMasterCtl(txtSlope)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
+            ic.SetLimits(-1, -1)
             sVariable = "Calibration Slope"
             ic.SetExistingValue(sVariable, txtSlope.Text)
             ic.SetChangeItem(-1)

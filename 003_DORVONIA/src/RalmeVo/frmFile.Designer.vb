@@ -137,7 +137,7 @@ Partial Class frmFile
         'frmFile
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(426, 266)
+        Me.ClientSize = New System.Drawing.Size(720, 460)
         Me.ControlBox = False
         Me.Controls.Add(Me.pnlFile)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog

@@ -318,7 +318,7 @@ Public Class frmMain
                 If iScrn <> 6 And iScrn <> 7 Then
                     If btnSteril.Enabled = False Then
                         If CurrentPrivilegeLevel <= 20 Then        ' only turn screen back to defaults if has required privilege level (via alarm ack)
-                            If btnSteril.Text = "Sterilize" Then   ' and only if was disabled when should be enabled
+                            If btnSteril.Text = "Sterilize" And UnitIni(0).PressureCtrl = 1 Then   ' and only if was disabled when should be enabled
                                 btnSteril.Text = "P Hold"
                             Else
                                 btnSteril.Text = "Sterilize"

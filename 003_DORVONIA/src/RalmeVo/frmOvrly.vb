@@ -416,6 +416,7 @@ Public Class frmOvrly
         fInNum.SetUnitLoop(m_Unit, m_Loop)
         fInNum.IsPump(False)
         fInNum.SetLimits(0.0#, 100.0#)
+        fInNum.SetChangeItem(-1)
 
         Message = RM.Rs("OVRLY") & " " & RM.Rs("MXCO2")
         fInNum.SetExistingValue(Message, txtMaxCO2.Text)
@@ -436,6 +437,7 @@ Public Class frmOvrly
         fInNum.SetUnitLoop(m_Unit, m_Loop)
         fInNum.IsPump(False)
         fInNum.SetLimits(0.0#, 30.0#)
+        fInNum.SetChangeItem(-1)
 
         Message = RM.Rs("OVRLY") & " " & RM.Rs("PWM")
         fInNum.SetExistingValue(Message, txtPWMPer.Text)

@@ -3405,6 +3405,7 @@ Partial Public Class frmPump
 				' reassigned.
 				Case 16 'Set this mode to Unutilized and bring up User Screen Allocation
 					Dim LN As Integer = Me.PumpData(iDisplay).LoopNum
+					RemoveLoop(m_UnitNumber, LN, True)
 					Dim frmAddLp As New frmAddLoop
                     frmAddLp.Visible = False
                     frmAddLp.Unit = m_UnitNumber
@@ -3469,6 +3470,7 @@ Partial Public Class frmPump
 					Me.cmdManual2.ForeColor = Me.clrManualFore
 				Case 16 'Set this mode to Unutilized and bring up User Screen Allocation
 					Dim LN As Integer = Me.PumpData(iDisplay + 1).LoopNum
+					RemoveLoop(m_UnitNumber, LN, True)
 					Dim frmAddLp As New frmAddLoop
                     frmAddLp.Visible = False
                     frmAddLp.Unit = m_UnitNumber
@@ -3531,6 +3533,7 @@ Partial Public Class frmPump
 					Me.cmdManual3.ForeColor = Me.clrManualFore
 				Case 16 'Set this mode to Unutilized and bring up User Screen Allocation
 					Dim LN As Integer = Me.PumpData(iDisplay + 2).LoopNum
+					RemoveLoop(m_UnitNumber, LN, True)
 					Dim frmAddLp As New frmAddLoop
                     frmAddLp.Visible = False
                     frmAddLp.Unit = m_UnitNumber
@@ -5148,6 +5151,7 @@ Partial Public Class frmPump
             frmInNum.SetMasterCtl(objText)
             frmInNum.SetUnitLoop(m_UnitNumber, PumpData(idx).LoopNum)
             frmInNum.IsPump(True)
+            frmInNum.SetLimits(-1, -1)
             ' The label text serves as the prompt, and the text box holds the current value.
             frmInNum.SetExistingValue(objLabel.Text, objText.Text)
             ' The same dialog is used for setpoints. This change item makes it edit the
@@ -5962,6 +5966,7 @@ Partial Public Class frmPump
         ' current text is passed in as the existing value.
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
+        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM1.Text)
         frmNumberEntry.ShowDialog()
@@ -5975,6 +5980,7 @@ Partial Public Class frmPump
         ' Slot 2 is PumpData(iDisplay + 1).
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay + 1).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
+        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM2.Text)
         frmNumberEntry.ShowDialog()
@@ -5988,6 +5994,7 @@ Partial Public Class frmPump
         ' Slot 3 is PumpData(iDisplay + 2).
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay + 2).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
+        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM3.Text)
         frmNumberEntry.ShowDialog()

@@ -537,6 +537,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtDrainTime)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue(RM.Rs("DTIME"), txtDrainTime.Text)
             Frm.SetLimits(0, 240)
             Frm.ShowDialog()
@@ -550,6 +551,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtHeatB)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue(RM.Rs("HEATB"), txtHeatB.Text)
             ' With a growth setpoint of 37.0 and a sterilize temperature of 121.0, the keypad
             ' accepts 37.1 to 120.9.
@@ -576,6 +578,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtSterTemp)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue(RM.Rs("STEMP"), txtSterTemp.Text)
             Frm.SetLimits(TempMax + 0.1, 130)
             Frm.ShowDialog()
@@ -589,6 +592,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtSterTime)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue(RM.Rs("STIME"), txtSterTime.Text)
             Frm.SetLimits(0, 90)
             Frm.ShowDialog()
@@ -602,6 +606,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtCoolB)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue(RM.Rs("COOLB"), txtCoolB.Text)
             ' With a growth setpoint of 37.0 and a sterilize temperature of 121.0, the keypad
             ' accepts 38.0 to 120.9.
@@ -1051,6 +1056,7 @@ Namespace RalmeVo
             Frm.SetMasterCtl(txtReset)
             Frm.IsPump(False)
             Frm.SetUnitLoop(0, -1)
+            Frm.SetChangeItem(255)
             Frm.SetExistingValue("Ster Phase Reset Temp", txtReset.Text)
             Frm.SetLimits(0, msSterTemp)
             Frm.ShowDialog()

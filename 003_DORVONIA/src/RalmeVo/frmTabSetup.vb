@@ -77,6 +77,12 @@ Partial Public Class frmTabSetup
     Const DRIVE_CDROM = 5
     Const DRIVE_RAMDISK = 6
 
+    ''' <summary>
+    ''' Sets the clock from a Win32 SYSTEMTIME: year, month, day of week, day, hour, minute, second
+    ''' and milliseconds, eight 16-bit words.
+    ''' </summary>
+    Private Declare Function SetLocalTime Lib "kernel32" (ByVal lpSystemTime() As Short) As Boolean
+
     Private miUnitNumber As Integer
 
     ''' <summary>
@@ -749,10 +755,11 @@ Partial Public Class frmTabSetup
             DateStr = DateStr & "00"
 
             NewTime = DateStr
-            ' Setting DateString and then TimeString changes the Windows system clock, date first.
-            ' A refused change raises an exception that is handled below.
-            DateString = TimeStr
-            TimeString = NewTime
+            ' The date and time go to the system clock in one kernel32 SetLocalTime call, the call
+            ' the DateString and TimeString setters end in on Windows (Mono's have none and throw).
+            ' A date that does not exist or a refused change raises an exception handled below.
+            Dim t As Date = Date.ParseExact(TimeStr & " " & NewTime, "M/d/yyyy H:m:ss", Globalization.CultureInfo.InvariantCulture)
+            If Not SetLocalTime(New Short() {t.Year, t.Month, t.DayOfWeek, t.Day, t.Hour, t.Minute, 0, 0}) Then Throw New Win32Exception()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, _
                     MsgBoxStyle.Critical, "ERROR:SaveNewTime")
@@ -930,6 +937,11 @@ Partial Public Class frmTabSetup
             saved = cmbLanguage.SelectedIndex
             cmbLanguage.Items.Clear()
             cmbLanguage.Items.Add(RM.Rs("LAN1"))
+            ' The other languages in RM.Lang order, each in its own tongue (the strings have only
+            ' LAN1).
+            cmbLanguage.Items.Add("Deutsch")
+            cmbLanguage.Items.Add("Français")
+            cmbLanguage.Items.Add("Español")
             ' saved must be -1 or below the number of items just added. Otherwise the assignment
             ' throws, and the Catch below skips the rest of this routine.
             cmbLanguage.SelectedIndex = saved
@@ -1411,15 +1423,16 @@ Partial Public Class frmTabSetup
     End Sub
 
     ''' <summary>
-    ''' The indexes assume the combo lists English, French, German and Spanish in that order. Any
-    ''' other stored language falls back to index 0.
+    ''' The indexes follow the combo, which lists English, German, French and Spanish in the order
+    ''' of RM.Lang and of cmbLanguage_SelectedIndexChanged. Any other stored language falls back to
+    ''' index 0.
     ''' </summary>
     Private Sub SetLanguage()
         If MainIni.Language = "English" Then
             cmbLanguage.SelectedIndex = 0
-        ElseIf MainIni.Language = "French" Then
-            cmbLanguage.SelectedIndex = 1
         ElseIf MainIni.Language = "German" Then
+            cmbLanguage.SelectedIndex = 1
+        ElseIf MainIni.Language = "French" Then
             cmbLanguage.SelectedIndex = 2
         ElseIf MainIni.Language = "Spanish" Then
             cmbLanguage.SelectedIndex = 3
@@ -2006,10 +2019,11 @@ Partial Public Class frmTabSetup
                 SaveIniValue("SCADAMode", CStr(mainini.SCADAMode))
 
                 ' Changing mode resets all four units to address 32, one above the highest address
-                ' accepted below, and the box shows Off.
+                ' accepted below, and the box shows Off. Only the units the program runs have a
+                ' controller (frmMain sets objController(0)).
                 For ctr = 0 To 3
                     UnitIni(ctr).ModbusAddress = 32
-                    objController(ctr).ModbusAddress = 32
+                    If Not objController(ctr) Is Nothing Then objController(ctr).ModbusAddress = 32
                 Next
                 txtUnitID.Text = "Off"
                 ' Mode 2 saves TCP port 3590 and gives units 0 to 3 addresses equal to their
@@ -2420,14 +2434,16 @@ Partial Public Class frmTabSetup
             If Len(s) = 0 Then
                 notfound = False                                 'stop dir$ from running in loop
             Else
-                lstRecipes.Items.Add(s)
+                ' Only the name is listed: under Mono Dir$ also gives the folder part, which
+                ' cmdLoad and cmdDelete put in front again.
+                lstRecipes.Items.Add(Mid(s, InStrRev(s, "\") + 1))
             End If
             While notfound = True                           'while there are files to dir$
                 s = Dir$()                                    'get a filename   
                 If Len(s) = 0 Then                           'if no file - the stop, otherwise add to lb
                     notfound = False
                 Else
-                    lstRecipes.Items.Add(s)
+                    lstRecipes.Items.Add(Mid(s, InStrRev(s, "\") + 1))
                 End If
             End While
         Catch exp As Exception

@@ -1078,7 +1078,7 @@ Public Class frmTrend
         ' Converts pixel X into seconds back from now: the left edge is Start seconds ago and the
         ' right edge is Start minus Width. The loop ends at the right edge or once TempTime is no
         ' longer positive, so only past samples are looked up.
-        TempTime = (Start - (Width * TrendXPos) \ FinalX) \ LogInterval * LogInterval
+        TempTime = ((Start - (Width * TrendXPos) \ FinalX) \ LogInterval) * LogInterval
         Do While TempTime > 0 And TrendXPos < FinalX
             ' Neighbouring pixels that map to the same TempTime are not fetched or drawn again.
             If TempTime <> StartTime_Renamed Then
@@ -1113,7 +1113,7 @@ Public Class frmTrend
 
             End If
             TrendXPos += 1
-            TempTime = (Start - (Width * TrendXPos) \ FinalX) \ LogInterval * LogInterval
+            TempTime = ((Start - (Width * TrendXPos) \ FinalX) \ LogInterval) * LogInterval
 
         Loop
 

@@ -56,7 +56,7 @@ Public Class frmTrendSetup
     End Property
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -77,7 +77,7 @@ Public Class frmTrendSetup
                 ChangeTrendSettings(miUnit, miSelLp, miLoop)
             End If
         End With
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>

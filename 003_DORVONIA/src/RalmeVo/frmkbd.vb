@@ -17,7 +17,7 @@ Partial Public Class frmkbd
     Private clrCmdSelBack As Color
     Private clrcmdSelFore As Color
     Private sFont As Font
-    Private m_Location As Point
+    Private m_Location As Point = New Point(25, 135)
     Private m_FirstTime As Boolean
     Private m_Control As System.Windows.Forms.Control
     Private m_ValueString As String
@@ -130,7 +130,7 @@ Partial Public Class frmkbd
             For i = 0 To 25
                 sChar(i + 10) = Mid(tempstr, 1 + i, 1)
             Next
-            tempstr = RM.Rs("")
+            tempstr = RM.Rs("SMALLCHRS")
             For i = 0 To 25
                 sChar(i + 40) = Mid(tempstr, 1 + i, 1)
             Next
@@ -541,6 +541,7 @@ Partial Public Class frmkbd
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Try
+            m_Cancel = True
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdCancel")
@@ -553,7 +554,8 @@ Partial Public Class frmkbd
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Try
             m_Cancel = False
-            m_Control.Text = txtResult.Text
+            ' The log-on and password entries are given no master control: callers read the fields.
+            If m_Control IsNot Nothing Then m_Control.Text = txtResult.Text
             If m_SetPW = True Then
                 If m_PW <> m_CFm Then
                     MsgBox("Password and Confirmation must match.", MsgBoxStyle.OkOnly, "Security System")
