@@ -145,13 +145,5 @@ Public Class AlarmTests
         Return TheProgram.OnUi(Function() CSng(CType(Globals("objController"), Array).GetValue(0).HdwModules(0).GetSPWMOutPct(9)))
     End Function
 
-    ''' <summary>A variable of the program's Globals module, which is Friend.</summary>
-    Private Shared Function Globals(ByVal name As String) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name).GetValue(Nothing)
-    End Function
 
-    ''' <summary>A routine of the program's Module1, which is Friend; ByRef results come back in args.</summary>
-    Private Shared Function Module1(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod(name).Invoke(Nothing, args)
-    End Function
 End Class

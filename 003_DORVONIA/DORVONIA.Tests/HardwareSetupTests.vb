@@ -65,6 +65,6 @@ Public Class HardwareSetupTests
     End Function
 
     Private Shared Function Controller() As Object
-        Return CType(ModalSteps.Globals("objController"), Array).GetValue(0)
+        Return CType(Globals("objController"), Array).GetValue(0)
     End Function
 End Class

@@ -104,6 +104,6 @@ Public Class MainWindowTests
     End Function
 
     Private Shared Function Controller() As Object
-        Return CType(ModalSteps.Globals("objController"), Array).GetValue(0)
+        Return CType(Globals("objController"), Array).GetValue(0)
     End Function
 End Class

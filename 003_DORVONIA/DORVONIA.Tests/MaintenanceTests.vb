@@ -15,7 +15,7 @@ Public Class MaintenanceTests
             Dim click = ModalSteps.Press(setup, "cmdMaint")
             Assert.Equal("A USB Maintenance key is required to activate this feature.", ModalSteps.Answer("OK"))
             ModalSteps.Done(click)
-            Assert.Equal(0, ModalSteps.Globals("MaintModeTimer"))
+            Assert.Equal(0, Globals("MaintModeTimer"))
             Assert.False(TheProgram.OnUi(Function() setup.Controls.Find("Button1", True)(0).Visible))
         Finally
             TheProgram.Click(TheProgram.MainForm, "btnMain")
@@ -115,7 +115,7 @@ Public Class MaintenanceTests
     ''' <summary>The setup screen from the main window, on the tab given, in maintenance mode when asked.</summary>
     Private Shared Function OpenSetup(ByVal tab As Integer, Optional ByVal maintenance As Boolean = False) As frmTabSetup
         ' What cmdMaint_Click sets when the key check passes.
-        If maintenance Then TheProgram.OnUi(Sub() ModalSteps.SetGlobal("MaintModeTimer", 300))
+        If maintenance Then TheProgram.OnUi(Sub() SetGlobal("MaintModeTimer", 300))
         TheProgram.Click(TheProgram.MainForm, "btnSetup")
         Dim setup = Assert.Single(TheProgram.Forms(Of frmTabSetup)())
         TheProgram.OnUi(Sub() CType(setup.Controls.Find("tabSetup", True)(0), TabControl).SelectedIndex = tab)
@@ -127,11 +127,11 @@ Public Class MaintenanceTests
         TheProgram.OnUi(Sub() CType(setup.Controls.Find("tabSetup", True)(0), TabControl).SelectedIndex = 2)
         Assert.Equal("Exit Maint. Mode", TheProgram.OnUi(Function() Text(setup, "cmdMaint")))
         TheProgram.Click(setup, "cmdMaint")
-        Assert.Equal(0, ModalSteps.Globals("MaintModeTimer"))
+        Assert.Equal(0, Globals("MaintModeTimer"))
         ' The service button leaves the setup screen open under the service screen, and the main
         ' window then closes only the service screen; a second Summary press would flip to the
         ' synoptic.
-        If CInt(ModalSteps.Globals("CurrentScreen")) = 0 Then
+        If CInt(Globals("CurrentScreen")) = 0 Then
             TheProgram.OnUi(Sub() setup.Close())
         Else
             TheProgram.Click(TheProgram.MainForm, "btnMain")
@@ -144,7 +144,7 @@ Public Class MaintenanceTests
     End Function
 
     Private Shared Function Controller() As Object
-        Return CType(ModalSteps.Globals("objController"), Array).GetValue(0)
+        Return CType(Globals("objController"), Array).GetValue(0)
     End Function
 
     Private Shared Function Text(ByVal form As Form, ByVal name As String) As String

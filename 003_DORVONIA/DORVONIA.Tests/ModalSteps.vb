@@ -1,8 +1,7 @@
 ''' <summary>
 ''' Steps for clicks that open a modal dialog in the running program (the on-screen keyboard, a
 ''' message box, the OIT lock notice): the click starts on the program's thread without waiting,
-''' the test answers the dialog, then waits for the click to end. Also the program's Globals
-''' module, which is Friend.
+''' the test answers the dialog, then waits for the click to end.
 ''' </summary>
 Friend NotInheritable Class ModalSteps
     ''' <summary>Longest a dialog may take to open, or a click to end once its dialogs are answered.</summary>
@@ -72,18 +71,8 @@ Friend NotInheritable Class ModalSteps
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>A variable of the program's Globals module.</summary>
-    Public Shared Function Globals(ByVal name As String) As Object
-        Return GlobalField(name).GetValue(Nothing)
-    End Function
 
-    Public Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
-        GlobalField(name).SetValue(Nothing, value)
-    End Sub
 
-    Private Shared Function GlobalField(ByVal name As String) As Reflection.FieldInfo
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name)
-    End Function
 
     Private Shared Function Key(ByVal kbd As frmkbd, ByVal ch As Char) As Button
         Return kbd.Controls.Find("Panel1", True)(0).Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Name.StartsWith("btn") AndAlso b.Text = ch)

@@ -348,17 +348,14 @@ Public Class ScreenJobTests
 
     ''' <summary>Loop i of unit 0, as the program's controller runs it.</summary>
     Private Function Lp(ByVal i As Integer) As clsB310Loop
-        Return CType(Field("goLoops"), clsB310Loop(,))(0, i)
+        Return CType(Globals("goLoops"), clsB310Loop(,))(0, i)
     End Function
 
     ''' <summary>The on-time share (%) the module of unit 0 sends on an SPWM channel.</summary>
     Private Function OutPct(ByVal moduleIndex As Integer, ByVal channel As Integer) As Single
-        Return Math.Round(CType(Field("objController"), clsB310Controller())(0).HdwModules(moduleIndex).GetSPWMOutPct(channel), 1)
+        Return Math.Round(CType(Globals("objController"), clsB310Controller())(0).HdwModules(moduleIndex).GetSPWMOutPct(channel), 1)
     End Function
 
-    Private Function Field(ByVal name As String) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name).GetValue(Nothing)
-    End Function
 
     ''' <summary>One of the program's Change* routines, on its thread (used to put settings back).</summary>
     Private Sub Module1(ByVal name As String, ByVal ParamArray args() As Object)

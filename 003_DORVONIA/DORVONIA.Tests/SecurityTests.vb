@@ -84,18 +84,18 @@ Public Class SecurityTests
             End Sub)
         Try
             UserMenu("btnLogOff")
-            Assert.Equal(100, ModalSteps.Globals("CurrentPrivilegeLevel"))
+            Assert.Equal(100, Globals("CurrentPrivilegeLevel"))
             Assert.Equal({False, False, True}, Enabled("btnSetup", "btnCal", "btnTrend"))
 
             Dim logOn = UserMenu("btnLogOn", wait:=False)
             Enter("OPER1", "PUMP13", "")
             Assert.Equal("Incorrect Username or Password - Logon Failed", ModalSteps.Answer("OK"))
             ModalSteps.Done(logOn)
-            Assert.Equal(100, ModalSteps.Globals("CurrentPrivilegeLevel"))
+            Assert.Equal(100, Globals("CurrentPrivilegeLevel"))
             logOn = UserMenu("btnLogOn", wait:=False)
             Enter("OPER1", "PUMP12", "")
             ModalSteps.Done(logOn)
-            Assert.Equal(10, ModalSteps.Globals("CurrentPrivilegeLevel"))
+            Assert.Equal(10, Globals("CurrentPrivilegeLevel"))
             Assert.Equal({True, True, True}, Enabled("btnSetup", "btnCal", "btnTrend"))
 
             ' A supervisor gets setup, but its Security Settings tab turns back to Recipe Manager.
@@ -132,7 +132,7 @@ Public Class SecurityTests
             TheProgram.OnUi(
                 Sub()
                     Security().Logon("Admin", "ADMIN")
-                    ModalSteps.SetGlobal("CurrentPrivilegeLevel", 0)
+                    SetGlobal("CurrentPrivilegeLevel", 0)
                     TheProgram.MainForm.SetMainButtonEnable(True)
                     TheProgram.MainForm.Controls.Find("btnSteril", True)(0).Text = steril
                     Security().RemoveUser("OPER1")
@@ -241,7 +241,7 @@ Public Class SecurityTests
     End Function
 
     Private Shared Function Security() As Object
-        Return ModalSteps.Globals("gSecurityObj")
+        Return Globals("gSecurityObj")
     End Function
 
     Private Shared Function WorkFile(ByVal name As String) As String

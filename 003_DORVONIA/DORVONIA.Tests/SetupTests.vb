@@ -173,13 +173,5 @@ Public Class SetupTests
         Return CType(Globals("goLoops"), Array)
     End Function
 
-    ''' <summary>A variable of the program's Globals module, which is Friend.</summary>
-    Private Shared Function Globals(ByVal name As String) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name).GetValue(Nothing)
-    End Function
 
-    ''' <summary>A routine of the program's Module1, which is Friend.</summary>
-    Private Shared Function Module1(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod(name).Invoke(Nothing, args)
-    End Function
 End Class

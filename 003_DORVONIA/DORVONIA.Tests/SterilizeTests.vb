@@ -165,15 +165,6 @@ Public Class SterilizeTests
         Return File.ReadAllText(Path.Combine(TheProgram.Work, name))
     End Function
 
-    Private Shared Function Globals(ByVal name As String) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name).GetValue(Nothing)
-    End Function
 
-    Private Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
-        GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name).SetValue(Nothing, value)
-    End Sub
 
-    Private Shared Function Module1(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod(name).Invoke(Nothing, args)
-    End Function
 End Class

@@ -146,7 +146,7 @@ Friend Module TheProgram
 
     Private Sub [Stop](ByVal sender As Object, ByVal e As EventArgs)
         Halt(moUi)
-        Dim bus = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("objControlBus").GetValue(Nothing)
+        Dim bus = Globals("objControlBus")
         If bus IsNot Nothing Then CType(bus, IDisposable).Dispose()
         For Each p In moStandIns
             If Not p.HasExited Then p.Kill()
@@ -231,5 +231,23 @@ Friend Module TheProgram
             dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
         Loop
         Return dir
+    End Function
+
+    ''' <summary>A variable of the program's Globals module, which is Friend.</summary>
+    Public Function Globals(ByVal name As String) As Object
+        Return GlobalField(name).GetValue(Nothing)
+    End Function
+
+    Public Sub SetGlobal(ByVal name As String, ByVal value As Object)
+        GlobalField(name).SetValue(Nothing, value)
+    End Sub
+
+    Private Function GlobalField(ByVal name As String) As Reflection.FieldInfo
+        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(name)
+    End Function
+
+    ''' <summary>A routine of the program's Module1, which is Friend; ByRef results come back in args.</summary>
+    Public Function Module1(ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod(name).Invoke(Nothing, args)
     End Function
 End Module

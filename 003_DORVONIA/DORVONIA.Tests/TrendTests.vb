@@ -315,7 +315,7 @@ Public Class TrendTests
     End Sub
 
     Private Shared Function Logger() As clsDataLogger
-        Return CType(ModalSteps.Globals("gobjLogger"), clsDataLogger)
+        Return CType(Globals("gobjLogger"), clsDataLogger)
     End Function
 
     ''' <summary>A key of Temp's section in the unit's CONTROL0.CFG.</summary>
@@ -324,8 +324,4 @@ Public Class TrendTests
         Return section.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.StartsWith(key & "=")).Substring(key.Length + 1)
     End Function
 
-    ''' <summary>A routine of the program's Module1, which is Friend.</summary>
-    Private Shared Function Module1(ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod(name).Invoke(Nothing, args)
-    End Function
 End Class
