@@ -77,13 +77,4 @@ Friend NotInheritable Class ModalSteps
     Private Shared Function Key(ByVal kbd As frmkbd, ByVal ch As Char) As Button
         Return kbd.Controls.Find("Panel1", True)(0).Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Name.StartsWith("btn") AndAlso b.Text = ch)
     End Function
-
-    ''' <summary>The open forms, read from the test's thread while the program's thread may change them.</summary>
-    Private Shared Function OpenForms() As Form()
-        Try
-            Return Application.OpenForms.Cast(Of Form)().ToArray()
-        Catch ex As InvalidOperationException
-            Return {}
-        End Try
-    End Function
 End Class

@@ -186,7 +186,7 @@ Friend Module TheProgram
     End Sub
 
     ''' <summary>The open forms, read from this thread while the program's thread may change them.</summary>
-    Private Function OpenForms() As Form()
+    Public Function OpenForms() As Form()
         Try
             Return Application.OpenForms.Cast(Of Form)().ToArray()
         Catch ex As InvalidOperationException

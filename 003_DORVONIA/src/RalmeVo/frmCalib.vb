@@ -529,7 +529,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtZero)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
 
             sVariable = RM.Rs("CALZ")
             ic.SetExistingValue(sVariable, txtZero.Text)
@@ -552,7 +551,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtSpan)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = RM.Rs("CALSP")
 
             ic.SetExistingValue(sVariable, txtSpan.Text)
@@ -759,7 +757,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtCV)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             'put lblLoop text in variable
             sVariable = lblLoop.Text
             ic.SetExistingValue(sVariable, txtCV.Text)
@@ -911,7 +908,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtIMax)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "I max"
             ic.SetExistingValue(sVariable, txtIMax.Text)
             ic.SetChangeItem(-1)
@@ -934,7 +930,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtIMin)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "I min"
             ic.SetExistingValue(sVariable, txtIMin.Text)
             ic.SetChangeItem(-1)
@@ -957,7 +952,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtdpH)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "dpH"
             ic.SetExistingValue(sVariable, txtdpH.Text)
             ic.SetChangeItem(-1)
@@ -980,7 +974,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtpH0)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "pH0"
             ic.SetExistingValue(sVariable, txtpH0.Text)
             ic.SetChangeItem(-1)
@@ -1162,7 +1155,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtOff)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "Input Offset"
             ic.SetExistingValue(sVariable, txtOff.Text)
             ic.SetChangeItem(-1)
@@ -1188,7 +1180,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtZStd)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "Calibration Zero Standard"
             ic.SetExistingValue(sVariable, txtZStd.Text)
             ic.SetChangeItem(-1)
@@ -1214,7 +1205,6 @@ Public Class frmCalib
             ic.SetMasterCtl(txtSlope)
             ic.SetUnitLoop(m_UnitNumber, m_LoopNumber)
             ic.IsPump(False)
-            ic.SetLimits(-1, -1)
             sVariable = "Calibration Slope"
             ic.SetExistingValue(sVariable, txtSlope.Text)
             ic.SetChangeItem(-1)

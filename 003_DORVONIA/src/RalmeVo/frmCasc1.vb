@@ -1103,7 +1103,6 @@ NextLp:
                 frm.SetLimits(-100, 100)
                 frm.SetCascOut(min, max)
             Else
-                frm.SetLimits(-1, -1)
                 frm.SetCascOut(0, 0)
             End If
             frm.SetChangeItem(iType)

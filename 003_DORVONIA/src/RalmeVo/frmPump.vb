@@ -5151,7 +5151,6 @@ Partial Public Class frmPump
             frmInNum.SetMasterCtl(objText)
             frmInNum.SetUnitLoop(m_UnitNumber, PumpData(idx).LoopNum)
             frmInNum.IsPump(True)
-            frmInNum.SetLimits(-1, -1)
             ' The label text serves as the prompt, and the text box holds the current value.
             frmInNum.SetExistingValue(objLabel.Text, objText.Text)
             ' The same dialog is used for setpoints. This change item makes it edit the
