@@ -11,7 +11,7 @@ Public Class SetupTests
     Private Const UNIT_CFG As String = "D:\Active\CONTROL0.CFG"
 
     <Fact>
-    Public Sub TcpModbusChosenOnTheSetupScreenLetsAMasterOnLoopbackReadTheSetpoints()
+    Public Sub TcpModbusChosenOnTheSetupScreenLetsAMasterOnLoopbackReadTheSetpointsAndSaveAMode()
         Dim kept = {Text(MAIN_CFG), Text(UNIT_CFG)}
         Dim units = CType(Globals("UnitIni"), Array)
         Dim keptUnits = TheProgram.OnUi(Function() CType(units.Clone(), Array))
@@ -27,8 +27,13 @@ Public Class SetupTests
             Assert.Equal(13, reply.Length)
             Assert.Equal({CByte(0), CByte(3), CByte(8)}, reply.Take(3).ToArray())
             Assert.Equal(setpoints, {Float(reply, 3), Float(reply, 7)})
+            ' Temp (loop 1) put in Auto through its enhanced-data register 1536 + 32 + 5 is saved
+            ' in the unit's file.
+            Assert.Equal({0, 6, 6, 37, 0, 1}, Ask({0, 6, 6, 37, 0, 1}, 8).Take(6).Select(Function(b) CInt(b)))
+            Assert.Contains("ControlMode=1", Text(UNIT_CFG).Split({"[01]"}, StringSplitOptions.None)(1).Split("["c)(0))
         Finally
             TheProgram.OnUi(Sub()
+                                Module1("ChangeControlMode", 0, 1, 0)
                                 Combo(setup, "cmbSCADAMode").SelectedIndex = 0
                                 Array.Copy(keptUnits, units, units.Length)
                                 File.WriteAllText(Path.Combine(TheProgram.Work, MAIN_CFG), kept(0))
@@ -131,7 +136,7 @@ Public Class SetupTests
     ''' One Modbus RTU request with its CRC, as the program's socket takes it, sent to 127.0.0.1:3590
     ''' once the socket listens; the reply as far as it came within the wait.
     ''' </summary>
-    Private Shared Function Ask(ByVal request() As Byte) As Byte()
+    Private Shared Function Ask(ByVal request() As Byte, Optional ByVal length As Integer = 13) As Byte()
         Dim crc = &HFFFF
         For Each b In request
             crc = crc Xor b
@@ -155,7 +160,7 @@ Public Class SetupTests
             Dim reply As New List(Of Byte)
             Dim buf(255) As Byte
             stream.ReadTimeout = 5000
-            Do While reply.Count < 13 And Now < until
+            Do While reply.Count < length And Now < until
                 Dim n = stream.Read(buf, 0, buf.Length)
                 If n = 0 Then Exit Do
                 reply.AddRange(buf.Take(n))

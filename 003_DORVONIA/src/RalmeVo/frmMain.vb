@@ -531,6 +531,7 @@ Public Class frmMain
                         If objController(UnitNumber) IsNot Nothing Then
                             objController(UnitNumber).MainVersion = "BF610 Rev 02.03.0003"
                             objController(UnitNumber).UnitName = UnitIni(UnitNumber).UnitName
+                            objController(UnitNumber).ConfigFilePath = "D:\Active\CONTROL" & UnitNumber & ".CFG"
                         End If
                         ' Loop indexes 0 to 31 are used throughout this form for the 32 loops of a
                         ' unit.
