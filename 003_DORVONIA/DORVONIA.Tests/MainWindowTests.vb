@@ -13,9 +13,19 @@ Public Class MainWindowTests
         TheProgram.Click(TheProgram.MainForm, "cmdVesselLight")
         Assert.Equal({0.0F, 0.0F}, Light())
 
-        TheProgram.Click(TheProgram.MainForm, "btnUnit1")
+        ' What the Vessel 1 button runs (its PerformClick does not reach the handler here).
+        TheProgram.OnUi(Sub() TheProgram.MainForm.ChangeUnit(0))
         Assert.Single(TheProgram.Forms(Of Formcolor)())
         Assert.Equal("Summary Screen", TheProgram.OnUi(Function() Text("P1LabelForm")))
+        ' On the sterilize screen it tells that screen of the unit.
+        Assert.True(Settled(Function() TheProgram.MainForm.Controls.Find("btnSteril", True)(0).Enabled), "Sterilize button")
+        TheProgram.Click(TheProgram.MainForm, "btnSteril")
+        Try
+            TheProgram.OnUi(Sub() TheProgram.MainForm.ChangeUnit(0))
+            Assert.Single(TheProgram.OpenForms().Where(Function(f) f.GetType().Name = "frmSterilize"))
+        Finally
+            TheProgram.Click(TheProgram.MainForm, "btnMain")
+        End Try
 
         ' With no alarm pending, the status line (renewed every 5 s) tells when the program started
         ' until the alarm screen has been seen.

@@ -12,6 +12,13 @@ Public Class frmPresHold
     ''' </summary>
     Private SeqCtrlr As SequenceController.clsSequencer
 
+    ''' <summary>
+    ''' The main window's call when the unit changes under this screen: only unit 0 has a pressure
+    ''' hold, so there is nothing to change.
+    ''' </summary>
+    Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer)
+    End Sub
+
     Private Sub frmPresHold_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         PositionScreen(Me)
     End Sub

@@ -44,6 +44,14 @@ Namespace RalmeVo
             End Set
         End Property
 
+        ''' <summary>
+        ''' The main window's call when the unit changes under this screen: the unit is stored, and
+        ''' the next activation takes its sequencer and settings.
+        ''' </summary>
+        Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer)
+            UnitNumber = NewUnit
+        End Sub
+
         'update screen section
 
         Private Sub pnlSeqDiag_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlSeqDiag.Paint
