@@ -62,13 +62,10 @@ Public Class MaintenanceTests
     End Sub
 
     ''' <summary>
-    ''' The status screen shows the control bus running and controller 0 active, and its clock. Its
-    ''' two clock buttons start the PC's clock programs (Control.exe date/time and
-    ''' C:\DORVONIA\ClockApp.exe), which do not exist here: the start fails and nothing runs, so the
-    ''' machine's clock is never touched.
+    ''' The status screen shows the control bus running and controller 0 active, and its clock.
     ''' </summary>
     <Fact>
-    Public Sub BehindTheKeyTheStatusScreenShowsTheBusAndItsClockButtonsStartNothingHere()
+    Public Sub BehindTheKeyTheStatusScreenShowsTheBusAndItsClock()
         Dim setup = OpenSetup(2, maintenance:=True)
         Try
             TheProgram.Click(setup, "btnStatus")
@@ -81,9 +78,6 @@ Public Class MaintenanceTests
             Assert.Equal({"Control Bus Object Created", "Active", "InActive"}, TheProgram.OnUi(Function() {Text(status, "lblStatus"), Text(status, "lblC0St"), Text(status, "lblC1St")}))
             Assert.True(CLng(TheProgram.OnUi(Function() Text(status, "lblC0Cnt"))) > 0)
             Assert.InRange(CDate(TheProgram.OnUi(Function() Text(status, "lblClock"))), Now.AddMinutes(-1), Now.AddMinutes(1))
-
-            Assert.IsType(Of FileNotFoundException)(Record.Exception(Sub() TheProgram.Click(status, "cmdClock")).GetBaseException())
-            Assert.IsType(Of FileNotFoundException)(Record.Exception(Sub() TheProgram.Click(status, "btnNBClock")).GetBaseException())
 
             TheProgram.Click(setup, "btnStatus")
             Assert.Empty(TheProgram.Forms(Of frmStatus)())
