@@ -13,6 +13,9 @@ need=""
 for t in mono:mono-complete xvfb-run:xvfb socat:socat gcc:gcc; do
     command -v "${t%%:*}" >/dev/null 2>&1 || need="$need ${t#*:}"
 done
+# The forms are laid out for Windows' Microsoft Sans Serif; fontconfig would give the wider DejaVu
+# Sans, by which Mono's autoscaling widens every form past the 800-pixel screen.
+[ -e /usr/share/fonts/truetype/liberation/LiberationSans-Regular.ttf ] || need="$need fonts-liberation"
 if [ -n "$need" ]; then
     export DEBIAN_FRONTEND=noninteractive
     apt-get update -q && apt-get install -y -q $need </dev/null || exit 1
@@ -65,6 +68,8 @@ for _ in $(seq 50); do [ -e COM1 ] && [ -e HW ] && break; sleep 0.1; done
 mono "$sim" HW --unit-type "${UNIT_TYPE:-1}" >hardware.log 2>&1 &
 pids="$pids $!"
 
+printf '<?xml version="1.0"?>\n<fontconfig>\n<include ignore_missing="yes">/etc/fonts/fonts.conf</include>\n<alias binding="same"><family>Microsoft Sans Serif</family><prefer><family>Liberation Sans</family></prefer></alias>\n</fontconfig>\n' >fonts.conf
+export FONTCONFIG_FILE=$run/fonts.conf
 export LD_LIBRARY_PATH="$root/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 # What the program asks of the PC itself (screensaver, computer name, reboot) lands on the API
 # stand-in, which records it here.
