@@ -32,7 +32,7 @@ Public Class LoopScreenTests
     End Sub
 
     <Fact>
-    Public Sub ThePadClampsASetpointToTheLoopLimitsAndTakesAGainThatHasNoneAsEntered()
+    Public Sub ThePadClampsASetpointToTheLoopLimitsAndTakesAGainThatHasNoneAsEnteredAndFactorySetRestoresIt()
         TheProgram.Click(Assert.Single(TheProgram.Forms(Of Formcolor)()), "btn2")
         Dim gauge = Assert.Single(TheProgram.Forms(Of frmGauge)())
         Try
@@ -41,6 +41,9 @@ Public Class LoopScreenTests
             Enter(gauge, "txtProportional", "1", "2")
             WaitFor(Function() CSng(TheLoop().PGain) = 12, "a P gain of 12 did not reach the loop as entered")
             Assert.Equal({"50", "12"}, {Saved("Setpoint"), Saved("PGain")})
+            TheProgram.Click(gauge, "cmdFactory")
+            Assert.Equal({30.0F, 2.0F}, TheProgram.OnUi(Function() {CSng(TheLoop().PGain), CSng(TheLoop().IGain)}))
+            Assert.Equal("30", Saved("PGain"))
         Finally
             TheProgram.OnUi(Sub() Module1("ChangePGain", 0, TEMP, 30.0))
             Restore()
