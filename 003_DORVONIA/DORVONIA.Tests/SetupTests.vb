@@ -100,6 +100,37 @@ Public Class SetupTests
     End Sub
 
     ''' <summary>
+    ''' The date and time set on System Settings go to the PC's clock call (the API stand-in only
+    ''' records it); a day the month does not have is refused, shown red, and sets nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub TheDateAndTimeSetOnTheSetupScreenGoToTheClockAndADayPastTheMonthIsRefused()
+        Dim setup = OpenSetup()
+        Try
+            SetTime(setup, 11, "20", "2027", "9", "30")
+            Assert.Contains("SetLocalTime 2027-12-20 09:30:00", File.ReadAllText(TheProgram.StandInLog))
+            SetTime(setup, 3, "31", "2027", "9", "30")
+            Assert.Equal(Drawing.Color.Red, TheProgram.OnUi(Function() setup.Controls.Find("txtDay", True)(0).ForeColor))
+            Assert.DoesNotContain("SetLocalTime 2027-04", File.ReadAllText(TheProgram.StandInLog))
+        Finally
+            TheProgram.Click(TheProgram.MainForm, "btnMain")
+        End Try
+    End Sub
+
+    ''' <summary>Fills the date and time fields of System Settings and presses Set, in one step of the screen.</summary>
+    Private Shared Sub SetTime(ByVal setup As frmTabSetup, ByVal month As Integer, ByVal day As String, ByVal year As String, ByVal hours As String, ByVal minutes As String)
+        TheProgram.OnUi(Sub()
+                            CType(setup.Controls.Find("tabSetup", True)(0), TabControl).SelectedIndex = 2
+                            Combo(setup, "cmbMonth").SelectedIndex = month
+                            setup.Controls.Find("txtDay", True)(0).Text = day
+                            setup.Controls.Find("txtYear", True)(0).Text = year
+                            setup.Controls.Find("txtHours", True)(0).Text = hours
+                            setup.Controls.Find("txtMins", True)(0).Text = minutes
+                            CType(setup.Controls.Find("cmdSetTime", True)(0), Button).PerformClick()
+                        End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The setup screen through the main window's button, once its activation has filled it from
     ''' the unit's settings (the SCADA mode is then chosen).
     ''' </summary>
