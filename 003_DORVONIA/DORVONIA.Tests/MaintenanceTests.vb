@@ -86,6 +86,23 @@ Public Class MaintenanceTests
         End Try
     End Sub
 
+    ''' <summary>The log filter on System Settings sets the event logger's FilterLevel and shows it again.</summary>
+    <Fact>
+    Public Sub BehindTheKeyTheLogFilterSetsTheEventLoggersLevel()
+        Dim logger = CType(Globals("EvLogger"), B310CTRL.clsQUAVOVEXEventLogger)
+        Dim kept = TheProgram.OnUi(Function() logger.FilterLevel)
+        Dim setup = OpenSetup(2, maintenance:=True)
+        Try
+            TheProgram.OnUi(Sub() CType(setup.Controls.Find("cmbLogFilter", True)(0), ComboBox).SelectedIndex = 2)
+            Assert.Equal(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERRORS, TheProgram.OnUi(Function() logger.FilterLevel))
+            TheProgram.OnUi(Sub() CType(setup.Controls.Find("cmbLogFilter", True)(0), ComboBox).SelectedIndex = 5)
+            Assert.Equal(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, TheProgram.OnUi(Function() logger.FilterLevel))
+        Finally
+            TheProgram.OnUi(Sub() logger.FilterLevel = kept)
+            LeaveMaintenance(setup)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub BehindTheKeyClearZeroesTheModulesGoodAndErrorCounts()
         Dim setup = OpenSetup(3, maintenance:=True)
