@@ -27,13 +27,13 @@ Public Class SetupTests
             Assert.Equal(13, reply.Length)
             Assert.Equal({CByte(0), CByte(3), CByte(8)}, reply.Take(3).ToArray())
             Assert.Equal(setpoints, {Float(reply, 3), Float(reply, 7)})
-            ' Temp (loop 1) put in Auto through its enhanced-data register 1536 + 32 + 5 is saved
-            ' in the unit's file.
-            Assert.Equal({0, 6, 6, 37, 0, 1}, Ask({0, 6, 6, 37, 0, 1}, 8).Take(6).Select(Function(b) CInt(b)))
-            Assert.Contains("ControlMode=1", Text(UNIT_CFG).Split({"[01]"}, StringSplitOptions.None)(1).Split("["c)(0))
+            ' pH-1 (loop 3, nothing the stand-in's vessel follows) put in Auto through its
+            ' enhanced-data register 1536 + 3 * 32 + 5 is saved in the unit's file.
+            Assert.Equal({0, 6, 6, 101, 0, 1}, Ask({0, 6, 6, 101, 0, 1}, 8).Take(6).Select(Function(b) CInt(b)))
+            Assert.Contains("ControlMode=1", Text(UNIT_CFG).Split({"[03]"}, StringSplitOptions.None)(1).Split("["c)(0))
         Finally
             TheProgram.OnUi(Sub()
-                                Module1("ChangeControlMode", 0, 1, 0)
+                                Module1("ChangeControlMode", 0, 3, 0)
                                 Combo(setup, "cmbSCADAMode").SelectedIndex = 0
                                 Array.Copy(keptUnits, units, units.Length)
                                 File.WriteAllText(Path.Combine(TheProgram.Work, MAIN_CFG), kept(0))
