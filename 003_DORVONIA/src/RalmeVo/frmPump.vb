@@ -5965,7 +5965,6 @@ Partial Public Class frmPump
         ' current text is passed in as the existing value.
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
-        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM1.Text)
         frmNumberEntry.ShowDialog()
@@ -5979,7 +5978,6 @@ Partial Public Class frmPump
         ' Slot 2 is PumpData(iDisplay + 1).
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay + 1).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
-        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM2.Text)
         frmNumberEntry.ShowDialog()
@@ -5993,7 +5991,6 @@ Partial Public Class frmPump
         ' Slot 3 is PumpData(iDisplay + 2).
         frmNumberEntry.SetUnitLoop(m_UnitNumber, PumpData(iDisplay + 2).LoopNum)
         frmNumberEntry.SetChangeItem(ChangeItems.PWM)
-        frmNumberEntry.SetLimits(1, 60000)
         Dim strHead As String = RM.Rs("PWM")
         frmNumberEntry.SetExistingValue(strHead, txtPWM3.Text)
         frmNumberEntry.ShowDialog()
