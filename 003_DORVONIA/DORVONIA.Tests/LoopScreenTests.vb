@@ -7,8 +7,6 @@ Imports System.Reflection
 ''' changes. Temp is loop 1 (shipped: off, setpoint 37 C, limits 5 to 50, P gain 30).
 ''' </summary>
 Public Class LoopScreenTests
-    ''' <summary>A few bus scans and timer ticks fit well inside this.</summary>
-    Private Const WAIT_S As Integer = 20
     Private Const CFG As String = "D:\Active\CONTROL0.CFG"
     Private Const TEMP As Integer = 1
 
@@ -199,15 +197,6 @@ Public Class LoopScreenTests
     Private Shared Function Buttons(ByVal parent As Control) As IEnumerable(Of Button)
         Return parent.Controls.OfType(Of Button)().Concat(parent.Controls.Cast(Of Control)().SelectMany(AddressOf Buttons))
     End Function
-
-    ''' <summary>Polls a condition on the program's thread until it holds.</summary>
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal failure As String)
-        Dim until = Now.AddSeconds(WAIT_S)
-        Do Until TheProgram.OnUi(condition)
-            Assert.True(Now < until, failure)
-            Thread.Sleep(250)
-        Loop
-    End Sub
 
     Private Shared Function TheLoop() As Object
         Return Globals("goLoops").GetValue(0, TEMP)

@@ -78,17 +78,7 @@ Public Class MainWindowTests
 
     ''' <summary>A Modbus RTU request: address, function, register, value or count, CRC-16 low byte first.</summary>
     Private Shared Function Frame(ByVal address As Integer, ByVal func As Integer, ByVal register As Integer, ByVal value As Integer) As Byte()
-        Dim msg As New List(Of Byte) From {CByte(address), CByte(func), CByte(register \ 256), CByte(register Mod 256), CByte(value \ 256), CByte(value Mod 256)}
-        Dim crc = &HFFFF
-        For Each b In msg
-            crc = crc Xor b
-            For i = 1 To 8
-                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
-        msg.Add(CByte(crc And &HFF))
-        msg.Add(CByte(crc >> 8))
-        Return msg.ToArray()
+        Return RtuFrame(CByte(address), CByte(func), CByte(register \ 256), CByte(register Mod 256), CByte(value \ 256), CByte(value Mod 256))
     End Function
 
     ''' <summary>Hands a request to the SCADA port off the program's thread, as its link threads do, and returns the reply.</summary>

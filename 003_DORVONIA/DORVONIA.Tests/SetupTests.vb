@@ -168,14 +168,7 @@ Public Class SetupTests
     ''' once the socket listens; the reply as far as it came within the wait.
     ''' </summary>
     Private Shared Function Ask(ByVal request() As Byte, Optional ByVal length As Integer = 13) As Byte()
-        Dim crc = &HFFFF
-        For Each b In request
-            crc = crc Xor b
-            For i = 1 To 8
-                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
-        Dim frame = request.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()
+        Dim frame = RtuFrame(request)
         Dim until = Now.AddSeconds(WAIT_S)
         Using client As New Net.Sockets.TcpClient()
             Do

@@ -28,7 +28,7 @@ Public Class SterilizeTests
         Dim growth = TheProgram.OnUi(Function() CSng(CType(Globals("goLoops"), Array).GetValue(0, 1).SetPoint))
         ' The vessel reads 40 C warmer than the stand-in makes it, until the test cools it.
         TheProgram.SetTempOffset(40)
-        WaitFor(Function() TheProgram.MainForm.Controls.Find("btnSteril", True)(0).Enabled, "Sterilize button")
+        WaitFor(Function() TheProgram.MainForm.Controls.Find("btnSteril", True)(0).Enabled, "Sterilize button", WAIT_S)
         TheProgram.Click(TheProgram.MainForm, "btnSteril")
         Try
             Dim ster = Screen("frmSterilize", "txtGrowthSP")
@@ -42,15 +42,15 @@ Public Class SterilizeTests
             TheProgram.Click(ster, "cmdStart")
             ' Drain opens TY-5B (Digital I/O channel 14) and keeps the heater (TCV-5L,M, Base Power
             ' channel 2) off, counting down its minute on the screen.
-            WaitFor(Function() CInt(seq.CurrentPhase) = 2 AndAlso Pct(ctl, 4, TY5B) = 100 AndAlso Pct(ctl, 0, HEATER) = 0 AndAlso ster.Controls.Find("lblPhTime", True)(0).Text Like "00:[0-5]#", "Drain")
+            WaitFor(Function() CInt(seq.CurrentPhase) = 2 AndAlso Pct(ctl, 4, TY5B) = 100 AndAlso Pct(ctl, 0, HEATER) = 0 AndAlso ster.Controls.Find("lblPhTime", True)(0).Text Like "00:[0-5]#", "Drain", WAIT_S)
             TheProgram.Click(ster, "cmdAbort")
             ' Stopped: Cool A opens TY-5K (channel 13) and holds while the vessel is warmer than the
             ' Cool B temperature, then Cool B follows once it is colder.
             Assert.Equal(6, TheProgram.OnUi(Function() CInt(seq.CurrentPhase)))
-            WaitFor(Function() Pct(ctl, 4, TY5K) = 100, "Cool A")
+            WaitFor(Function() Pct(ctl, 4, TY5K) = 100, "Cool A", WAIT_S)
             Assert.Equal(6, TheProgram.OnUi(Function() CInt(seq.CurrentPhase)))
             TheProgram.SetTempOffset(-40)
-            WaitFor(Function() CInt(seq.CurrentPhase) = 7, "Cool B once the vessel is below the Cool B temperature")
+            WaitFor(Function() CInt(seq.CurrentPhase) = 7, "Cool B once the vessel is below the Cool B temperature", WAIT_S)
             TheProgram.NoBox()
         Finally
             TheProgram.SetTempOffset(0)
@@ -81,7 +81,7 @@ Public Class SterilizeTests
                             CType(Globals("ControllerStatus"), Array).SetValue(0, 0)
                         End Sub)
         Try
-            WaitFor(Function() Globals("gobjPHoldSeq") IsNot Nothing, "the pressure-hold sequencer")
+            WaitFor(Function() Globals("gobjPHoldSeq") IsNot Nothing, "the pressure-hold sequencer", WAIT_S)
             Dim hold = Globals("gobjPHoldSeq")
             TheProgram.Click(main, "btnSteril")
             Screen("frmSterilize", "txtGrowthSP")
@@ -95,10 +95,10 @@ Public Class SterilizeTests
             Assert.Same(hold, CType(Globals("objController"), Array).GetValue(0).PHoldCtrlr)
             ' The screen follows the phase, and the main window's button, now "Sterilize", is off
             ' while the hold runs.
-            WaitFor(Function() list.SelectedIndex = 1 AndAlso Not main.Controls.Find("btnSteril", True)(0).Enabled, "Pressurize shown, sterilize locked out")
+            WaitFor(Function() list.SelectedIndex = 1 AndAlso Not main.Controls.Find("btnSteril", True)(0).Enabled, "Pressurize shown, sterilize locked out", WAIT_S)
             TheProgram.Click(pres, "cmdAbort")
             Assert.Equal(4, TheProgram.OnUi(Function() CInt(hold.CurrentPhase)))
-            WaitFor(Function() list.SelectedIndex = 3, "Vent shown")
+            WaitFor(Function() list.SelectedIndex = 3, "Vent shown", WAIT_S)
             TheProgram.NoBox()
         Finally
             TheProgram.OnUi(Sub()
@@ -112,7 +112,7 @@ Public Class SterilizeTests
                             End Sub)
             TheProgram.Click(main, "btnMain")
             ' The main window's next tick gives the Sterilize button back.
-            WaitFor(Function() main.Controls.Find("btnSteril", True)(0).Enabled, "Sterilize button")
+            WaitFor(Function() main.Controls.Find("btnSteril", True)(0).Enabled, "Sterilize button", WAIT_S)
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Public Class SterilizeTests
         WaitFor(Function()
                     found = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = name AndAlso f.Visible)
                     Return found IsNot Nothing AndAlso found.Controls.Find(filled, True)(0).Text <> ""
-                End Function, name)
+                End Function, name, WAIT_S)
         Return found
     End Function
 
@@ -137,16 +137,6 @@ Public Class SterilizeTests
                             Next
                         End Sub)
         ModalSteps.Done(tap)
-    End Sub
-
-    ''' <summary>Polls a condition on the program's thread until it holds.</summary>
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal what As String)
-        Dim until = Now.AddSeconds(WAIT_S)
-        Do Until TheProgram.OnUi(condition)
-            TheProgram.NoBox()
-            Assert.True(Now < until, "no " & what & " in " & WAIT_S & " s")
-            Thread.Sleep(250)
-        Loop
     End Sub
 
     ''' <summary>On-time of a module's SPWM channel in percent of its period.</summary>

@@ -233,6 +233,27 @@ Friend Module TheProgram
         Return dir
     End Function
 
+    ''' <summary>Polls a condition on the program's thread until it holds; fails with the text after the wait.</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal failure As String, Optional ByVal seconds As Integer = 20)
+        Dim until = Now.AddSeconds(seconds)
+        Do Until OnUi(condition)
+            Assert.True(Now < until, failure & " (waited " & seconds & " s)")
+            Thread.Sleep(250)
+        Loop
+    End Sub
+
+    ''' <summary>A Modbus RTU frame: the bytes and their CRC-16, low byte first.</summary>
+    Public Function RtuFrame(ByVal ParamArray bytes() As Byte) As Byte()
+        Dim crc = &HFFFF
+        For Each b In bytes
+            crc = crc Xor b
+            For i = 1 To 8
+                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
+            Next
+        Next
+        Return bytes.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()
+    End Function
+
     ''' <summary>A variable of the program's Globals module, which is Friend.</summary>
     Public Function Globals(ByVal name As String) As Object
         Return GlobalField(name).GetValue(Nothing)

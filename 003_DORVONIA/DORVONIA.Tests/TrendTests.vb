@@ -8,8 +8,6 @@ Imports System.Reflection
 ''' and the logger's ring of samples. Shipped pens: Agit, Temp (loop 1, 0 to 100, 30 s), pH-1, DO-1.
 ''' </summary>
 Public Class TrendTests
-    ''' <summary>A few logger ticks (5 s) and timer ticks fit well inside this.</summary>
-    Private Const WAIT_S As Integer = 20
     Private Const TEMP As Integer = 1
 
     <Fact>
@@ -215,18 +213,12 @@ Public Class TrendTests
     Public Sub TheRingHoldsTheLast8640SamplesByAgeAndStoresOncePerInterval()
         Dim lp As B310CTRL.clsB310Loop = Nothing
         Dim ring = NewRing(lp)
-        For i = 1 To 8643
-            SetValue(lp, i)
-            ring.LogData()
-        Next
+        Log(ring, lp, 8643)
         ' 5 s apart: the last 5 s ago, the fifth 8639 samples back; the first four are overwritten.
         Assert.Equal({"8643.0", "8642.0", "5.0", "No Data"}, {ring.GetLoggerData(5), ring.GetLoggerData(14), ring.GetLoggerData(8639 * 5), ring.GetLoggerData(8640 * 5)})
         ring.ResetDataArray()
         ring.LogInterval = 15
-        For i = 1 To 3
-            SetValue(lp, i)
-            ring.LogData()
-        Next
+        Log(ring, lp, 3)
         Assert.Equal({"3.0", "No Data", "15"}, {ring.GetLoggerData(15), ring.GetLoggerData(30), CStr(ring.LoggedTime)})
     End Sub
 
@@ -234,10 +226,7 @@ Public Class TrendTests
     Public Sub ARateChangeKeepsEachSampleAtItsAgeAndTheNewestNearest()
         Dim lp As B310CTRL.clsB310Loop = Nothing
         Dim ring = NewRing(lp)
-        For i = 1 To 8643
-            SetValue(lp, i)
-            ring.LogData()
-        Next
+        Log(ring, lp, 8643)
         ring.LogInterval = 10
         ' 10 and 30 s back as before; the oldest, 43200 s back, is the last the ring still holds.
         Assert.Equal({"8642.0", "8638.0", "4.0", "No Data"}, {ring.GetLoggerData(10), ring.GetLoggerData(30), ring.GetLoggerData(43200), ring.GetLoggerData(43210)})
@@ -257,6 +246,14 @@ Public Class TrendTests
         ring.LoopNumber = TEMP
         Return ring
     End Function
+
+    ''' <summary>Logs the values 1, 2, ... count, one a logging pass.</summary>
+    Private Shared Sub Log(ByVal ring As Object, ByVal lp As B310CTRL.clsB310Loop, ByVal count As Integer)
+        For i = 1 To count
+            SetValue(lp, i)
+            ring.LogData()
+        Next
+    End Sub
 
     Private Shared Sub SetValue(ByVal lp As B310CTRL.clsB310Loop, ByVal value As Single)
         LoopField("mfFilterValue").SetValue(lp, value)
@@ -304,14 +301,6 @@ Public Class TrendTests
     ''' <summary>A mouse release on the graph, as a tap there gives.</summary>
     Private Shared Sub MouseUp(ByVal graph As Control, ByVal x As Integer, ByVal y As Integer)
         GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(graph, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal failure As String, Optional ByVal seconds As Integer = WAIT_S)
-        Dim until = Now.AddSeconds(seconds)
-        Do Until TheProgram.OnUi(condition)
-            Assert.True(Now < until, failure)
-            Thread.Sleep(250)
-        Loop
     End Sub
 
     Private Shared Function Logger() As clsDataLogger
