@@ -86,20 +86,4 @@ Friend Class clsModbusDevice
                                                  CByte(maiRegs(iReg) And &HFF), CByte(maiRegs(iReg) >> 8)}, 0)
     End Function
 
-    ''' <summary>CRC-16 Modbus (start 0xFFFF, reflected polynomial 0xA001) over the first iLen bytes.</summary>
-    Private Shared Function Crc16(ByVal abData() As Byte, ByVal iLen As Integer) As Integer
-        Dim iCrc As Integer = &HFFFF
-        For i As Integer = 0 To iLen - 1
-            iCrc = iCrc Xor abData(i)
-            For iBit As Integer = 1 To 8
-                If (iCrc And 1) <> 0 Then
-                    iCrc = (iCrc >> 1) Xor &HA001
-                Else
-                    iCrc = iCrc >> 1
-                End If
-            Next
-        Next
-        Return iCrc
-    End Function
-
 End Class
