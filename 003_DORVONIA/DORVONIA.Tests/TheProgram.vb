@@ -20,6 +20,19 @@
 ' buttons, e.g. Click(MainForm, "btnPumps"), and leave the program as you found it (back with
 ' Click(MainForm, "btnMain"), temperature offset 0) so the next test starts from the summary.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("DORVONIA.Tests.StartTestsFirst", "DORVONIA.Tests")>
+
+''' <summary>
+''' StartTests looks at the program as it starts (the stand-in's vessel at ambient, which a loop
+''' test that heats leaves warmer for minutes), so it runs first; the rest in the order of their ids.
+''' </summary>
+Public Class StartTestsFirst
+    Implements ITestCollectionOrderer
+
+    Public Function OrderTestCollections(ByVal testCollections As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return testCollections.OrderBy(Function(c) Not c.DisplayName.EndsWith(".StartTests")).ThenBy(Function(c) c.UniqueID)
+    End Function
+End Class
 
 Friend Module TheProgram
     ''' <summary>Bus scans (5 s each) and the start-up checks fit well inside this.</summary>
