@@ -5173,10 +5173,14 @@ Partial Module Module1
     End Sub
 
     'The main form is fixed at 800 x 600; its screens sit between the top panels (to y = 78)
-    'and the button bar (from y = 518), and its dialogs are centred on it.
+    'and the button bar (from y = 518), and its dialogs are centred on it. A title bar drawn on a
+    'screen anyway (Mono does on MDI children with no ControlBox and no text) goes up behind the top
+    'panels once the screen opens, and the form grows by it, so its client area keeps its size.
     Public Sub PositionScreen(ByVal frm As Form)
+        Dim iBar As Integer = (frm.Height - frm.ClientSize.Height) - (frm.Width - frm.ClientSize.Width)
         frm.StartPosition = FormStartPosition.Manual
-        frm.Location = New Point(2, 78)
+        frm.SetBounds(2, 78 - iBar, frm.Width, frm.Height + iBar)
+        If Not frm.IsHandleCreated Then AddHandler frm.Load, Sub() PositionScreen(frm)
     End Sub
 
     Public Sub PositionDialog(ByVal frm As Form)
