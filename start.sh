@@ -47,6 +47,8 @@ seed() { [ -e "D:\\Active\\$2" ] || cp "C:\\DORVONIA\\Locked\\$1" "D:\\Active\\$
 seed DORVONIA.DEF DORVONIA.CFG
 seed BF610CONTROL.DEF CONTROL0.CFG
 if [ "${UNIT_TYPE:-1}" = 2 ]; then seed BF510SterSeq.DEF 510STERCFG0.XML; else seed BF610SterSeq.DEF 610STERCFG0.XML; fi
+# The installed PC's touch screen is calibrated: the marker the program writes after calibrating.
+[ -e "D:\\Active\\TSCalDone.txt" ] || printf 'TouchScreen has been calibrated.' >"D:\\Active\\TSCalDone.txt"
 # The PC's registry (Mono keeps it in files): Windows' own DevicePath key, with the Edgeport
 # drivers' folder the program adds to it on first start.
 export MONO_REGISTRY_PATH=$run/registry
@@ -58,6 +60,16 @@ fi
 # Stand-in for the PC's RdEPName.bat, which the program runs to list the Edgeport USB serial
 # device into D:\ACTIVE\EPConfig.txt: there is none here, so nothing to remap.
 printf '#!/bin/sh\n: >%s\n' "'D:\\ACTIVE\\EPConfig.txt'" >RdEPName.bat && chmod +x RdEPName.bat
+# Stand-ins for the PC's own programs that the program starts (volume control, the clocks of the
+# status screen, the utility that Exit opens): each records its call in standin.log and ends. Mono's
+# Shell wants a program named by a Windows path under that name, and starts it from the path with
+# its backslashes as folders.
+for p in sndvol32.exe Control.exe 'C:\DORVONIA\ClockApp.exe' 'C:\DORVONIA\QUAVOVEXUtility.exe'; do
+    f=${p//\\//}
+    mkdir -p "$(dirname "$f")"
+    printf '#!/bin/sh\nprintf "%%s %%s\\n" "${0##*/}" "$*" >>"$STANDIN_LOG"\n' >"$f" && chmod +x "$f"
+    [ "$f" = "$p" ] || ln -sf "$f" "$p"
+done
 
 rm -f COM1 HW
 socat -d -d pty,raw,echo=0,link=COM1 pty,raw,echo=0,link=HW 2>socat.log &

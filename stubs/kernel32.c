@@ -17,15 +17,16 @@
  *   with the COMMTIMEOUTS in force when ReadFile was called.  Writes finish inside
  *   WriteFile (bounded by the write timeouts) and signal the event at once.
  *
- * DORVONIA's calls answer as a PC without EWF (no protected volume) and without GPIO
- * (SusiDllInit succeeds, SusiIOAvailable is false).  They never touch this machine:
+ * DORVONIA's calls answer as the vessel's PC, whose C: the Enhanced Write Filter protects
+ * (enabled; open, commit and close succeed), without GPIO (SusiDllInit succeeds,
+ * SusiIOAvailable is false).  They never touch this machine:
  * - GetDriveType: no root dir unless the path (e.g. the folder "E:\" in the working
  *   folder) is a directory; removable when it lies under /media or /run/media or on a
  *   block device that sysfs calls removable; fixed otherwise.
  * - GetComputerName: the name held here, at first $COMPUTERNAME or else this machine's
  *   host name (as a NetBIOS name); SetComputerName only replaces the name held here.
- * - The reboot (ExitWindowsEx, once the token holds SeShutdownPrivilege), computer name,
- *   screensaver (SystemParametersInfo, kept here) and sound calls are only recorded:
+ * - The reboot (ExitWindowsEx, once the token holds SeShutdownPrivilege), EWF commit,
+ *   computer name, screensaver (SystemParametersInfo, kept here) and sound calls are only recorded:
  *   one line each, appended to the file $STANDIN_LOG, or to stderr when it is unset.
  */
 #define _GNU_SOURCE
@@ -43,6 +44,7 @@
 #include <strings.h>
 #include <sys/file.h>
 #include <sys/ioctl.h>
+#include <sys/mman.h>
 #include <sys/stat.h>
 #include <sys/sysmacros.h>
 #include <termios.h>
@@ -1152,17 +1154,45 @@ int auxSetVolume(int device, int volume)
     return 0;
 }
 
-/* ---- DORVONIA: Enhanced Write Filter (ewfapi.dll); this PC has no protected volume ---- */
+/* ---- DORVONIA: Enhanced Write Filter (ewfapi.dll); C: is the PC's protected volume ---- */
+#define EWF_HANDLE 0x3F000000 /* below the event handles, above any fd */
+static int ewf_handle(int h) { return h == EWF_HANDLE ? 1 : fail(ERROR_INVALID_HANDLE); }
+/* volume: UTF-16 "\\.\C:" */
 int EwfMgrOpenProtected(const uint16_t *volume)
 {
-    (void)volume;
-    last_error = ERROR_FILE_NOT_FOUND;
-    return -1; /* INVALID_HANDLE_VALUE */
+    static const char c[] = "\\\\.\\C:";
+    for (int i = 0; i < (int)sizeof c; i++)
+        if (!volume || volume[i] > 127 || tolower(volume[i]) != tolower((unsigned char)c[i])) {
+            last_error = ERROR_FILE_NOT_FOUND;
+            return -1; /* INVALID_HANDLE_VALUE */
+        }
+    last_error = 0;
+    return EWF_HANDLE;
 }
-void *EwfMgrGetProtectedVolumeConfig(int h) { (void)h; last_error = ERROR_INVALID_HANDLE; return NULL; }
-int EwfMgrCommit(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
-int EwfMgrEnable(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
-int EwfMgrClose(int h) { (void)h; return fail(ERROR_INVALID_HANDLE); }
+/* EWF_VOLUME_CONFIG begins with Type (EWF_RAM 1) and State (EWF_ENABLED 0).  It lies in the low
+   2 GB, as on the 32-bit PC, since the program reads the pointer with IntPtr.ToInt32. */
+void *EwfMgrGetProtectedVolumeConfig(int h)
+{
+    static int32_t *cfg;
+    if (!ewf_handle(h)) return NULL;
+    if (!cfg) {
+        void *p = mmap(NULL, 4096, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+        if (p == MAP_FAILED) { last_error = ERROR_NOT_ENOUGH_MEMORY; return NULL; }
+        cfg = p;
+        cfg[0] = 1;
+    }
+    last_error = 0;
+    return cfg;
+}
+int EwfMgrCommit(int h)
+{
+    if (!ewf_handle(h)) return 0;
+    note("EwfMgrCommit C:");
+    last_error = 0;
+    return 1;
+}
+int EwfMgrEnable(int h) { if (!ewf_handle(h)) return 0; last_error = 0; return 1; }
+int EwfMgrClose(int h) { if (!ewf_handle(h)) return 0; last_error = 0; return 1; }
 
 /* ---- DORVONIA: SUSI GPIO (Susi.dll); the library loads, this PC has no GPIO ---- */
 int SusiDllInit(void) { return 1; }

@@ -209,8 +209,8 @@ Friend Module TheProgram
 
     ''' <summary>
     ''' The working folder as start.sh lays it out: the shipped files and the built screen strings
-    ''' under their Windows names (C:\DORVONIA\...), D:\Active with the installed settings, the PC's
-    ''' registry key and the stand-in for the Edgeport listing.
+    ''' under their Windows names (C:\DORVONIA\...), D:\Active with the installed settings and the
+    ''' touch-screen calibration marker, the PC's registry key and the stand-in for the Edgeport listing.
     ''' </summary>
     Private Sub LayOut(ByVal root As String, ByVal work As String)
         Directory.CreateDirectory(Path.Combine(work, "D:\Active\"))
@@ -224,6 +224,7 @@ Friend Module TheProgram
             Dim name = seed.Split(" "c)
             File.Copy(Path.Combine(work, "C:\DORVONIA\Locked\" & name(0)), Path.Combine(work, "D:\Active\" & name(1)))
         Next
+        File.WriteAllText(Path.Combine(work, "D:\Active\TSCalDone.txt"), "TouchScreen has been calibrated.")
         Dim key = Path.Combine(work, "registry", "LocalMachine", "software", "microsoft", "windows", "currentversion")
         Directory.CreateDirectory(key)
         File.WriteAllText(Path.Combine(key, "values.xml"), "<values>" & vbLf & "<value name=""DevicePath"" type=""expand"">%SystemRoot%\inf;&quot;C:\Edgeport Drivers&quot;</value>" & vbLf & "</values>" & vbLf)
