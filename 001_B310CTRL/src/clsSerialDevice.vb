@@ -1536,13 +1536,13 @@ Public Class clsSerialDevice
             lDataType = 2
             lValue = CInt(mfCmdValue)
             ' The value is split into 16-bit words: 70000 gives a low word of 4464 (&H1170) and a
-            ' high word of 1.
-            iValue(0) = lValue Mod 65536
-            iValue(1) = lValue \ 65536
+            ' high word of 1; -1 gives two words of &HFFFF.
+            iValue(0) = BitConverter.ToInt16(BitConverter.GetBytes(lValue), 0)
+            iValue(1) = BitConverter.ToInt16(BitConverter.GetBytes(lValue), 2)
         Else
             lDataType = 1
             lValue = CInt(mfCmdValue)
-            iValue(0) = lValue Mod 65536
+            iValue(0) = BitConverter.ToInt16(BitConverter.GetBytes(lValue), 0)
         End If
 
         ' The last index is 7 + 2 × registers + 1: 13 bytes for two registers, 11 for one.
@@ -1557,19 +1557,20 @@ Public Class clsSerialDevice
         bTemp(5) = lDataType 'register count
         bTemp(6) = lDataType * 2 'byte count
         If lDataType = 2 Then         'load CMD value
-            ' The high word goes first, so 1.0 is sent as 3F 80 00 00.
-            bTemp(7) = iValue(1) \ 256
-            bTemp(8) = iValue(1) Mod 256
-            bTemp(9) = iValue(0) \ 256
-            bTemp(10) = iValue(0) Mod 256
+            ' The high word goes first, so 1.0 is sent as 3F 80 00 00. The words are taken unsigned:
+            ' 66.25 is sent as 42 84 80 00.
+            bTemp(7) = (iValue(1) And &HFFFF) \ 256
+            bTemp(8) = iValue(1) And &HFF
+            bTemp(9) = (iValue(0) And &HFFFF) \ 256
+            bTemp(10) = iValue(0) And &HFF
             'Calculate and add CRC
             CalcCRC16(bTemp, 11, bCRC)
             'Attach the CRC on the end
             bTemp(11) = bCRC(0)
             bTemp(12) = bCRC(1)
         Else
-            bTemp(7) = iValue(0) \ 256
-            bTemp(8) = iValue(0) Mod 256
+            bTemp(7) = (iValue(0) And &HFFFF) \ 256
+            bTemp(8) = iValue(0) And &HFF
             'Calculate and add CRC
             CalcCRC16(bTemp, 9, bCRC)
             'Attach the CRC on the end

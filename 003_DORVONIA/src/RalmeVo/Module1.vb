@@ -5099,6 +5099,8 @@ Partial Module Module1
                 Else
                     .AssignAuxOutDev(iMod, CInt(GetString(sLoopData, "AuxOutputDevice")), CInt(GetString(sLoopData, "AuxOutType")))
                 End If
+                ' A serial loop's COM port is its PWM period, which its device driver opens with the file.
+                .PWMPeriod = CInt(GetString(sLoopData, "PWMPeriod"))
                 If Not IsNumeric(sData) Then .SerialConfigFile = sData
 
                 .OutputAction = CInt(GetString(sLoopData, "OutputAction"))
@@ -5120,7 +5122,6 @@ Partial Module Module1
                 .AgitBoostStart = CSng(GetString(sLoopData, "AgitBoostStart"))
                 .AgitBoostInc = CSng(GetString(sLoopData, "AgitBoostInc"))
                 .mAmp0To20 = (CInt(GetString(sLoopData, "mAmp0To20")) = 1)
-                .PWMPeriod = CInt(GetString(sLoopData, "PWMPeriod"))
                 .DecimalPlaces = CInt(GetString(sLoopData, "DecimalPlaces"))
                 .Sensitivity = CSng(GetString(sLoopData, "Sensitivity"))
                 .EnableCalibration = (CInt(GetString(sLoopData, "EnableCalibration")) > 0)
