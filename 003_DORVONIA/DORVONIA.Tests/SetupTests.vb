@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The setup screen in the one running program: the SCADA mode chosen there opens the Modbus socket
 ''' a master on 127.0.0.1 reads the loops through; and the rules beneath, a recipe in D:\RECIPES
-''' listed by its name and loaded as the unit's configuration, and the language saved and shown
-''' again.
+''' listed by its name and loaded as the unit's configuration, the language saved and shown
+''' again, and the backup to the USB stick.
 ''' </summary>
 Public Class SetupTests
     ''' <summary>The screen's filling, a recipe load and the socket's start take well inside this.</summary>
@@ -113,6 +113,37 @@ Public Class SetupTests
             Assert.Equal(Drawing.Color.Red, TheProgram.OnUi(Function() setup.Controls.Find("txtDay", True)(0).ForeColor))
             Assert.DoesNotContain("SetLocalTime 2027-04", File.ReadAllText(TheProgram.StandInLog))
         Finally
+            TheProgram.Click(TheProgram.MainForm, "btnMain")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Backup with its three sets ticked puts the recipes, the active configuration and the
+    ''' C:\DORVONIA tree (its subfolders as folders) on the USB stick, and closes its progress box.
+    ''' </summary>
+    <Fact>
+    Public Sub BackupPutsTheTickedSetsOnTheUsbStick()
+        File.WriteAllText(Path.Combine(TheProgram.Work, "D:\RECIPES\BACKUP.rcp"), Text(UNIT_CFG))
+        Dim progress = TheProgram.Forms(Of frmProgress)().Length
+        Dim setup = OpenSetup()
+        Try
+            TheProgram.OnUi(Sub()
+                                CType(setup.Controls.Find("tabSetup", True)(0), TabControl).SelectedIndex = 2
+                                For Each box In {"chkRecipes", "chkConfig", "chkBkupAll"}
+                                    CType(setup.Controls.Find(box, True)(0), CheckBox).Checked = True
+                                Next
+                            End Sub)
+            TheProgram.Click(setup, "cmdBkSav")
+            TheProgram.NoBox()
+            Assert.Equal(Text(UNIT_CFG), File.ReadAllText(STICK & "ACTIVECFG/CONTROL0.CFG"))
+            Assert.Equal(Text(UNIT_CFG), File.ReadAllText(STICK & "RECIPES/BACKUP.rcp"))
+            Assert.Equal(Text("C:\DORVONIA\Locked\DORVONIA.DEF"), File.ReadAllText(STICK & "NBSCTLDIR/Locked/DORVONIA.DEF"))
+            Assert.Equal(progress, TheProgram.Forms(Of frmProgress)().Length)
+        Finally
+            File.Delete(Path.Combine(TheProgram.Work, "D:\RECIPES\BACKUP.rcp"))
+            For Each folder In Directory.GetDirectories(STICK)
+                Directory.Delete(folder, True)
+            Next
             TheProgram.Click(TheProgram.MainForm, "btnMain")
         End Try
     End Sub

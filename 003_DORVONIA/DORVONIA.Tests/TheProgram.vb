@@ -35,6 +35,8 @@ Public Class StartTestsFirst
 End Class
 
 Friend Module TheProgram
+    ''' <summary>The USB stick .ci/run mounts in the tests' own mount namespace, as Mono names the drive.</summary>
+    Public Const STICK As String = "/media/usb/"
     ''' <summary>Bus scans (5 s each) and the start-up checks fit well inside this.</summary>
     Private Const START_S As Integer = 120
     ''' <summary>Longest a piece of code run on the UI thread may take.</summary>

@@ -99,20 +99,17 @@ Public Class TrendTests
     <Fact>
     Public Sub ExportWritesTheLoggedPensToTheTrendDataFileAndCopiesItToTheChosenDrive()
         Dim trend = OpenTrend()
-        Dim stick = Path.Combine(TheProgram.Work, "stick") & "/"
         Dim progress = TheProgram.Forms(Of frmProgress)()
-        Directory.CreateDirectory(stick)
         Try
             WaitFor(Function() Logger().GetLoggedTime(0, TEMP) >= 30, "Temp has no history to export", 60)
             Dim press = ModalSteps.Press(trend, "cmdExport")
             Dim dialog = ModalSteps.Opened(Of frmFile)()
             TheProgram.OnUi(
                 Sub()
-                    ' No removable drive is mounted where the tests run: the stick's folder is
-                    ' listed as the PC lists E:\, and the name typed.
+                    ' The stick, listed with its separator at the end as the PC lists E:\, and
+                    ' the name typed.
                     Dim drives = CType(dialog.Controls.Find("lstDrives", True)(0), ListBox)
-                    drives.Items.Add(stick)
-                    drives.SelectedIndex = 0
+                    drives.SelectedIndex = drives.Items.IndexOf(STICK)
                     dialog.Controls.Find("txtFilename", True)(0).Text = "run1"
                     Button(dialog, "cmdOK").PerformClick()
                 End Sub)
@@ -122,7 +119,7 @@ Public Class TrendTests
             Assert.Equal("Time|Agit|Time|Temp|Time|pH-1|Time|DO-1|", data(2).Replace(vbTab, "|"))
             Assert.Equal("Smpl Rate|30|Smpl Rate|30|Smpl Rate|30|Smpl Rate|30|", data(3).Replace(vbTab, "|"))
             Assert.Contains(data.Skip(4), Function(row) IsNumeric(row.Split(CChar(vbTab))(3)))
-            Assert.Equal(data, File.ReadAllLines(stick & "run1.xls"))
+            Assert.Equal(data, File.ReadAllLines(STICK & "run1.xls"))
         Finally
             ' The export only hides its progress window.
             TheProgram.OnUi(
@@ -131,7 +128,7 @@ Public Class TrendTests
                         f.Close()
                     Next
                 End Sub)
-            Directory.Delete(stick, True)
+            File.Delete(STICK & "run1.xls")
             Leave()
         End Try
     End Sub

@@ -2633,10 +2633,21 @@ Partial Public Class frmTabSetup
         Dim lop As Integer
         Dim sRightPart As String
 
-        sFileList = GetFiles(sSourcePath)
+        If Path.DirectorySeparatorChar = "\"c Then
+            sFileList = GetFiles(sSourcePath)
+            sDirList = GetDirectories(sSourcePath)
+        Else
+            ' Under Mono the program's folders are files of the working folder named by their whole
+            ' Windows path, those of subfolders too (README): listed by that name, as Dir$ lists the
+            ' recipes, and copied with backslashes as folders of the destination.
+            sFileList = Array.ConvertAll(GetFiles(".", sSourcePath & "*"), Function(f) f.Substring(2))
+            sDirList = New String() {}
+            sDestPath = sDestPath.Replace("\"c, Path.DirectorySeparatorChar)
+        End If
         If sFileList.GetLength(0) > 0 Then
             For lop = 0 To sFileList.GetUpperBound(0)
-                sRightPart = Strings.Right(sFileList(lop), Len(sFileList(lop)) - Len(sSourcePath))
+                sRightPart = Strings.Right(sFileList(lop), Len(sFileList(lop)) - Len(sSourcePath)).Replace("\"c, Path.DirectorySeparatorChar)
+                CreateDirectory(Path.GetDirectoryName(sDestPath & sRightPart))
                 If File.Exists(sDestPath & sRightPart) Then File.Delete(sDestPath & sRightPart)
                 If Not frmWait Is Nothing Then
                     If frmWait.pbProgress.Value < 19 Then
@@ -2647,7 +2658,6 @@ Partial Public Class frmTabSetup
                 FileCopy(sFileList(lop), sDestPath & sRightPart)
             Next
         End If
-        sDirList = GetDirectories(sSourcePath)
         If sDirList.GetLength(0) > 0 Then
             For lop = 0 To sDirList.GetUpperBound(0)
                 sRightPart = Strings.Right(sDirList(lop), Len(sDirList(lop)) - Len(sSourcePath)) & "\"
@@ -2668,6 +2678,8 @@ Partial Public Class frmTabSetup
             cmdUpdate.Enabled = False               'prepare update command button
             sDrives = System.IO.Directory.GetLogicalDrives() 'load up drives on this machine
             For Each sDrive In sDrives              'cycle through the drives - see if it's a USB
+                ' Mono names a drive without the separator at its end (/media/usb0), Windows with it (E:\).
+                If Not sDrive.EndsWith(Path.DirectorySeparatorChar) Then sDrive &= Path.DirectorySeparatorChar
                 If GetDriveType(sDrive) = 2 Then 'probably USB hard drive
                     If sDrive <> "C:\" And sDrive <> "D:\" And sDrive <> "A:\" Then FillUpdateFilesList(sDrive)
                 End If
@@ -2722,6 +2734,8 @@ Partial Public Class frmTabSetup
             Dim yesfiletransfered As Boolean = False
             alllogicalnames = System.IO.Directory.GetLogicalDrives
             For Each nameofdevice In alllogicalnames
+                ' Mono names a drive without the separator at its end (/media/usb0), Windows with it (E:\).
+                If Not nameofdevice.EndsWith(Path.DirectorySeparatorChar) Then nameofdevice &= Path.DirectorySeparatorChar
                 ' GetDriveType returns 2 for a removable drive. "And" does not short-circuit, so
                 ' every test on this line runs for every logical drive.
                 If GetDriveType(nameofdevice) = 2 And nameofdevice <> "C:\" And nameofdevice <> "D:\" And nameofdevice <> "A:\" Then
