@@ -5184,6 +5184,12 @@ Partial Module Module1
         If Not frm.IsHandleCreated Then AddHandler frm.Load, Sub() PositionScreen(frm)
     End Sub
 
+    'The drives' roots as Windows names them (E:\): Mono names a drive without the separator at its
+    'end (/media/usb0).
+    Public Function LogicalDrives() As String()
+        Return Array.ConvertAll(Directory.GetLogicalDrives(), Function(d) If(d.EndsWith(Path.DirectorySeparatorChar), d, d & Path.DirectorySeparatorChar))
+    End Function
+
     Public Sub PositionDialog(ByVal frm As Form)
         frm.StartPosition = FormStartPosition.Manual
         frm.Location = New Point((800 - frm.Width) \ 2, (600 - frm.Height) \ 2)

@@ -344,14 +344,12 @@ Public Class frmFile
             Dim strDrives() As String
             Dim strDrive As String
 
-            strDrives = Directory.GetLogicalDrives
+            strDrives = LogicalDrives()
             Me.lstDrives.Items.Clear()
 
             ' in array of drives, filter by type
             'If drive, add to list box
             For Each strDrive In strDrives
-                ' Mono names a drive without the separator at its end (/media/usb0), Windows with it (E:\).
-                If Not strDrive.EndsWith(Path.DirectorySeparatorChar) Then strDrive &= Path.DirectorySeparatorChar
                 ' And binds tighter than Or. Modes 0 and 1 list removable and fixed drives. Mode 2
                 ' lists only removable drives other than A:\, C:\ and D:\. The match is
                 ' case-sensitive against the roots from GetLogicalDrives, such as "E:\".

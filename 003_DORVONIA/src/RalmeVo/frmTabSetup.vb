@@ -2676,10 +2676,8 @@ Partial Public Class frmTabSetup
             lstUpdateFiles.SelectedIndex = -1       'display list of update folders based on drives located
             lstUpdateFiles.Items.Clear()            'prepare list for filling
             cmdUpdate.Enabled = False               'prepare update command button
-            sDrives = System.IO.Directory.GetLogicalDrives() 'load up drives on this machine
+            sDrives = LogicalDrives() 'load up drives on this machine
             For Each sDrive In sDrives              'cycle through the drives - see if it's a USB
-                ' Mono names a drive without the separator at its end (/media/usb0), Windows with it (E:\).
-                If Not sDrive.EndsWith(Path.DirectorySeparatorChar) Then sDrive &= Path.DirectorySeparatorChar
                 If GetDriveType(sDrive) = 2 Then 'probably USB hard drive
                     If sDrive <> "C:\" And sDrive <> "D:\" And sDrive <> "A:\" Then FillUpdateFilesList(sDrive)
                 End If
@@ -2732,10 +2730,8 @@ Partial Public Class frmTabSetup
             Dim nameofdevice As String
             Dim alllogicalnames() As String
             Dim yesfiletransfered As Boolean = False
-            alllogicalnames = System.IO.Directory.GetLogicalDrives
+            alllogicalnames = LogicalDrives()
             For Each nameofdevice In alllogicalnames
-                ' Mono names a drive without the separator at its end (/media/usb0), Windows with it (E:\).
-                If Not nameofdevice.EndsWith(Path.DirectorySeparatorChar) Then nameofdevice &= Path.DirectorySeparatorChar
                 ' GetDriveType returns 2 for a removable drive. "And" does not short-circuit, so
                 ' every test on this line runs for every logical drive.
                 If GetDriveType(nameofdevice) = 2 And nameofdevice <> "C:\" And nameofdevice <> "D:\" And nameofdevice <> "A:\" Then
