@@ -61,15 +61,17 @@ fi
 # device into D:\ACTIVE\EPConfig.txt: there is none here, so nothing to remap.
 printf '#!/bin/sh\n: >%s\n' "'D:\\ACTIVE\\EPConfig.txt'" >RdEPName.bat && chmod +x RdEPName.bat
 # Stand-ins for the PC's own programs that the program starts (volume control, the clocks of the
-# status screen, the utility that Exit opens): each records its call in standin.log and ends. Mono's
-# Shell wants a program named by a Windows path under that name, and starts it from the path with
-# its backslashes as folders.
-for p in sndvol32.exe Control.exe 'C:\DORVONIA\ClockApp.exe' 'C:\DORVONIA\QUAVOVEXUtility.exe'; do
+# status screen, the utility that Exit opens, the installed software updater): each records its call
+# in standin.log and ends. Mono's Shell wants a program named by a Windows path under that name, and
+# starts it from the path with its backslashes as folders; the update copies its updater to
+# D:\NBSSOFTUPDATE.EXE and starts it, so that name's folder path links to it.
+for p in sndvol32.exe Control.exe 'C:\DORVONIA\ClockApp.exe' 'C:\DORVONIA\QUAVOVEXUtility.exe' 'C:\DORVONIA\NBSSOFTUPDATE.EXE'; do
     f=${p//\\//}
     mkdir -p "$(dirname "$f")"
     printf '#!/bin/sh\nprintf "%%s %%s\\n" "${0##*/}" "$*" >>"$STANDIN_LOG"\n' >"$f" && chmod +x "$f"
     [ "$f" = "$p" ] || ln -sf "$f" "$p"
 done
+mkdir -p D: && ln -sfn '../D:\NBSSOFTUPDATE.EXE' D:/NBSSOFTUPDATE.EXE
 
 rm -f COM1 HW
 socat -d -d pty,raw,echo=0,link=COM1 pty,raw,echo=0,link=HW 2>socat.log &

@@ -2632,22 +2632,30 @@ Partial Public Class frmTabSetup
         Dim sFileList(), sDirList() As String
         Dim lop As Integer
         Dim sRightPart As String
+        Dim sSep As Char = Path.DirectorySeparatorChar
 
-        If Path.DirectorySeparatorChar = "\"c Then
+        If sSep = "\"c Then
             sFileList = GetFiles(sSourcePath)
             sDirList = GetDirectories(sSourcePath)
         Else
             ' Under Mono the program's folders are files of the working folder named by their whole
             ' Windows path, those of subfolders too (README): listed by that name, as Dir$ lists the
-            ' recipes, and copied with backslashes as folders of the destination.
-            sFileList = Array.ConvertAll(GetFiles(".", sSourcePath & "*"), Function(f) f.Substring(2))
+            ' recipes. A drive of this machine (the stick, a rooted path) has real folders, listed
+            ' with their subfolders. Below the source a file keeps its folders as folders on such a
+            ' drive, and as backslashes of its Windows-path name in the working folder.
+            If Path.IsPathRooted(sSourcePath) Then
+                sSourcePath = sSourcePath.Replace("\"c, sSep)
+                sFileList = GetFiles(sSourcePath, "*", SearchOption.AllDirectories)
+            Else
+                sFileList = Array.ConvertAll(GetFiles(".", sSourcePath & "*"), Function(f) f.Substring(2))
+            End If
             sDirList = New String() {}
-            sDestPath = sDestPath.Replace("\"c, Path.DirectorySeparatorChar)
+            If Path.IsPathRooted(sDestPath) Then sDestPath = sDestPath.Replace("\"c, sSep) Else sSep = "\"c
         End If
         If sFileList.GetLength(0) > 0 Then
             For lop = 0 To sFileList.GetUpperBound(0)
-                sRightPart = Strings.Right(sFileList(lop), Len(sFileList(lop)) - Len(sSourcePath)).Replace("\"c, Path.DirectorySeparatorChar)
-                CreateDirectory(Path.GetDirectoryName(sDestPath & sRightPart))
+                sRightPart = Strings.Right(sFileList(lop), Len(sFileList(lop)) - Len(sSourcePath)).Replace("\"c, sSep).Replace("/"c, sSep)
+                If sSep <> "\"c Then CreateDirectory(Path.GetDirectoryName(sDestPath & sRightPart))
                 If File.Exists(sDestPath & sRightPart) Then File.Delete(sDestPath & sRightPart)
                 If Not frmWait Is Nothing Then
                     If frmWait.pbProgress.Value < 19 Then
