@@ -1,5 +1,5 @@
 ' The CRC the stand-ins put on and check in their Modbus-style frames; compiled into HardwareSim and
-' DeviceSim.
+' DeviceSim, and into the test projects, which build their request frames with it.
 Friend Module ModbusCrc
 
     ''' <summary>

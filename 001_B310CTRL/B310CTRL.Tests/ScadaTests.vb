@@ -1,17 +1,6 @@
 Imports System.Net.Sockets
 
 Public Class ScadaTests
-    Private Shared Function Crc16(ByVal b() As Byte, ByVal n As Integer) As Integer
-        Dim crc As Integer = &HFFFF
-        For i = 0 To n - 1
-            crc = crc Xor b(i)
-            For k = 1 To 8
-                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
-        Return crc
-    End Function
-
     Private Shared Function Frame(ParamArray bytes() As Byte) As Byte()
         Dim crc = Crc16(bytes, bytes.Length)
         Return bytes.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()

@@ -2,13 +2,7 @@
 Public Class SerialScadaTests
     ''' <summary>A Modbus RTU frame: the bytes and their CRC-16, low byte first.</summary>
     Private Shared Function Frame(ParamArray bytes() As Byte) As Byte()
-        Dim crc As Integer = &HFFFF
-        For Each b In bytes
-            crc = crc Xor b
-            For k = 1 To 8
-                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
+        Dim crc = Crc16(bytes, bytes.Length)
         Return bytes.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()
     End Function
 

@@ -260,13 +260,7 @@ Friend Module TheProgram
 
     ''' <summary>A Modbus RTU frame: the bytes and their CRC-16, low byte first.</summary>
     Public Function RtuFrame(ByVal ParamArray bytes() As Byte) As Byte()
-        Dim crc = &HFFFF
-        For Each b In bytes
-            crc = crc Xor b
-            For i = 1 To 8
-                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
+        Dim crc = Crc16(bytes, bytes.Length)
         Return bytes.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()
     End Function
 
