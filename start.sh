@@ -24,7 +24,7 @@ mkdir -p "$root/build"
 if [ ! "$root/build/libkernel32.so" -nt "$root/stubs/kernel32.c" ]; then
     gcc -shared -fPIC -O2 -o "$root/build/libkernel32.so" "$root/stubs/kernel32.c" -lpthread || exit 1
 fi
-for p in 003_DORVONIA/src/DORVONIA.vbproj stubs/HardwareSim/HardwareSim.vbproj; do
+for p in 003_DORVONIA/src/DORVONIA.vbproj stubs/HardwareSim/HardwareSim.vbproj stubs/System.Management/System.Management.vbproj; do
     out=$(dotnet build "$root/$p" -c Release -nologo -v q 2>&1) || { echo "$out"; echo "build failed: $p"; exit 1; }
 done
 
@@ -43,12 +43,13 @@ for drive in "$root/003_DORVONIA/Drive" "$(dirname "$exe")/Drive"; do
     done
 done
 cd "$run" || exit 1
+# The installed PC's touch screen is calibrated: the installation leaves the marker the program
+# writes after calibrating (delete it to have the program calibrate at its next start).
+[ -e "D:\\Active\\DORVONIA.CFG" ] || printf 'TouchScreen has been calibrated.' >"D:\\Active\\TSCalDone.txt"
 seed() { [ -e "D:\\Active\\$2" ] || cp "C:\\DORVONIA\\Locked\\$1" "D:\\Active\\$2"; }
 seed DORVONIA.DEF DORVONIA.CFG
 seed BF610CONTROL.DEF CONTROL0.CFG
 if [ "${UNIT_TYPE:-1}" = 2 ]; then seed BF510SterSeq.DEF 510STERCFG0.XML; else seed BF610SterSeq.DEF 610STERCFG0.XML; fi
-# The installed PC's touch screen is calibrated: the marker the program writes after calibrating.
-[ -e "D:\\Active\\TSCalDone.txt" ] || printf 'TouchScreen has been calibrated.' >"D:\\Active\\TSCalDone.txt"
 # The PC's registry (Mono keeps it in files): Windows' own DevicePath key, with the Edgeport
 # drivers' folder the program adds to it on first start.
 export MONO_REGISTRY_PATH=$run/registry
@@ -57,15 +58,21 @@ if [ ! -e "$key/values.xml" ]; then
     mkdir -p "$key"
     printf '<values>\n<value name="DevicePath"\ntype="expand">%%SystemRoot%%\\inf;&quot;C:\\Edgeport Drivers&quot;</value>\n</values>\n' >"$key/values.xml"
 fi
+# Mono keeps HKEY_CURRENT_USER in $HOME/.mono/registry: the program runs with HOME=run/, whose
+# .mono/registry is the same folder. Every Windows PC has both users' Control Panel\Desktop keys.
+mkdir -p .mono "$MONO_REGISTRY_PATH/CurrentUser/control panel/desktop" "$MONO_REGISTRY_PATH/Users/.default/control panel/desktop"
+ln -sfn ../registry .mono/registry
 # Stand-in for the PC's RdEPName.bat, which the program runs to list the Edgeport USB serial
 # device into D:\ACTIVE\EPConfig.txt: there is none here, so nothing to remap.
 printf '#!/bin/sh\n: >%s\n' "'D:\\ACTIVE\\EPConfig.txt'" >RdEPName.bat && chmod +x RdEPName.bat
 # Stand-ins for the PC's own programs that the program starts (volume control, the clocks of the
-# status screen, the utility that Exit opens, the installed software updater): each records its call
+# status screen, the utility that Exit opens, the installed software updater, the touch-screen
+# calibrators of the ELO and TouchKit drivers): each records its call
 # in standin.log and ends. Mono's Shell wants a program named by a Windows path under that name, and
 # starts it from the path with its backslashes as folders; the update copies its updater to
 # D:\NBSSOFTUPDATE.EXE and starts it, so that name's folder path links to it.
-for p in sndvol32.exe Control.exe 'C:\DORVONIA\ClockApp.exe' 'C:\DORVONIA\QUAVOVEXUtility.exe' 'C:\DORVONIA\NBSSOFTUPDATE.EXE'; do
+for p in sndvol32.exe Control.exe 'C:\DORVONIA\ClockApp.exe' 'C:\DORVONIA\QUAVOVEXUtility.exe' 'C:\DORVONIA\NBSSOFTUPDATE.EXE' \
+    'C:\Program Files\EloTouchSystems\EloVa.exe' 'C:\Windows\System32\xAuto4PtsCal.exe'; do
     f=${p//\\//}
     mkdir -p "$(dirname "$f")"
     printf '#!/bin/sh\nprintf "%%s %%s\\n" "${0##*/}" "$*" >>"$STANDIN_LOG"\n' >"$f" && chmod +x "$f"
@@ -91,7 +98,8 @@ export LD_LIBRARY_PATH="$root/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 # What the program asks of the PC itself (screensaver, computer name, reboot) lands on the API
 # stand-in, which records it here.
 export STANDIN_LOG=$run/standin.log
-app=(env LD_PRELOAD="$root/build/libkernel32.so" mono "$exe")
+# Mono looks on MONO_PATH before its own assemblies: the program gets the WMI stand-in there.
+app=(env LD_PRELOAD="$root/build/libkernel32.so" MONO_PATH="$root/stubs/System.Management/bin/Release/net48" HOME="$run" mono "$exe")
 if [ -n "${DISPLAY:-}" ]; then
     "${app[@]}"
 else
