@@ -166,7 +166,8 @@ Module ScadaPort
                     ' this is the last section - check for the item position here'
                     sSearch = Item & "="
                     ' section start pointer to EOF
-                    nextLoopPointer = InStr(iLoopPosition, sFileContents, sSearch)
+                    nextLoopPointer = InStr(iLoopPosition - 2, sFileContents, vbCrLf & sSearch)
+                    If nextLoopPointer > 0 Then nextLoopPointer = nextLoopPointer + 2
                     ' if item does not exist
                     If nextLoopPointer = 0 Then
                         ' The item is not in the last section, so it is appended at the end of the
@@ -192,7 +193,8 @@ Module ScadaPort
                     ' another section is present - look for the item before it
                     sSearch = Item & "="
                     ' find out if the item is like any other item in the file
-                    iLoopPosition = InStr(iLoopPosition, sFileContents, sSearch)
+                    iLoopPosition = InStr(iLoopPosition - 2, sFileContents, vbCrLf & sSearch)
+                    If iLoopPosition > 0 Then iLoopPosition = iLoopPosition + 2
                     ' look for the item 
                     If iLoopPosition = 0 Or iLoopPosition >= nextLoopPointer Then
                         sUpToNow = Microsoft.VisualBasic.Left(sFileContents, (nextLoopPointer - 1))
@@ -330,9 +332,10 @@ Module ScadaPort
             sEndChanneledEntry = "["
             l_ChannelStartPtr = InStr(1, sDBFileContents(0), sChanneledEntry, CompareMethod.Text)
             If l_ChannelStartPtr <= 0 Then Exit Sub
-            ' The block ends at the next "[" after the header. If no header follows, this is 0 and
-            ' nothing is written.
+            ' The block ends at the next "[" after the header. If no header follows, the block
+            ' runs to the end of the file.
             l_ChannelEndPtr = InStr(1 + l_ChannelStartPtr, sDBFileContents(0), sEndChanneledEntry, CompareMethod.Text)
+            If l_ChannelEndPtr = 0 Then l_ChannelEndPtr = Len(sDBFileContents(0)) + 1
             If l_ChannelEndPtr <= l_ChannelStartPtr Then Exit Sub
 
             ' split the file into three parts 

@@ -9277,9 +9277,8 @@ Partial Module Module1
                 temp2 = Strings.Right(CalibrationFileString, (Strings.Len(CalibrationFileString) - SectionEndTry1 + 1))
             ElseIf SectionEndTry1 = 0 Then
                 ITEM_STRING = Item & "="
-                ' This is a plain substring search, so the first text containing Item= after the
-                ' header is what gets replaced.
-                SectionEndTry1 = InStr(SectionStart, CalibrationFileString, ITEM_STRING)
+                SectionEndTry1 = InStr(SectionStart - 2, CalibrationFileString, vbCrLf & ITEM_STRING)
+                If SectionEndTry1 > 0 Then SectionEndTry1 = SectionEndTry1 + 2
                 If SectionEndTry1 = 0 Then
                     temp1 = CalibrationFileString
                     temp2 = ""
@@ -9298,7 +9297,8 @@ Partial Module Module1
                 End If
             Else
                 ITEM_STRING = Item & "="
-                SectionStart = InStr(SectionStart, CalibrationFileString, ITEM_STRING)
+                SectionStart = InStr(SectionStart - 2, CalibrationFileString, vbCrLf & ITEM_STRING)
+                If SectionStart > 0 Then SectionStart = SectionStart + 2
                 ' A match at or after the next header belongs to a later section. The item is then
                 ' new here and goes in just before that header.
                 If (SectionStart = 0 Or SectionStart >= SectionEndTry1) Then
