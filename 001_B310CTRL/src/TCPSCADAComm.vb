@@ -42,16 +42,14 @@ Friend Class TCPSCADAComm
     '-------------------------------------------------------------------------------
     Public Sub New(ByVal iTCPPort As Integer, ByVal sSCADAMode As String, ByVal oPort As clsSCADAPort)
         '-------------------------------------------------------------------------------
-        Dim LocalMachineEntry As IPHostEntry
         Try
             ''Set vars and configure port
             msMode = sSCADAMode
             moPortObj = oPort
             TCPPort = iTCPPort
 
-            'Grab local IP Address 
-            LocalMachineEntry = Dns.GetHostEntry(Dns.GetHostName)
-            Dim LocalIP As IPAddress = LocalMachineEntry.AddressList(0)
+            'Listen on all local IP Addresses
+            Dim LocalIP As IPAddress = IPAddress.Any
 
             'Set up listener
             objListener = New TcpListener(LocalIP, miTCPPort)
@@ -116,6 +114,7 @@ Friend Class TCPSCADAComm
             If Not (ActivityLog.Logger Is Nothing) Then
                 ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString & " " & ex.StackTrace)
             End If
+            Exit Sub
         End Try 'Catch
 
         'endless loop to check for connections...            
@@ -175,6 +174,9 @@ Friend Class TCPSCADAComm
 
 
                     Catch ex As Exception
+                        If Not (ActivityLog.Logger Is Nothing) Then
+                            ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString & " " & ex.StackTrace)
+                        End If
                         bData = False
                     End Try 'Catch
                 End While
