@@ -103,6 +103,7 @@ Public Class clsB310ControlBus
                             Then 'turn off timer
                             objCtrlBusTmr.Change(-1, -1)
                             objCtrlBusTmr.Dispose()
+                            objCtrlBusTmr = Nothing
                         End If
                         'wait for thread to exit
                         Do While mbInTimer
@@ -150,6 +151,7 @@ Public Class clsB310ControlBus
                             Then 'turn off timer
                             objCtrlBusTmr.Change(-1, -1)
                             objCtrlBusTmr.Dispose()
+                            objCtrlBusTmr = Nothing
                         End If
                         'wait for thread to exit
                         Do While mbInTimer
@@ -462,6 +464,10 @@ Public Class clsB310ControlBus
                     objControllers(iTempCount) = Nothing
                 End If
             Next
+            If Not (objNewHardware Is Nothing) Then
+                objNewHardware.Dispose()
+                objNewHardware = Nothing
+            End If
 
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) Then _
@@ -500,11 +506,11 @@ Public Class clsB310ControlBus
         Dim iCount As Integer
 
         ' Borrows the bus from the timer thread. This spins until CommThread sees the request and
-        ' sets mbCommPauseAck, which only happens on a timer tick, so the bus timer must be
-        ' running or this never returns. Each exit below clears both flags so the next tick
+        ' sets mbCommPauseAck, which only happens on a timer tick. With no bus timer nothing else
+        ' uses the bus, so the wait is skipped. Each exit below clears both flags so the next tick
         ' resumes scanning.
         mbCommPauseReq = True
-        Do While mbCommPauseAck = False
+        Do While mbCommPauseAck = False And Not (objCtrlBusTmr Is Nothing)
         Loop
 
         Try
@@ -512,9 +518,9 @@ Public Class clsB310ControlBus
             ' conversion or copy throws and the function returns False after the catch.
             bUnitID = CType(Unit, Byte)
             If mbSoftRTS Then
-                iBufferLen = 85
+                iBufferLen = 84
             Else
-                iBufferLen = 71
+                iBufferLen = 70
             End If
             ' Frame layout: unit, 17, block, 64, then 64 data bytes at indexes 4 to 67, with the
             ' CRC at 68 and 69. With SoftRTS, indexes 70 to 83 are filled with 255.
@@ -627,9 +633,9 @@ Public Class clsB310ControlBus
         Dim iCount As Integer
 
         ' Same pause handshake as WriteConfig. The acknowledgement is only set by a timer tick, so
-        ' this needs the bus timer to be running.
+        ' the wait is skipped when there is no bus timer.
         mbCommPauseReq = True
-        Do While mbCommPauseAck = False
+        Do While mbCommPauseAck = False And Not (objCtrlBusTmr Is Nothing)
         Loop
 
         Try
@@ -733,6 +739,8 @@ Public Class clsB310ControlBus
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
              clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
 
+            mbCommPauseReq = False
+            mbCommPauseAck = False
             Return Nothing
         End Try
 
@@ -789,8 +797,8 @@ Public Class clsB310ControlBus
             Loop
 
             ' Without a port, every controller and its modules 0 to 7 are marked inactive and no
-            ' timer is created. Nothing then polls the bus, and the pause wait in ReadConfig and
-            ' WriteConfig has no tick to acknowledge it.
+            ' timer is created. Nothing then polls the bus, and ReadConfig and WriteConfig skip
+            ' their pause wait.
             If Not objRS232.IsOpen Then
                 For iTempCount As Integer = 0 To 3
                     objControllers(iTempCount).SetActive(False)
