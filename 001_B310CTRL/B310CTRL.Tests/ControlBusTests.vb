@@ -10,7 +10,6 @@ Public Class ControlBusTests
     Public Sub BusFindsTheModulesAndATemperatureLoopHeatsTheVessel()
         Using line As New SerialLine(11)
             line.StartStandIn("HardwareSim", "--unit-type", "2")
-            Dim scada = ScadaPort.mSCADAPort
             Dim bus As New clsB310ControlBus(11, 38400)
             Try
                 Dim ctl = bus(0)
@@ -45,9 +44,6 @@ Public Class ControlBusTests
                 Assert.True(SerialLine.WaitFor(Function() lp.CurrValue > ambient + 1, 20), "temperature stays at " & lp.CurrValue)
             Finally
                 bus.Dispose()
-                ' Disposing a bus's controllers drops the SCADA port, which all controllers of
-                ' the process share, also those of the other bus.
-                ScadaPort.mSCADAPort = scada
             End Try
         End Using
     End Sub

@@ -25,6 +25,8 @@ Public Class clsB310Controller
     Private moPHoldEndPres As Object = Nothing
     Private miControlNumber As Integer
     Private moSCADAPort As clsSCADAPort
+    Private Shared miScadaUsers As Integer = 0
+    Private mbScadaAdded As Boolean = False
     Private mbActive As Boolean
     Private mbAudAlarm As Boolean
     Private miNumModules As Integer
@@ -570,6 +572,8 @@ Public Class clsB310Controller
                     End With
                 End If
                 ScadaPort.mSCADAPort.AddController()
+                mbScadaAdded = True
+                Threading.Interlocked.Increment(miScadaUsers)
             End If
 
 
@@ -678,9 +682,10 @@ Exit001:
                 moGSEScale = Nothing
             End If
 
-            If (Not (ScadaPort.mSCADAPort Is Nothing)) Then
+            If mbScadaAdded AndAlso (Not (ScadaPort.mSCADAPort Is Nothing)) Then
+                mbScadaAdded = False
                 ScadaPort.mSCADAPort.RmvController()
-                ScadaPort.mSCADAPort = Nothing
+                If Threading.Interlocked.Decrement(miScadaUsers) <= 0 Then ScadaPort.mSCADAPort = Nothing
             End If
 
             If (Not (objAFSSlave Is Nothing)) Then
@@ -705,12 +710,13 @@ Exit001:
             Next Index
 
             For Index As Integer = 0 To 7
-                If (Not (objHdwModule Is Nothing)) Then
+                If (Not (objHdwModule(Index) Is Nothing)) Then
                     objHdwModule(Index).Dispose()
                     objHdwModule(Index) = Nothing
                 End If
             Next Index
 
+            If mCtrlMutex IsNot Nothing Then mCtrlMutex.Close()
             mCtrlMutex = Nothing
 
         Catch ex As Exception
@@ -1086,11 +1092,11 @@ Exit001:
             Return mControlInterval
         End Get
         Set(ByVal value As Integer)
-            ' Holding the mutex keeps the interval from changing in the middle of a pass. The new
-            ' value becomes both the due time and the period.
+            ' Holding the mutex keeps the interval from changing in the middle of a pass. While the
+            ' controller is active, the new value becomes both the due time and the period.
             mCtrlMutex.WaitOne()
             mControlInterval = value
-            If Not (objControlTmr Is Nothing) Then objControlTmr.Change(value, value)
+            If Not (objControlTmr Is Nothing) AndAlso mbActive Then objControlTmr.Change(value, value)
             mCtrlMutex.ReleaseMutex()
         End Set
     End Property
