@@ -168,7 +168,7 @@ Public Class clsB310HdwModule
             Return miGoodCount
         End Get
         Set(ByVal Value As Integer)
-            miGoodCount = 0
+            miGoodCount = Value
         End Set
     End Property
 
@@ -645,6 +645,7 @@ Public Class clsB310HdwModule
             ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "Disposing clsHdwModule")
         End If
         If Not mMutex Is Nothing Then
+            mMutex.Close()
             mMutex = Nothing
         End If
     End Sub
