@@ -32,4 +32,17 @@ Public Class LoopTests
         lp.RunControl()
         Assert.Equal(0.0F, lp.OutPercent)
     End Sub
+
+    ''' <summary>A temperature loop on a controller that has no sequencer still controls.</summary>
+    <Fact>
+    Public Sub TemperatureLoopWithoutASequencerDrivesItsOutput()
+        Dim lp = AnalogLoop(3968)
+        lp.LoopType = clsB310Loop.LpType.LT_TEMP
+        lp.SPHighLimit = 100
+        lp.SetPoint = 9
+        lp.ControlMode = clsB310Loop.ContMode.CM_AUTO
+        lp.RunControl()
+        Assert.True(lp.OutPercent > 0, "output " & lp.OutPercent)
+        lp.ControlMode = clsB310Loop.ContMode.CM_OFF
+    End Sub
 End Class

@@ -293,6 +293,7 @@ Public Class clsB310Loop
     Private mfCurrVal As Single             'Raw unlimited, unfiltered input value.
     Private mfSetPt As Single               'Setpoint must be between SPHighLimit and SPLowLimit.
     Private mfOutPcnt As Single             'Percentage output prior to translation.
+    Private mfOutPreMult As Single          'mfOutPcnt before OutputMult scaling.
     Private mfIntegral As Single
     Private mfSPErr As Single               'The setpoint error.
     Private mfNormErr As Single             'The normalized setpoint error.
@@ -674,6 +675,7 @@ Public Class clsB310Loop
             Dim GasMixMode As Integer
             Dim TMFCs As Integer
             mMutex.WaitOne()
+            Try
             If Value > 100 Then
                 mfOutputMult = 100
             ElseIf Value < 0 Then
@@ -698,7 +700,9 @@ Public Class clsB310Loop
             ElseIf meLpType = LpType.LT_GASOVLY And miOutADev = 7 Then
                 moController.SetOvlCO2Max(mfOutputMult)
             End If
-            mMutex.ReleaseMutex()
+            Finally
+                mMutex.ReleaseMutex()
+            End Try
         End Set
     End Property
 
@@ -1175,10 +1179,15 @@ Public Class clsB310Loop
             SerialConfigFile = msSerConfigFile
         End Get
         Set(ByVal Value As String)
-            msSerConfigFile = Value
-            ' Setting the file always closes the current driver. A new one is opened only for
-            ' LT_SERIAL loops with a serial input or a serial output A.
-            UpdateSerialDriver()
+            mMutex.WaitOne()
+            Try
+                msSerConfigFile = Value
+                ' Setting the file always closes the current driver. A new one is opened only for
+                ' LT_SERIAL loops with a serial input or a serial output A.
+                UpdateSerialDriver()
+            Finally
+                mMutex.ReleaseMutex()
+            End Try
         End Set
     End Property
     ReadOnly Property SerialDriverStatus() As Integer
@@ -1274,12 +1283,13 @@ Public Class clsB310Loop
         Dim TestMod As clsB310HdwModule
         Dim InputDevices() As clsB310HdwModule.InpDev
         Dim NewDevType As InType
+        Dim MutexHeld As Boolean
         Try
             If DevType = InType.IT_SERIAL Then
                 'Release current Input device if there is one
                 If miInpModule >= 0 And miInpModule < moController.NumModules Then
-                    ' Switching to serial frees any hardware input held before. Only the
-                    ' module number is updated; miInpDev keeps its old value.
+                    ' Switching to serial frees any hardware input held before. The module
+                    ' number is updated and miInpDev is cleared.
                     TestMod = moController.HdwModules(miInpModule)
                     If TestMod IsNot Nothing Then
                         InputDevices = TestMod.GetInputDevices()
@@ -1292,6 +1302,7 @@ Public Class clsB310Loop
                 End If
                 meInType = InType.IT_SERIAL
                 miInpModule = ModNum
+                miInpDev = -1
                 Return True
             End If
             'SSpH does not track realase input device ... ever!
@@ -1323,6 +1334,7 @@ Public Class clsB310Loop
             'Don't need this reference anymore
             InputDevices = Nothing
             mMutex.WaitOne()
+            MutexHeld = True
             'See if this device us already connected to this loop
             If miInpModule = ModNum And miInpDev = DevNum Then
                 'See if device is being removed?
@@ -1344,7 +1356,7 @@ Public Class clsB310Loop
                 NewDevType = moController.HdwModules(ModNum).AssignInputDevice(DevNum, miLpNumber, "Input")
                 If NewDevType = DevType Then
                     'Input/PH/DO device changed.
-                    If miInpModule >= 0 And miInpModule < moController.NumModules Then
+                    If miInpModule >= 0 And miInpModule < moController.NumModules And miInpDev >= 0 Then
                         ' The old device is freed only after the module has accepted the new
                         ' one, so a refused request keeps the previous assignment.
                         moController.HdwModules(miInpModule).FreeInputDevice(miInpDev)
@@ -1386,7 +1398,7 @@ Public Class clsB310Loop
             If ActivityLog.Logger IsNot Nothing Then
                 ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString() & " " & ex.StackTrace)
             End If
-            mMutex.ReleaseMutex()
+            If MutexHeld Then mMutex.ReleaseMutex()
         End Try
     End Function
 
@@ -1415,6 +1427,7 @@ Public Class clsB310Loop
         Dim TestMod As clsB310HdwModule
         Dim OutputDevices() As clsB310HdwModule.OutDev
         Dim NewDevType As OutType
+        Dim MutexHeld As Boolean
 
         Try
             If DevType = OutType.OT_SERIAL Then
@@ -1434,6 +1447,7 @@ Public Class clsB310Loop
                 ' module number for the driver.
                 meOutTypeA = OutType.OT_SERIAL
                 miOutAModule = ModNum
+                miOutADev = -1
                 Return True
             End If
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
@@ -1449,6 +1463,7 @@ Public Class clsB310Loop
             'Don't need this reference anymore
             OutputDevices = Nothing
             mMutex.WaitOne()
+            MutexHeld = True
             'See if this device us already connected to this loop
             If miOutAModule = ModNum And miOutADev = DevNum Then
                 'See if device is being removed?
@@ -1498,7 +1513,7 @@ Public Class clsB310Loop
             If ActivityLog.Logger IsNot Nothing Then
                 ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString() & " " & ex.StackTrace)
             End If
-            mMutex.ReleaseMutex()
+            If MutexHeld Then mMutex.ReleaseMutex()
         End Try
     End Function
 
@@ -1515,6 +1530,7 @@ Public Class clsB310Loop
     Public Function AssignOutputDevB(ByVal ModNum As Integer, ByVal DevNum As Integer, ByVal DevType As OutType) As Boolean
         Dim OutputDevices() As clsB310HdwModule.OutDev
         Dim NewDevType As OutType
+        Dim MutexHeld As Boolean
 
         Try
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
@@ -1528,6 +1544,7 @@ Public Class clsB310Loop
             'Don't need this reference anymore
             OutputDevices = Nothing
             mMutex.WaitOne()
+            MutexHeld = True
             'See if this device us already connected to this loop
             If miOutBModule = ModNum And miOutBDev = DevNum Then
                 'See if device is being removed?
@@ -1567,7 +1584,7 @@ Public Class clsB310Loop
             If ActivityLog.Logger IsNot Nothing Then
                 ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString() & " " & ex.StackTrace)
             End If
-            mMutex.ReleaseMutex()
+            If MutexHeld Then mMutex.ReleaseMutex()
         End Try
     End Function
     Public Sub ReleaseAuxOutDev()
@@ -1583,6 +1600,7 @@ Public Class clsB310Loop
     Public Function AssignAuxOutDev(ByVal ModNum As Integer, ByVal DevNum As Integer, ByVal DevType As OutType) As Boolean
         Dim OutputDevices() As clsB310HdwModule.OutDev
         Dim NewDevType As OutType
+        Dim MutexHeld As Boolean
 
         Try
             If ModNum < 0 Or ModNum >= moController.NumModules Then Return False
@@ -1596,6 +1614,7 @@ Public Class clsB310Loop
             'Don't need this reference anymore
             OutputDevices = Nothing
             mMutex.WaitOne()
+            MutexHeld = True
             'See if this device us already connected to this loop
             If miAuxModule = ModNum And miAuxOutDev = DevNum Then
                 'See if device is being removed?
@@ -1634,7 +1653,7 @@ Public Class clsB310Loop
             If ActivityLog.Logger IsNot Nothing Then
                 ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString() & " " & ex.StackTrace)
             End If
-            mMutex.ReleaseMutex()
+            If MutexHeld Then mMutex.ReleaseMutex()
         End Try
     End Function
 
@@ -1974,6 +1993,8 @@ Public Class clsB310Loop
         Dim CascLoop As clsB310Loop
 
         Try
+            'Start from the output before OutputMult scaling, so a kept value is not scaled again.
+            mfOutPcnt = mfOutPreMult
 
             'Special case first for OvlyGas and Gas loop types.
             If meLpType = LpType.LT_GASOVLY Then       'Two TMFC overlay mixing loop
@@ -2403,7 +2424,7 @@ Public Class clsB310Loop
 
             'Set normal temp operation for the sequencer
             'Check to see if we have a cleaning loop
-            If meLpType = LpType.LT_TEMP Then
+            If meLpType = LpType.LT_TEMP AndAlso moController.SeqCtrlr IsNot Nothing Then
                 Dim SeqState As Integer
                 SeqState = CInt(moController.SeqCtrlr.CurrentPhase)
                 ' While the sequencer is in IDLESDC or CIPSDC, a temperature loop runs in AUTO
@@ -2413,7 +2434,7 @@ Public Class clsB310Loop
                 End If
             End If
 
-            If meLpType = LpType.LT_PRESSURE Then
+            If meLpType = LpType.LT_PRESSURE AndAlso moController.SeqCtrlr IsNot Nothing Then
                 Dim SeqState As Integer
                 SeqState = CInt(moController.SeqCtrlr.CurrentPhase)
                 ' In the same sequencer phases, a pressure loop is forced to full output with
@@ -2761,7 +2782,7 @@ Public Class clsB310Loop
     ''' <summary>
     ''' Splits MixTotalFlow among up to four TMFC mix loops using the pH and DO outputs. The
     ''' first rule that matches this loop's input device sets its flow setpoint and output. If
-    ''' none match, both keep their values. Exceptions are ignored.
+    ''' none match, both keep their values. Exceptions are logged.
     ''' </summary>
     Private Sub TMFCMix()
         Dim I, LoopLevel As Integer
@@ -2878,10 +2899,14 @@ Public Class clsB310Loop
                 Exit Sub
             End If
         Catch ex As Exception
+            If ActivityLog.Logger IsNot Nothing Then
+                ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.ToString() & " " & ex.StackTrace)
+            End If
         End Try
     End Sub
     Private Sub TranslateOutputs()
         Try
+            mfOutPreMult = mfOutPcnt
             If (meLpType <> LpType.LT_GAS) And (meLpType <> LpType.LT_GASOVLY) And (meLpType <> LpType.LT_ANALOG) Then
                 ' Scales the output in place by OutputMult percent, e.g. 80 % with OutputMult
                 ' 50 gives 40 %. OutPercent, and any loop cascading from this one, see the
@@ -3312,6 +3337,7 @@ Public Class clsB310Loop
         ' After this point, members that use the controller can no longer run.
         moController = Nothing
         If Not mMutex Is Nothing Then
+            mMutex.Close()
             mMutex = Nothing
         End If
     End Sub
