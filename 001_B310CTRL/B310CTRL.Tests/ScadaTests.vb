@@ -47,6 +47,9 @@ Public Class ScadaTests
             Assert.NotNull(Exchange(c, Frame(7, 6, 0, 69, b(1), b(0))))
             Assert.Equal(12.25F, lp.SetPoint)
 
+            ' A function the slave does not serve gets exception 01, illegal function.
+            Assert.Equal(Frame(7, &H84, 1), Exchange(c, Frame(7, 4, 0, 68, 0, 2)))
+
             ' A request for an address no controller holds gets no answer.
             Assert.Null(Exchange(c, Frame(9, 3, 0, 68, 0, 2)))
         End Using

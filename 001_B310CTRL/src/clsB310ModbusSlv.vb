@@ -604,6 +604,8 @@ Friend Class clsB310ModbusSlv
                 MsgLen = 6
             ElseIf Func = 16 Then
                 MsgLen = 7 + Msg(6)
+            Else
+                MsgLen = UBound(Msg) - 1
             End If
 
             'check crc
@@ -872,7 +874,7 @@ Friend Class clsB310ModbusSlv
                     md = "ShutDn"
                 ElseIf mode = clsB310Loop.ContMode.CM_OFF Then
                     md = "Off"
-                ElseIf moController.Loops(Lp).CascadeFrom > 0 And moController.Loops(Lp).CascadeFrom < 32 Then
+                ElseIf moController.Loops(Lp).CascadeFrom >= 0 And moController.Loops(Lp).CascadeFrom < 32 Then
                     md = moController.Loops(moController.Loops(Lp).CascadeFrom).LpName
                 ElseIf mode = clsB310Loop.ContMode.CM_AUTO Then
                     md = "Auto"
