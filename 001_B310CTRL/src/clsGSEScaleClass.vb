@@ -238,14 +238,14 @@ Public Sub SaveSettings()
     Loop
 End Sub
 ''' <summary>
-''' Stops any running poll thread, waiting at most 1 s, and closes the port before reopening. Only
+''' Stops any running poll thread, waiting for it to end, and closes the port before reopening. Only
 ''' ports 1 to 98 are opened. Otherwise no thread runs and queued requests stay unsent until the
 ''' port is set again. Errors are shown in a message box.
 ''' </summary>
 Private Sub InitializeCommPort()
     mCommFlag = False
     If Not mCommThrd Is Nothing Then
-        mCommThrd.Join(1000)
+        mCommThrd.Join()
     End If
     mCommThrd = Nothing
 
@@ -483,7 +483,7 @@ Private Function AddressString(ByVal Addr As Integer, ByVal Respond As Boolean) 
         End If
     End If
     If (Value > 9) Then
-        RetStr = RetStr & Chr(Value + 56)
+        RetStr = RetStr & Chr(Value + 55)
     Else
         RetStr = RetStr & Chr(Value + 48)
     End If
@@ -635,7 +635,8 @@ Private Function RawDisplayToText(ByVal Raw As String) As String
     ' Hex pairs at positions 3-4 through 13-14 after the colon give six display bytes. Only
     ' uppercase hex digits count; anything else reads as 0. The low seven bits pick a character
     ' from CharTbl and the top bit adds a decimal point, so "B1" gives the entry at index 0x31
-    ' followed by ".".
+    ' followed by ".". A short reply is padded with spaces, which read as 0.
+    Raw = Raw.PadRight(16)
     For I = 1 To 6
         strCh = Mid(Raw, 1 + (I * 2), 1)
         If ((Asc(strCh) >= 48) And (Asc(strCh) < 58)) Then

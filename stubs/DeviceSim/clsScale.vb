@@ -2,7 +2,7 @@
 ' DeviceSim scale: a stand-in for the GSE scale indicator that clsGSEScale polls.
 '
 ' Requests are ASCII lines ending CR LF: two address characters (first 0/1 = no reply wanted, 2/3
-' = reply wanted, 1 and 3 adding 16; second 0-9 or B-G for 10-15), a two-digit command, a
+' = reply wanted, 1 and 3 adding 16; second 0-9 or A-F for 10-15), a two-digit command, a
 ' four-hex-digit register, ":" and the data. Commands: 05 read a weight literal, 11 read a
 ' register, 12 write a register (hex data), 10 execute. Replies repeat the request up to its ":"
 ' and add the data and CR LF.
@@ -97,7 +97,7 @@ Friend Class clsScale
 
     Private Shared Function Address(ByVal sReq As String) As Integer
         Dim iHigh As Integer = If(sReq(0) = "1"c Or sReq(0) = "3"c, 16, 0)
-        Dim iLow As Integer = AscW(sReq(1)) - If(sReq(1) > "9"c, 56, 48)
+        Dim iLow As Integer = AscW(sReq(1)) - If(sReq(1) > "9"c, 55, 48)
         Return iHigh + iLow
     End Function
 
