@@ -868,7 +868,7 @@ int ClearCommError(int h, int lpErrors, int lpStat)
     return p ? 1 : fail(ERROR_INVALID_HANDLE);
 }
 
-int EscapeCommFunction(int h, int64_t func)
+int EscapeCommFunction(int h, int func)
 {
     pthread_mutex_lock(&L);
     struct port *p = port_get(h);

@@ -9,7 +9,7 @@ Partial Public Class clsRS232
     Private Declare Function CloseHandle Lib "kernel32.dll" (ByVal hObject As Integer) As Integer
     Private Declare Function CreateEvent Lib "kernel32.dll" (ByVal lpEventAttributes As Integer, ByVal bManualReset As Integer, ByVal bInitialState As Integer, ByVal lpName As String) As Integer
     Private Declare Function CreateFile Lib "kernel32.dll" (ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
-    Private Declare Function EscapeCommFunction Lib "kernel32.dll" (ByVal hFile As Integer, ByVal ifunc As Long) As Boolean
+    Private Declare Function EscapeCommFunction Lib "kernel32.dll" (ByVal hFile As Integer, ByVal ifunc As Integer) As Boolean
     Public Declare Function GetCommModemStatus Lib "kernel32.dll" (ByVal hFile As Integer, ByRef lpModemStatus As Integer) As Boolean
     Private Declare Function GetCommState Lib "kernel32.dll" (ByVal hCommDev As Integer, ByRef lpDCB As DCB) As Integer
     Private Declare Function GetCommTimeouts Lib "kernel32.dll" (ByVal hFile As Integer, ByRef lpCommTimeouts As COMMTIMEOUTS) As Integer
@@ -117,7 +117,7 @@ Partial Public Class clsRS232
     Private miTimeout As Integer = 50
     Private miBaudRate As Integer = 38400
     Private meParity As DataParity = DataParity.PARITY_NONE
-    Private meStopBit As DataStopBit = 0
+    Private meStopBit As DataStopBit = DataStopBit.STOPBIT_1
     Private miDataBit As Integer = 8
     Private miBufferSize As Integer = 256
     Private mabtRxBuf As Byte()
@@ -331,8 +331,10 @@ Partial Public Class clsRS232
                     ' Either read timeout or error?
                     mbCommTimeout = True
                     mbWaitOnRead = False
-                    ' lBytesRead still holds the count from ReadFile here, not from
-                    ' GetOverlappedResult.
+                    ' The pending read is aborted and waited on, so lBytesRead holds what it
+                    ' transferred before the abort.
+                    PurgeComm(mHandleCom, PurgeBuffers.RXABORT)
+                    GetOverlappedResult(mHandleCom, pOvlRd, lBytesRead, 1)
                     If lBytesRead > 0 Then
                         ReDim mabtRxBuf(lBytesRead - 1)
                         For iIdx = 0 To lBytesRead - 1
@@ -381,6 +383,13 @@ Partial Public Class clsRS232
                 Return True
             End If
 
+            If UBound(Buffer) >= 256 Then
+                If (ActivityLog.Logger IsNot Nothing) Then
+                    ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, "OverlappedWrite: Buffer is longer than 256 bytes")
+                End If
+                Return True
+            End If
+
             For iIdx = 0 To UBound(Buffer)
                 Runtime.InteropServices.Marshal.WriteByte(pXmtBuff, iIdx, Buffer(iIdx))
             Next
@@ -396,6 +405,7 @@ Partial Public Class clsRS232
                 If lError <> ERROR_IO_PENDING Then
                     ' No
                     mbCommError = True
+                    bSendFailed = True
                 Else
                     'Wait for Tx buffer to be sent.
                     GC.Collect()
@@ -455,7 +465,7 @@ Partial Public Class clsRS232
     End Property
 
     ''' <summary>
-    ''' 0 means Read falls back to BufferSize.
+    ''' 0 means Read falls back to BufferSize, at most 256.
     ''' </summary>
     Public Property Bytes2Read() As Integer
         Get
@@ -492,9 +502,9 @@ Partial Public Class clsRS232
                     If NewValue Then
                         ' 5 and 6 are the SETDTR and CLEARDTR codes from Lines. A closed port
                         ' ignores the call.
-                        EscapeCommFunction(mHandleCom, CLng(5))
+                        EscapeCommFunction(mHandleCom, 5)
                     Else
-                        EscapeCommFunction(mHandleCom, CLng(6))
+                        EscapeCommFunction(mHandleCom, 6)
                     End If
                 End If
             Catch ex As Exception
@@ -558,9 +568,9 @@ Partial Public Class clsRS232
                     If NewValue Then
                         ' 3 and 4 are the SETRTS and CLEARRTS codes from Lines. A closed port
                         ' ignores the call.
-                        EscapeCommFunction(mHandleCom, CLng(3))
+                        EscapeCommFunction(mHandleCom, 3)
                     Else
-                        EscapeCommFunction(mHandleCom, CLng(4))
+                        EscapeCommFunction(mHandleCom, 4)
                     End If
                 End If
             Catch ex As Exception
@@ -883,14 +893,14 @@ Partial Public Class clsRS232
     End Sub
 
     ''' <summary>
-    ''' A Bytes2Read of 0 is replaced by BufferSize and kept, so later reads use that count too.
+    ''' A Bytes2Read of 0 is replaced by BufferSize, at most 256, and kept, so later reads use that count too.
     ''' Exceptions are logged, not thrown, so check the flag properties afterwards.
     ''' </summary>
     Public Sub Read()
         Try
             moThreadRx = Nothing
             If miBytes2Read = 0 Then
-                miBytes2Read = miBufferSize
+                miBytes2Read = Math.Min(miBufferSize, 256)
             End If
 
             If mHandleCom = INVALID_HANDLE_VALUE Then
@@ -941,7 +951,11 @@ Partial Public Class clsRS232
         Try
             lBytesSent = 0
             If pXmtBuff.ToInt64() <> 0 Then
-                If Not mabtTmpTxBuf Is Nothing Then
+                If Not mabtTmpTxBuf Is Nothing AndAlso UBound(mabtTmpTxBuf) >= 256 Then
+                    If (ActivityLog.Logger IsNot Nothing) Then
+                        ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, "WriteUARTBuffer: Buffer is longer than 256 bytes")
+                    End If
+                ElseIf Not mabtTmpTxBuf Is Nothing Then
                     For ix = 0 To UBound(mabtTmpTxBuf)
                         Runtime.InteropServices.Marshal.WriteByte(pXmtBuff, ix, mabtTmpTxBuf(ix))
                     Next
