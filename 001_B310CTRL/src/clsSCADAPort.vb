@@ -204,7 +204,7 @@ Public Class clsSCADAPort
             ' The first match wins, so when several slots share broadcast address 32 only the
             ' lowest slot receives the request.
             For i = 0 To 3
-                If mModBusAddresses(i) = ModAddr Then Return mControllers(i).ProcessModMsg(Msg)
+                If mModBusAddresses(i) = ModAddr And ModAddr <> &HFA Then Return mControllers(i).ProcessModMsg(Msg)
             Next
             Return Nothing
         Catch ex As Exception
