@@ -636,7 +636,9 @@ Public Class BF510Synoptic
         ' Inputs 0 and 1 of hardware module 2 drive Lvl 1 and Lvl 2. An active input shows green
         ' with black text, otherwise red with white text. Unlike the valves, which use controller
         ' 0, these read the form's unit.
-        If objController(Me.Unit).HdwModules(2).DigitalIn(0) > 0 Then
+        oHdwMod = Nothing
+        If Not objController(Me.Unit) Is Nothing Then oHdwMod = objController(Me.Unit).HdwModules(2)
+        If Not oHdwMod Is Nothing AndAlso oHdwMod.DigitalIn(0) > 0 Then
             Me.lblLv1.BackColor = Color.LimeGreen
             Me.lblLv1.ForeColor = Color.Black
         Else
@@ -644,7 +646,7 @@ Public Class BF510Synoptic
             Me.lblLv1.ForeColor = Color.White
         End If
 
-        If objController(Me.Unit).HdwModules(2).DigitalIn(1) > 0 Then
+        If Not oHdwMod Is Nothing AndAlso oHdwMod.DigitalIn(1) > 0 Then
             Me.lblLv2.BackColor = Color.LimeGreen
             Me.lblLv2.ForeColor = Color.Black
         Else
