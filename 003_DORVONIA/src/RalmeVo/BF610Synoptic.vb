@@ -532,6 +532,7 @@ Public Class BF610Synoptic
         End If
 
         'update head plate open indicator
+        If Not objController(Unit) Is Nothing Then
         If objController(Unit).HeadplateOpen = True Then
             picHdPlt.Visible = True
             lblHdPlt.Visible = True
@@ -560,6 +561,7 @@ Public Class BF610Synoptic
         Else
             lblLv2.BackColor = Color.Red
             lblLv2.ForeColor = Color.White
+        End If
         End If
 
     End Sub
