@@ -211,7 +211,7 @@ Public Class Formcolor
                 If Loops(iunit, iCtr + iNxtLoop).CascadeFrom = -1 Then
                     Cas = "None"
                     For jj = 0 To 31
-                        If goLoops(iunit, jj).CascadeFrom = Loops(iunit, iCtr + iNxtLoop).LpNumber Then
+                        If Not goLoops(iunit, jj) Is Nothing AndAlso goLoops(iunit, jj).CascadeFrom = Loops(iunit, iCtr + iNxtLoop).LpNumber Then
                             Cas = "Source"
                         End If
                     Next 'jj
@@ -275,11 +275,11 @@ Public Class Formcolor
                     thelabel.Text = Cas
                     thelabel.Tag = CStr(Loops(iunit, iCtr + iNxtLoop).LpNumber)
                 End If
-                ' SetAlarmButton recolours all ten buttons from their Tags, so it must come after
-                ' this row's Tag is set.
-                SetAlarmButton(iunit)
             End If
         Next 'iCtr
+        ' SetAlarmButton recolours all ten buttons from their Tags, so it must come after
+        ' every row's Tag is set.
+        SetAlarmButton(iunit)
 
 
     End Sub
@@ -501,7 +501,8 @@ bottom:
             MainForm.CallGauge(idx) '(CurrentScreen) is then set to the screen name
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - LoopButtonClick")
+            If EvLogger Is Nothing = False Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.SystemError, clsQUAVOVEXEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
         End Try
         '
     End Sub
@@ -766,6 +767,7 @@ bottom:
         '
         MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
         dlgAddLoop.ShowDialog()
+        dlgAddLoop.Dispose()
         MainForm.ChangeScreenDisp(RM.Rs("MAIN"))
 
 

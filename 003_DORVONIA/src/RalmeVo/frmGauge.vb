@@ -4197,6 +4197,7 @@ Partial Public Class frmGauge
             frmAdd.LoopNum = m_LoopNumber
             MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
             frmAdd.ShowDialog()
+            frmAdd.Dispose()
             ' The screen is rebuilt only if the loop is still valid and not a general flow loop
             ' after the dialog.
             If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> clsB310Loop.LpType.Invalid And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> clsB310Loop.LpType.GENERAL_FLOW_LOOP Then

@@ -3412,6 +3412,7 @@ Partial Public Class frmPump
                     frmAddLp.LoopNum = LN
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     frmAddLp.ShowDialog()
+                    frmAddLp.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     FillPumpData()
                     FillControls(iDisplay)
@@ -3477,6 +3478,7 @@ Partial Public Class frmPump
                     frmAddLp.LoopNum = LN
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     frmAddLp.ShowDialog()
+                    frmAddLp.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     FillPumpData()
                     FillControls(iDisplay)
@@ -3540,6 +3542,7 @@ Partial Public Class frmPump
                     frmAddLp.LoopNum = LN
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     frmAddLp.ShowDialog()
+                    frmAddLp.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     FillPumpData()
                     ' The whole screen is redrawn from iDisplay, not just this panel.
