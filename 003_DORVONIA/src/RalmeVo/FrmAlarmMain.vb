@@ -350,8 +350,8 @@ Public Class FrmAlarmMain
                             End If
                             iX = iX + 1
                         End If
-                        ' Index 32 is counted whether or not its row was drawn.
-                        iVLp = iVLp + 1
+                        ' Index 32 is counted only when its row can be drawn.
+                        If UnitIni(iUnit).LowSealPressure = 1 Then iVLp = iVLp + 1
                     Else
                         ' Slots with LoopType -1 get no row and are left out of iVLp.
                         If goLoops(iUnit, iLp + iLpIdx).LoopType <> -1 Then
@@ -435,10 +435,10 @@ Public Class FrmAlarmMain
                                     End If
                                     iX = iX + 1
                                 End If
+                                ' Counted inside the CO2 test, so hidden secondary zone CO2 loops
+                                ' do not add to iVLp.
+                                iVLp = iVLp + 1
                             End If
-                            ' Counted after the CO2 test, so hidden secondary zone CO2 loops still
-                            ' add to iVLp.
-                            iVLp = iVLp + 1
                         End If
                     End If
                 End If
@@ -1471,10 +1471,12 @@ Public Class FrmAlarmMain
             MainForm.ChangeScreen(0)
         Else
             iUnit = NewUnit
-            ' iLpIdx is kept from the previous unit. Colours update only at the next timer tick,
-            ' since SetAlarmButton is not called here.
+            ' The scroll offset restarts at the top for the new unit, and colours are refreshed
+            ' right after the fill.
+            iLpIdx = 0
             iLoop = 0
             FillTable2()
+            SetAlarmButton(iUnit)
         End If
     End Sub
 

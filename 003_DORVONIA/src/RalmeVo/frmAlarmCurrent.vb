@@ -991,6 +991,7 @@ Public Class frmAlarmCurrent
             iUnit = NewUnit
             ' This shows loop 0 of the new unit, not the whole-unit view that 255 gives.
             iLoop = 0
+            ibegin = 0
             UpdateCurrentAlarms()
         End If
     End Sub
