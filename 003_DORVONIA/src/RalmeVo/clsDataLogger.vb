@@ -49,6 +49,7 @@ Partial Public Class clsDataLogger
             Globals.EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.SysMsg, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.Db, "DataLogger TimerElapsed")
         End If
         If moLoops Is Nothing Then
+            mbDataLoggerFlag = False
             Exit Sub
         End If
 
@@ -385,6 +386,17 @@ Partial Public Class clsDataLogger
 
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         Dim iU As Integer
+        If mDLogTmr IsNot Nothing Then
+            ' -1 for both due time and period stops further callbacks before the timer is
+            ' disposed.
+            mDLogTmr.Change(-1, -1)
+            Dim oDone As New Threading.ManualResetEvent(False)
+            If mDLogTmr.Dispose(oDone) Then
+                oDone.WaitOne()
+            End If
+            oDone.Close()
+            mDLogTmr = Nothing
+        End If
         For iU = 0 To 3
             For iL = 0 To 31
                 moDataArray(iU, iL).Dispose()
@@ -396,12 +408,8 @@ Partial Public Class clsDataLogger
         moSettings.Dispose()
         moSettings = Nothing
         moLoops = Nothing
-        If mDLogTmr IsNot Nothing Then
-            ' -1 for both due time and period stops further callbacks before the timer is
-            ' disposed.
-            mDLogTmr.Change(-1, -1)
-            mDLogTmr.Dispose()
-            mDLogTmr = Nothing
+        If mMutex IsNot Nothing Then
+            mMutex.Close()
         End If
     End Sub
 #End Region
