@@ -33,7 +33,7 @@ Public Class clsSecurity
 		Dim iRead As Integer
 
 		Try
-			Dim nextStream As IO.FileStream = IO.File.Open(FilePath, IO.FileMode.Open)
+			Using nextStream As IO.FileStream = IO.File.Open(FilePath, IO.FileMode.Open)
 			Do
 				iRead = nextStream.Read(bBuff, 0, 64)
 				If iRead = 64 Then
@@ -41,7 +41,7 @@ Public Class clsSecurity
 					m_Users.Add(newUser, Microsoft.VisualBasic.UCase(newUser.UserName))
 				End If
 			Loop While iRead = 64
-			nextStream.Close()
+			End Using
 		Catch ex As Exception
 
 		End Try
@@ -52,6 +52,7 @@ Public Class clsSecurity
 		Dim oUser As clsUserInfo
 		Dim nextStream As IO.FileStream
 
+		If Not m_Enabled Then Exit Sub
 		If System.IO.File.Exists(m_File) Then System.IO.File.Delete(m_File)
 
 		nextStream = IO.File.Create(m_File)
@@ -67,7 +68,7 @@ Public Class clsSecurity
 	Public Sub AddUser(ByVal Name As String, ByVal PW As String, ByVal PL As Integer)
 		Dim newUser As clsUserInfo
 
-		If Name = "Service" Then Exit Sub
+		If Microsoft.VisualBasic.UCase(Name) = "SERVICE" Then Exit Sub
 
 		Try
 			newUser = m_Users.Item(Microsoft.VisualBasic.UCase(Name))
@@ -90,7 +91,7 @@ Public Class clsSecurity
 	Public Sub RemoveUser(ByVal Name As String)
 		Dim newUser As clsUserInfo
 
-		If Name = "Service" Then Exit Sub
+		If Microsoft.VisualBasic.UCase(Name) = "SERVICE" Then Exit Sub
 
 		Try
 			newUser = m_Users.Item(Microsoft.VisualBasic.UCase(Name))
@@ -170,8 +171,9 @@ Public Class clsSecurity
 			If m_CurrentUser.PrivilegeLevel <> 0 Then Exit Property
 
 			If nVal = True And m_Enabled = False Then
+				m_Enabled = True
 				If IO.File.Exists(m_BkFile) Then
-					IO.File.Copy(m_BkFile, m_File)
+					IO.File.Copy(m_BkFile, m_File, True)
 					Call IO.File.Delete(m_BkFile)
 					m_Users = Nothing
 					m_Users = New Collection
@@ -188,7 +190,7 @@ Public Class clsSecurity
 
 			ElseIf m_Enabled = True And nVal = False Then
 				If IO.File.Exists(m_File) Then
-					IO.File.Copy(m_File, m_BkFile)
+					IO.File.Copy(m_File, m_BkFile, True)
 					Call IO.File.Delete(m_File)
 				End If
 			End If
