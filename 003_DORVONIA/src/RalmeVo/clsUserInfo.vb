@@ -59,11 +59,11 @@ Public Class clsUserInfo
 		Next i
 
 
-		For i = 0 To Len(m_Name) - 1
+		For i = 0 To Math.Min(Len(m_Name), 32) - 1
 			bBuff(i) = Asc(Mid(m_Name, i + 1, 1)) + 128
 		Next i
 
-		For i = 0 To Len(m_PW) - 1
+		For i = 0 To Math.Min(Len(m_PW), 16) - 1
 			bBuff(i + 32) = Asc(Mid(m_PW, i + 1, 1)) + 128
 		Next i
 
