@@ -480,7 +480,7 @@ Public Class frmAlarmCurrent
             For i = 0 To 11
                 ' Only rows whose slot exists and whose Index is not negative are written, so the
                 ' -1 placeholder leaves the whole table blank.
-                If i <= UBound(aryAlarms) AndAlso aryAlarms(i).Index >= 0 Then
+                If steps + i <= UBound(aryAlarms) AndAlso aryAlarms(steps + i).Index >= 0 Then
                     'only valid rows
                     'get button
                     Dim btn As Button = GetButton(i)
