@@ -21,7 +21,8 @@ Public Class frmAlarmHistory
 #End Region 'End Region Windows Form Designer generated code
 
     ''' <summary>
-    ''' Offset of the entry shown in the top row. Only cmdUp_Click and cmdDown_Click change it.
+    ''' Offset of the entry shown in the top row. cmdUp_Click and cmdDown_Click change it; Purge and
+    ''' ChangeUnitUpdate reset it to 0.
     ''' </summary>
     Dim iBegin As Integer = 0
     Private clrTtleBack As System.Drawing.Color = Globals.clrTitleBack
@@ -229,6 +230,7 @@ Public Class frmAlarmHistory
             lblDesc.TextAlign = ContentAlignment.MiddleCenter
             lblDesc.Font = Globals.stbFont
             lblDesc.BackColor = Me.clrTtleBack
+            lblDesc.ForeColor = clrTtleFore
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-SetupPanel2")
@@ -366,9 +368,9 @@ Public Class frmAlarmHistory
             ' Clearing first matters when the history shrinks or the view scrolls, since only rows
             ' with data are written below.
             Call ClearTable()
-            ' Scrolling applies only above 13 entries (UBound over 12). With 13 or fewer the table
+            ' Scrolling applies only above 12 entries (UBound 12 or more). With 12 or fewer the table
             ' always starts at the first entry, which matches the limit in cmdDown_Click.
-            If UBound(aryAlarms) > DISPROWS Then
+            If UBound(aryAlarms) >= DISPROWS Then
                 iBegin = Me.iBegin
             Else
                 iBegin = 0
@@ -447,9 +449,11 @@ Public Class frmAlarmHistory
 
                     Next iLoop1
                 End If
-                ' The local copy is reset to a single default entry and the screen is cleared
-                ' without reading the file again.
+                ' The local copy is reset to a single placeholder entry, the scroll offset to 0,
+                ' and the screen is cleared without reading the file again.
                 ReDim aryAlarms(0)
+                aryAlarms(0).Index = -1
+                iBegin = 0
                 Call ClearTable()
 
 
@@ -701,9 +705,9 @@ Public Class frmAlarmHistory
     Private Sub cmdDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDown.Click
 
         Try
-            ' Scrolling down stops once the top offset plus 13 passes the last index. FillInTable
-            ' ignores iBegin unless there are more than 13 entries.
-            If (iBegin + DISPROWS + 1 > UBound(aryAlarms)) Then
+            ' Scrolling down stops once the top offset plus 12 passes the last index. FillInTable
+            ' ignores iBegin unless there are more than 12 entries.
+            If (iBegin + DISPROWS > UBound(aryAlarms)) Then
                 Exit Sub
             End If
             iBegin += 1
@@ -741,12 +745,14 @@ Public Class frmAlarmHistory
 
         Else
             iUnit = NewUnit
+            iBegin = 0
 
             'set up for 1st Loop
             iLoop = 0
 
             'load alarm data
             Call FillData()
+            Call SetupPanel4()
 
             'fill in Panel1
             Call FillInTable()
