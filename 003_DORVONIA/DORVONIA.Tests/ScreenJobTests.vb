@@ -131,6 +131,8 @@ Public Class ScreenJobTests
             Dim calib = OpenScreen(Of frmCalib)("btnCal")
             SelectLoop(calib, "DO-1")
             EnterNumber(calib, "txtSpan", "95")
+            ' Windows activates the screen again when the number pad closes.
+            TheProgram.OnUi(Sub() GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(calib, {EventArgs.Empty}))
             TheProgram.Click(calib, "cmdSpan")
             Assert.Equal(95.0F / 4000.0F, Lp(4).CalSpanGain)
             Assert.Equal(0.02375, CDbl(Cfg(4, "CalSpanGain")), 6)

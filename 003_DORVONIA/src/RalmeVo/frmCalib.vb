@@ -52,6 +52,10 @@ Public Class frmCalib
     Private mbEnCalTMFC As Boolean = False
 	Private miEnState As Integer = 0
 	''' <summary>
+	''' Set once the list is built on activation, and cleared when the form is hidden or the unit is set.
+	''' </summary>
+	Private mbListFilled As Boolean = False
+	''' <summary>
 	''' Fetched on demand from objController(0).GSEScaleObj and set to Nothing on release.
 	''' </summary>
 	Private mobjScale As B310CTRL.clsGSEScale
@@ -247,6 +251,7 @@ Public Class frmCalib
     Public Sub UnitNumber(ByVal iValue As Integer)
         Try
             m_UnitNumber = iValue
+            mbListFilled = False
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Calib-UnitNumber")
             If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Exceptions, clsQUAVOVEXEventLogger.LogTargets.File_Only, ex.Message & ex.StackTrace)
@@ -566,6 +571,7 @@ Public Class frmCalib
 
 	Private Sub ListBox1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         Try
+            If ListBox1.SelectedIndex < 0 Then Exit Sub
             Dim Lp As LpItems = ListBox1.Items.Item(ListBox1.SelectedIndex)
             lblLoop.Text = Lp.LoopName
             m_LoopNumber = Lp.LPNum
@@ -715,24 +721,28 @@ Public Class frmCalib
     End Sub
 
     ''' <summary>
-    ''' Runs on every activation, not only the first. Each time it clears the loop selection and
-    ''' rebuilds the list for m_UnitNumber.
+    ''' Runs on every activation and restarts the timer. The loop selection is cleared and the
+    ''' list rebuilt for m_UnitNumber only on the first activation after the form is shown or the
+    ''' unit is set.
     ''' </summary>
     Private Sub frmCalib_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Trace, clsQUAVOVEXEventLogger.LogTargets.File_Only, "frmCalib Activate")
-        m_LoopNumber = 255
-        lblLoop.Text = ""
-        txtCV.Text = ""
+        If Not mbListFilled Then
+            m_LoopNumber = 255
+            lblLoop.Text = ""
+            txtCV.Text = ""
 
-        'need to enable cal for tmfcs if scale maint mode is active
-        If MaintModeTimer > 0 Then mbEnCalTMFC = True
+            'need to enable cal for tmfcs if scale maint mode is active
+            If MaintModeTimer > 0 Then mbEnCalTMFC = True
 
-        FillCAL()
-        FillControls()
-        Panel1.Visible = True
-        lblRawCnt.BackColor = Color.Gainsboro
-        cmdGSESetup.Visible = False
-        cmdGSEDef.Visible = False
+            FillCAL()
+            FillControls()
+            Panel1.Visible = True
+            lblRawCnt.BackColor = Color.Gainsboro
+            cmdGSESetup.Visible = False
+            cmdGSEDef.Visible = False
+            mbListFilled = True
+        End If
         lblFocus.Select()
         Timer1.Enabled = True
         Timer1.Start()
@@ -1040,6 +1050,7 @@ Public Class frmCalib
             Timer1.Stop()  ' can this cause Believed Deadlock?
             Timer1.Enabled = False
             mbEnCalTMFC = False
+            mbListFilled = False
             If Not mobjScale Is Nothing Then
                 If mobjScale.Status = "MenuMode" Then
                     mobjScale.Setup()
@@ -1108,33 +1119,40 @@ Public Class frmCalib
     ''' Sends six default settings to the unit 0 scale with a progress form, then saves them.
     ''' </summary>
     Private Sub SetQUAVOVEXScaleDefaults()
-        Dim frmP As frmProgress
-        mobjScale = objController(0).GSEScaleObj
-        If Not mobjScale Is Nothing Then
-            frmP = New frmProgress
-            frmP.Text = "Setup GSE Scale"
-            frmP.lblStatus.Text = "Sending scale configuration..."
-            frmP.pbProgress.Maximum = 6
-            frmP.pbProgress.Value = 0
-            ' The progress maximum of 6 matches the six Set calls. Adding a setting needs a larger
-            ' Maximum, or setting Value past it throws.
-            frmP.Show()
-            mobjScale.SetDecimalPlaces(1)
-            frmP.pbProgress.Value = 1
-            mobjScale.SetFullScale(125)
-            frmP.pbProgress.Value = 2
-            mobjScale.SetResolution(0)
-            frmP.pbProgress.Value = 3
-            mobjScale.SetUnits(2)
-            frmP.pbProgress.Value = 4
-            mobjScale.SetHiResMode(0)
-            frmP.pbProgress.Value = 5
-            mobjScale.SetCableMode(1)
-            frmP.pbProgress.Value = 6
-            ' Settings are saved only after all six are sent.
-            mobjScale.SaveSettings()
-            frmP.Hide()
-        End If
+        Dim frmP As frmProgress = Nothing
+        Try
+            mobjScale = objController(0).GSEScaleObj
+            If Not mobjScale Is Nothing Then
+                frmP = New frmProgress
+                frmP.Text = "Setup GSE Scale"
+                frmP.lblStatus.Text = "Sending scale configuration..."
+                frmP.pbProgress.Maximum = 6
+                frmP.pbProgress.Value = 0
+                ' The progress maximum of 6 matches the six Set calls. Adding a setting needs a larger
+                ' Maximum, or setting Value past it throws.
+                frmP.Show()
+                mobjScale.SetDecimalPlaces(1)
+                frmP.pbProgress.Value = 1
+                mobjScale.SetFullScale(125)
+                frmP.pbProgress.Value = 2
+                mobjScale.SetResolution(0)
+                frmP.pbProgress.Value = 3
+                mobjScale.SetUnits(2)
+                frmP.pbProgress.Value = 4
+                mobjScale.SetHiResMode(0)
+                frmP.pbProgress.Value = 5
+                mobjScale.SetCableMode(1)
+                frmP.pbProgress.Value = 6
+                ' Settings are saved only after all six are sent.
+                mobjScale.SaveSettings()
+                frmP.Hide()
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Calib-GSEDefaults")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Exceptions, clsQUAVOVEXEventLogger.LogTargets.File_Only, ex.Message & ex.StackTrace)
+        Finally
+            If frmP IsNot Nothing Then frmP.Dispose()
+        End Try
     End Sub
 
     Private Sub txtZStd_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles txtZStd.MouseMove
