@@ -32,6 +32,7 @@ Public Class frmFile
     Dim sPath As String
     Dim sExt As String = ".rp3"
     Dim sTempFile As String
+    Dim bFileOk As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -166,7 +167,7 @@ Public Class frmFile
             If Not (Globals.EvLogger Is Nothing) Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.LogError, clsQUAVOVEXEventLogger.LogTargets.AppLog, exp.Message & exp.StackTrace)
         End Try
         ' This line is outside both Try blocks, so a null m_txt throws to the caller.
-        Me.lstFilename.SelectedIndex = lstFilename.Items.IndexOf(lstFilename.FindString(m_txt.Text))
+        If m_txt.Text <> "" Then Me.lstFilename.SelectedIndex = lstFilename.FindString(m_txt.Text)
         Me.cmdOK.Focus()
     End Sub
 
@@ -278,7 +279,8 @@ Public Class frmFile
     Private Sub lstFilename_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstFilename.SelectedIndexChanged
         Try
             ' Option Strict Off lets the list item convert to String implicitly. With no
-            ' selection, index -1 throws and lands in the message box below.
+            ' selection (index -1) there is nothing to copy.
+            If lstFilename.SelectedIndex < 0 Then Exit Sub
             txtFilename.Text = lstFilename.Items(lstFilename.SelectedIndex)
         Catch exp As Exception
             MsgBox(exp.Message & vbCrLf & vbCrLf & exp.StackTrace, MsgBoxStyle.Critical, "ERROR:File-lstFilenameChg")
@@ -387,12 +389,12 @@ Public Class frmFile
                 MainForm.Timer1.Enabled = False
                 LoadFile()
                 ' LoadFile handles its own errors, so the timer is always re-enabled. The recipe
-                ' file name is recorded even when the load failed.
+                ' file name is recorded only when the load succeeded.
                 MainForm.Timer1.Enabled = True
-                UnitIni(UnitNumber).RecipeFile = txtFilename.Text
+                If bFileOk Then UnitIni(UnitNumber).RecipeFile = txtFilename.Text
             ElseIf Me.i_Mode = 1 Then
                 SaveFile()
-                UnitIni(UnitNumber).RecipeFile = txtFilename.Text
+                If bFileOk Then UnitIni(UnitNumber).RecipeFile = txtFilename.Text
             ElseIf Me.i_Mode = 2 Then   ' EXS file
                 ' VB compares Nothing equal to "", so this also catches the case where sPath has
                 ' never been set.
@@ -472,8 +474,9 @@ Public Class frmFile
             sTmp = ""
             sExt = ""
             tmplen = 0
+            bFileOk = False
             ' The unit being loaded is held here during the load and reset to 255 afterwards. If
-            ' an exception occurs, the reset is skipped and the unit number stays set.
+            ' an exception occurs, it is reset to 255 in the handler.
             bNewCfgUnit = UnitNumber
             sTmp = sPath & txtFilename.Text
             ProgressBar1.Value = 0
@@ -498,7 +501,9 @@ Public Class frmFile
             ProgressBar1.Value = 100
             ProgressBar1.Value = 0
             bNewCfgUnit = 255
+            bFileOk = True
         Catch exp As Exception
+            bNewCfgUnit = 255
             MsgBox(exp.Message & vbCrLf & vbCrLf & exp.StackTrace, MsgBoxStyle.Critical, "ERROR:File-LoadFile")
             If Not (Globals.EvLogger Is Nothing) Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.LogError, clsQUAVOVEXEventLogger.LogTargets.AppLog, exp.Message & exp.StackTrace)
         Finally
@@ -510,6 +515,7 @@ Public Class frmFile
         Dim sTmp As String = ""
         Dim i As Integer = 0
         Try
+            bFileOk = False
             'this is for saving the entire bag data
             sTmp = txtFilename.Text
             i = 0
@@ -523,6 +529,7 @@ Public Class frmFile
                 sFilename = sPath & txtFilename.Text
             End If
             SaveConfigFile(sFilename, UnitNumber, Me.ProgressBar1)
+            bFileOk = True
 
         Catch exp As Exception
             MsgBox(exp.Message & vbCrLf & vbCrLf & exp.StackTrace, MsgBoxStyle.Critical, "ERROR:File-SaveFile")
