@@ -430,10 +430,9 @@ Public Class Frmalarm
                         sAlm = "Unit " & iUnit + 1 & ", " & lblSelectedLp.Text & " --- " & RM.Rs("ADL")
                     End If
                     ' Single-unit systems, judged from unit 0 alone, drop the unit prefix. The
-                    ' first 7 characters are cut, so "Unit 1, Temp --- x" becomes " Temp --- x",
-                    ' keeping the space that followed the comma.
+                    ' first 8 characters are cut, so "Unit 1, Temp --- x" becomes "Temp --- x".
                     If Strings.Left(sAlm, 4) = "Unit" And UnitIni(0).UnitType = UnitTypes.SingleUnit Then
-                        sAlm = Strings.Right(sAlm, Len(sAlm) - 7)
+                        sAlm = Strings.Right(sAlm, Len(sAlm) - 8)
                     End If
                     ' The button reappears only when the text goes from empty to an alarm. After
                     ' an acknowledgment it stays hidden until that alarm clears and trips again.

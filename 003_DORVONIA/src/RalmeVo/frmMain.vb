@@ -73,10 +73,10 @@ Public Class frmMain
 
             Dim isQUAVOVEXRunning As Boolean = False
             isQUAVOVEXRunning = isProcessRunning()
-            ' When isProcessRunning reports True, this instance closes itself and returns before
-            ' the bus is opened.
+            ' When isProcessRunning reports True, this instance ends the process before the bus
+            ' is opened.
             If isQUAVOVEXRunning Then
-                Me.Close()
+                End
                 Exit Sub
             End If
 
@@ -1272,7 +1272,7 @@ Panel_Setup:
                 If (stemp = "") And (RestartTime <> Nothing) Then stemp = "Power Restored " & RestartTime.ToString("dd MMM yyyy   HH:mm:ss", System.Globalization.DateTimeFormatInfo.InvariantInfo)
 
                 ' Since can have list of systems in errormsg, for BFS/BF4, need to get rid of "Unit a" extra info
-                If (Strings.Left(stemp, 4) = "Unit" And (UnitIni(0).UnitType = 1 Or UnitIni(0).UnitType = 2)) Then stemp = Strings.Right(stemp, Len(stemp) - 7)
+                If (Strings.Left(stemp, 4) = "Unit" And (UnitIni(0).UnitType = 1 Or UnitIni(0).UnitType = 2)) Then stemp = Strings.Right(stemp, Len(stemp) - 8)
 
                 MainForm.ChangeErrorMsg(stemp)
 
@@ -1466,7 +1466,7 @@ Panel_Setup:
             ' driven off continuously. It stays on only for the 600 ticks set when the button
             ' turns it on.
             If VesselLightTimer = 0 Then
-                objController(0).BF415VesselLight = False
+                If objController(0) IsNot Nothing Then objController(0).BF415VesselLight = False
                 cmdVesselLight.ForeColor = Color.Black
                 picLampON.Visible = False
                 picLampOff.Visible = True
@@ -2242,6 +2242,7 @@ Panel_Setup:
             u = gSecurityObj.CurrentUser
             If u Is Nothing Then
                 MsgBox("Cannot change password - no user is currently logged on.", MsgBoxStyle.OkOnly, "Security System")
+                frmG.Dispose()
                 Exit Sub
             End If
             frmG.Visible = False
@@ -2249,7 +2250,7 @@ Panel_Setup:
             frmG.SetExistingValue(u.UserName, "")
 
             frmG.ShowDialog()
-            If frmG.Cancel Then Exit Sub
+            If frmG.Cancel Then frmG.Dispose() : Exit Sub
             Dim pasw As String
             pasw = frmG.Password
             Dim stext As String
