@@ -147,12 +147,15 @@ Public Class frmOvrly
     Private Sub SetCtrlButtons()
 
 
-        ' In Fermentation mode 4-Gas is hidden. If the air loop is still in FOURGS, only that loop
-        ' is switched to OFF, and the colours below follow its new mode.
+        ' In Fermentation mode 4-Gas is hidden. If the air loop is still in FOURGS, all four loops
+        ' are switched to OFF, and the colours below follow the air loop's new mode.
         If UnitIni(m_Unit).ControlMode = "Fermentation" Then
             cmd4Gas.Visible = False
             If goLoops(m_Unit, m_Loop).ControlMode = clsB310Loop.ContMode.FOURGS Then
                 Call ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ContMode.OFF)
+                Call ChangeControlMode(m_Unit, m_Loop + 1, clsB310Loop.ContMode.OFF)
+                Call ChangeControlMode(m_Unit, m_Loop + 2, clsB310Loop.ContMode.OFF)
+                Call ChangeControlMode(m_Unit, m_Loop + 3, clsB310Loop.ContMode.OFF)
             End If
         Else
             cmd4Gas.Visible = True
@@ -330,6 +333,7 @@ Public Class frmOvrly
             ChangeSetPoint(m_Unit, m_Loop + 3, m_CO2)
             ChangeSetPoint(m_Unit, m_Loop, m_Air)
         End If
+        fInNum.Dispose()
 
     End Sub
 
@@ -364,6 +368,7 @@ Public Class frmOvrly
             ChangeSetPoint(m_Unit, m_Loop + 2, m_N2)
             ChangeSetPoint(m_Unit, m_Loop, m_Air)
         End If
+        fInNum.Dispose()
 
     End Sub
 
@@ -400,6 +405,7 @@ Public Class frmOvrly
             ChangeSetPoint(m_Unit, m_Loop + 1, m_O2)
             ChangeSetPoint(m_Unit, m_Loop, m_Air)
         End If
+        fInNum.Dispose()
 
     End Sub
 
@@ -425,6 +431,7 @@ Public Class frmOvrly
         ' A non-numeric entry leaves the multiplier unchanged. The CO2 limit is stored as
         ' OutputMult on the CO2 loop.
         If IsNumeric(txtMaxCO2.Text) Then ChangeCO2Multiplier(m_Unit, m_Loop + 3, CSng(txtMaxCO2.Text))
+        fInNum.Dispose()
     End Sub
 
     Private Sub txtPWMPer_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPWMPer.Click
@@ -452,6 +459,7 @@ Public Class frmOvrly
             ChangePWMPeriod(m_Unit, m_Loop + 2, CSng(txtPWMPer.Text) * 1000)
             ChangePWMPeriod(m_Unit, m_Loop + 3, CSng(txtPWMPer.Text) * 1000)
         End If
+        fInNum.Dispose()
     End Sub
 
     Private Sub txtAir_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAir.TextChanged
