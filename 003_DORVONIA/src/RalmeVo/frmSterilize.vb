@@ -385,7 +385,7 @@ Namespace RalmeVo
             Dim oOutput As SequenceController.clsOutputCtrl
             Dim oPhase As SequenceController.clsPhase
 
-            ' Any exception is swallowed. Changes made before the failure stay in memory, but the
+            ' Any exception is reported. Changes made before the failure stay in memory, but the
             ' file is not written.
             Try
 
@@ -427,7 +427,7 @@ Namespace RalmeVo
                 End If
 
             Catch ex As Exception
-
+                MsgBox(ex.Message(), MsgBoxStyle.Critical, "ERROR:Sterilize-SaveSterTemp")
             End Try
         End Sub
 
@@ -549,6 +549,7 @@ Namespace RalmeVo
             Frm.SetExistingValue(RM.Rs("DTIME"), txtDrainTime.Text)
             Frm.SetLimits(0, 240)
             Frm.ShowDialog()
+            Frm.Dispose()
         End Sub
 
 
@@ -563,8 +564,9 @@ Namespace RalmeVo
             Frm.SetExistingValue(RM.Rs("HEATB"), txtHeatB.Text)
             ' With a growth setpoint of 37.0 and a sterilize temperature of 121.0, the keypad
             ' accepts 37.1 to 120.9.
-            Frm.SetLimits(goLoops(0, 1).SetPoint + 0.1, msSterTemp - 0.1)
+            Frm.SetLimits(goLoops(miUnit, 1).SetPoint + 0.1, msSterTemp - 0.1)
             Frm.ShowDialog()
+            Frm.Dispose()
             ' CSng needs numeric text after the dialog closes.
             txtHeatB.Text = Format(CSng(txtHeatB.Text), "##0.0")
 
@@ -590,6 +592,7 @@ Namespace RalmeVo
             Frm.SetExistingValue(RM.Rs("STEMP"), txtSterTemp.Text)
             Frm.SetLimits(TempMax + 0.1, 130)
             Frm.ShowDialog()
+            Frm.Dispose()
             txtSterTemp.Text = Format(CSng(txtSterTemp.Text), "##0.0")
         End Sub
 
@@ -604,6 +607,7 @@ Namespace RalmeVo
             Frm.SetExistingValue(RM.Rs("STIME"), txtSterTime.Text)
             Frm.SetLimits(0, 90)
             Frm.ShowDialog()
+            Frm.Dispose()
         End Sub
 
 
@@ -618,8 +622,9 @@ Namespace RalmeVo
             Frm.SetExistingValue(RM.Rs("COOLB"), txtCoolB.Text)
             ' With a growth setpoint of 37.0 and a sterilize temperature of 121.0, the keypad
             ' accepts 38.0 to 120.9.
-            Frm.SetLimits(goLoops(0, 1).SetPoint + 1, msSterTemp - 0.1)
+            Frm.SetLimits(goLoops(miUnit, 1).SetPoint + 1, msSterTemp - 0.1)
             Frm.ShowDialog()
+            Frm.Dispose()
             txtCoolB.Text = Format(CSng(txtCoolB.Text), "##0.0")
 
         End Sub
@@ -644,7 +649,6 @@ Namespace RalmeVo
             g.FillRectangle(b, ((2 * Size) \ 3) - 1, 1, (Size \ 3) - 1, Height - 4)
 
             b.Dispose()
-            g.Dispose()
 
         End Sub
 
@@ -765,7 +769,6 @@ Namespace RalmeVo
             g.FillRectangle(b, 1, 1, (Size) - 4, Height - 4)
 
             b.Dispose()
-            g.Dispose()
 
         End Sub
 
@@ -780,7 +783,6 @@ Namespace RalmeVo
             g.FillRectangle(b, Size \ 3, 1, (Size \ 3) - 1, Height - 4)
 
             b.Dispose()
-            g.Dispose()
         End Sub
 
 
@@ -796,7 +798,6 @@ Namespace RalmeVo
             g.FillRectangle(b, ((2 * Size) \ 3) - 1, 1, (Size \ 3) - 1, Height - 4)
 
             b.Dispose()
-            g.Dispose()
         End Sub
 
         ''' <summary>
@@ -825,7 +826,7 @@ Namespace RalmeVo
                     Exit Sub
                 End If
 
-                If msHeatBTemp <= goLoops(0, 1).SetPoint Then
+                If msHeatBTemp <= goLoops(miUnit, 1).SetPoint Then
                     MsgBox("Heat B Temperature must be greater than the Growth temperature setpoint.", , "Sterilize Parameter Error")
                     Exit Sub
                 End If
@@ -842,7 +843,7 @@ Namespace RalmeVo
 
                 ' Cool B within 1 degree of the growth setpoint only warns, and No is the default
                 ' answer.
-                If msCoolBTemp < goLoops(0, 1).SetPoint + 1 Then
+                If msCoolBTemp < goLoops(miUnit, 1).SetPoint + 1 Then
                     x = MsgBox("The Cool B Temperature should be at least one Degree above the Growth temperature setpoint.  Are you sure you want to continue?", vbYesNo + vbDefaultButton2, "Sterilize Parameter Error")
                     If x = vbNo Then ' Evaluate response.
                         Exit Sub
@@ -884,18 +885,19 @@ Namespace RalmeVo
             Try
                 Dim lLowLimit As Double, LHighLimit As Double
 
-                lLowLimit = goLoops(0, 1).SPLowLimit
-                LHighLimit = goLoops(0, 1).SPHighLimit
+                lLowLimit = goLoops(miUnit, 1).SPLowLimit
+                LHighLimit = goLoops(miUnit, 1).SPHighLimit
 
                 Dim FrmInNum As New frmInNumber
                 FrmInNum.Visible = False
                 FrmInNum.SetMasterCtl(Me.txtGrowthSP)
-                FrmInNum.SetUnitLoop(0, 1)
+                FrmInNum.SetUnitLoop(miUnit, 1)
                 FrmInNum.IsPump(False)
                 FrmInNum.SetExistingValue(RM.Rs("SP") & " Deg C", txtGrowthSP.Text)
                 FrmInNum.SetChangeItem(ChangeItems.Setpoint)
                 FrmInNum.SetLimits(lLowLimit, LHighLimit)
                 FrmInNum.ShowDialog()
+                FrmInNum.Dispose()
                 ' Shows the setpoint the loop now holds, not the typed text.
                 Me.txtGrowthSP.Text = Format(goLoops(miUnit, 1).SetPoint, "##0.0")
 
@@ -1068,6 +1070,7 @@ Namespace RalmeVo
             Frm.SetExistingValue("Ster Phase Reset Temp", txtReset.Text)
             Frm.SetLimits(0, msSterTemp)
             Frm.ShowDialog()
+            Frm.Dispose()
 
             txtReset.Text = Format(CSng(txtReset.Text), "##0.0")
 
