@@ -79,11 +79,12 @@ Public Class SynValve
     Private Sub SynValve_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         ' Draws 3-pixel stubs at y = 20 out to the picture's edges, which span x = 4 to 36: from 0
         ' to 4 on the left and from 36 to 40 on the right.
-        Dim mypen As New System.Drawing.Pen(System.Drawing.Color.Black, 3)
-        With e.Graphics
-            .DrawLine(mypen, 0, 20, 4, 20)
-            .DrawLine(mypen, 36, 20, 40, 20)
-        End With
+        Using mypen As New System.Drawing.Pen(System.Drawing.Color.Black, 3)
+            With e.Graphics
+                .DrawLine(mypen, 0, 20, 4, 20)
+                .DrawLine(mypen, 36, 20, 40, 20)
+            End With
+        End Using
     End Sub
 
     ''' <summary>
