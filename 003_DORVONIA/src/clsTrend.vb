@@ -199,6 +199,10 @@ Public Class ClsTrend
                 goArry2(i, x) = goArry2(i, x + 1)
                 goArry3(i, x) = goArry3(i, x + 1)
             Next x
+            goArry0(i, 149) = New clsItem
+            goArry1(i, 149) = New clsItem
+            goArry2(i, 149) = New clsItem
+            goArry3(i, 149) = New clsItem
         Next i
 
     End Sub
