@@ -6,7 +6,7 @@
 set -uo pipefail
 root=$(cd "$(dirname "$0")" && pwd)
 run=${RUN_DIR:-$root/run}
-exe=$root/003_DORVONIA/src/bin/Release/net48/DORVONIA.exe
+exe=$root/DORVONIA/src/bin/Release/net48/DORVONIA.exe
 sim=$root/stubs/HardwareSim/bin/Release/net48/HardwareSim.exe
 
 need=""
@@ -24,17 +24,17 @@ mkdir -p "$root/build"
 if [ ! "$root/build/libkernel32.so" -nt "$root/stubs/kernel32.c" ]; then
     gcc -shared -fPIC -O2 -o "$root/build/libkernel32.so" "$root/stubs/kernel32.c" -lpthread || exit 1
 fi
-for p in 003_DORVONIA/src/DORVONIA.vbproj stubs/HardwareSim/HardwareSim.vbproj stubs/System.Management/System.Management.vbproj; do
+for p in DORVONIA/src/DORVONIA.vbproj stubs/HardwareSim/HardwareSim.vbproj stubs/System.Management/System.Management.vbproj; do
     out=$(dotnet build "$root/$p" -c Release -nologo -v q 2>&1) || { echo "$out"; echo "build failed: $p"; exit 1; }
 done
 
 # Under Mono on Linux a backslash is an ordinary file-name character: the PC's C:\DORVONIA\x is
-# the file "C:\DORVONIA\x" in the working folder. The shipped files (003_DORVONIA/Drive/C/... and
+# the file "C:\DORVONIA\x" in the working folder. The shipped files (DORVONIA/Drive/C/... and
 # the built screen strings in the build's Drive/C/...) are copied to those names; D:\Active, the
 # writable flash, gets what the PC's installation put there (the settings from their locked
 # defaults) unless it already has them.
 mkdir -p "$run/D:\\Active\\"
-for drive in "$root/003_DORVONIA/Drive" "$(dirname "$exe")/Drive"; do
+for drive in "$root/DORVONIA/Drive" "$(dirname "$exe")/Drive"; do
     cd "$drive" || exit 1
     find . -type f ! -name .gitattributes | while read -r f; do
         w=${f#./}

@@ -1,6 +1,6 @@
 /*
  * Stand-in for Windows' kernel32 serial, timer and memory calls, for running the
- * program on Linux (Mono).  It provides only the entry points 001_B310CTRL declares,
+ * program on Linux (Mono).  It provides only the entry points B310CTRL declares,
  * and those DORVONIA declares from kernel32, advapi32, user32, winmm, ewfapi.dll (EWF)
  * and Susi.dll (GPIO); DORVONIA.exe.config maps those DLL names to this library.
  *

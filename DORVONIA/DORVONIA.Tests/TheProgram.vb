@@ -216,7 +216,7 @@ Friend Module TheProgram
     ''' </summary>
     Private Sub LayOut(ByVal root As String, ByVal work As String)
         Directory.CreateDirectory(Path.Combine(work, "D:\Active\"))
-        For Each drive In {Path.Combine(root, "003_DORVONIA", "Drive"), Path.Combine(root, "003_DORVONIA", "src", "bin", "Release", "net48", "Drive")}
+        For Each drive In {Path.Combine(root, "DORVONIA", "Drive"), Path.Combine(root, "DORVONIA", "src", "bin", "Release", "net48", "Drive")}
             For Each f In Directory.GetFiles(drive, "*", SearchOption.AllDirectories)
                 Dim part = f.Substring(drive.Length + 1).Split("/"c)
                 If part.Length > 1 Then File.Copy(f, Path.Combine(work, part(0) & ":\" & String.Join("\", part.Skip(1))))
