@@ -231,17 +231,14 @@ Module ScadaPort
     End Sub
 
     Friend Sub SaveControlIniValue(ByVal ctrlr As clsB310Controller, ByVal Sitem As String, ByVal sNewValue As String)
-        Dim sXY As String = ""
         Dim iLoopPointer As Integer = 0
         Dim sEOL As String = ""
         Dim iSearchEnd As Integer = 0
-        Dim sTemp As String = ""
         Dim sSearch As Object = ""
         Dim sFileContents As String = ""
         Dim sNewContents As String = ""
-        Dim sZ1 As String = ""
-        Dim sYL1 As String = ""
-        Dim sJK1 As String = ""
+        Dim sBeforeValue As String = ""
+        Dim sAfterValue As String = ""
         Dim sSetting As String = ""
         Dim sCharbuffer As String = ""
 
@@ -274,16 +271,16 @@ Module ScadaPort
 
             'parse the record
 
-            sZ1 = Microsoft.VisualBasic.Mid(sFileContents, 1, iLoopPointer - 1)
+            sBeforeValue = Microsoft.VisualBasic.Mid(sFileContents, 1, iLoopPointer - 1)
             sSetting = Microsoft.VisualBasic.Mid(sFileContents, iLoopPointer, iSearchEnd - iLoopPointer)
             ' The length works out to everything from the CRLF to the end. With length 30, "=" at
-            ' 10 and CRLF at 15, sZ1 is 9 characters, sSetting is 5, and sJK1 is characters 15 to
-            ' 30.
-            sJK1 = Microsoft.VisualBasic.Mid(sFileContents, iSearchEnd, (Len(sFileContents) - (Len(sZ1) + Len(sSetting))))
+            ' 10 and CRLF at 15, sBeforeValue is 9 characters, sSetting is 5, and sAfterValue is
+            ' characters 15 to 30.
+            sAfterValue = Microsoft.VisualBasic.Mid(sFileContents, iSearchEnd, (Len(sFileContents) - (Len(sBeforeValue) + Len(sSetting))))
 
             ' assemble the string to write to file
             sCharbuffer = "=" & sNewValue
-            sNewContents = sZ1 & sCharbuffer & sJK1
+            sNewContents = sBeforeValue & sCharbuffer & sAfterValue
 
             ' write the data back to the database file
             WriteTextFile(ctrlr.ConfigFilePath, sNewContents, True)

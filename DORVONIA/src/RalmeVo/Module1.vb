@@ -2272,7 +2272,6 @@ Partial Module Module1
     Sub FillUnitIni(ByVal i As Integer)
 
         Dim Start As Integer
-        Dim stop_Renamed As Integer
         Dim strTmp1 As String
         Dim Temp As String
         Dim tmpLen As Integer
@@ -3341,19 +3340,15 @@ Partial Module Module1
     ''==================================================================================================================
     Public Sub SaveIniValue(ByVal Sitem As String, ByVal sNewValue As String)
         Try
-            Dim Literal As String = ""
             Dim startposn As Int32 = 0
             Dim endmarker As String = ""
             Dim endpos As Int32 = 0
             Dim Remainder As String = ""
-            Dim rear As String = ""
             Dim sFilename As String = ""
             Dim rawfile As String = ""
-            Dim Onesection As String = ""
-            Dim Modifiedsection As String = ""
-            Dim Nic As String = ""
-            Dim theSection As String = ""
-            Dim File1 As String = ""
+            Dim sNewSetting As String = ""
+            Dim sOldValue As String = ""
+            Dim sBeforeValue As String = ""
             Dim fileText As String = ""
 
             'determine configuration file to read from
@@ -3391,24 +3386,24 @@ Partial Module Module1
                 Exit Sub
             End If
             'Isolate the front part
-            File1 = Mid(rawfile, 1, startposn - 1)
+            sBeforeValue = Mid(rawfile, 1, startposn - 1)
             'Isolate the current section
-            theSection = Mid(rawfile, startposn, endpos - startposn)
+            sOldValue = Mid(rawfile, startposn, endpos - startposn)
 
             ' The length works out to everything from endpos to the end of the file. For example,
             ' with "A=1" CRLF "B=2" CRLF (10 chars) and Sitem "B", the "=" is at 7 and endpos is
-            ' 9. File1 is "A=1" CRLF "B", theSection is "=2", and the length is 10 - (6 + 2) = 2,
-            ' which is the final CRLF.
-            Remainder = Mid(rawfile, endpos, Len(rawfile) - (Len(File1) + Len(theSection)))
+            ' 9. sBeforeValue is "A=1" CRLF "B", sOldValue is "=2", and the length is
+            ' 10 - (6 + 2) = 2, which is the final CRLF.
+            Remainder = Mid(rawfile, endpos, Len(rawfile) - (Len(sBeforeValue) + Len(sOldValue)))
 
 
-            Nic = "="
-            Nic = Nic & sNewValue
+            sNewSetting = "="
+            sNewSetting = sNewSetting & sNewValue
 
 
-            ' theSection still holds the old "=" and value. Nic rebuilds the "=" so that only the
-            ' value changes and the key and line ending stay as they were.
-            fileText = File1 & Nic & Remainder
+            ' sOldValue still holds the old "=" and value. sNewSetting rebuilds the "=" so that
+            ' only the value changes and the key and line ending stay as they were.
+            fileText = sBeforeValue & sNewSetting & Remainder
 
 
             WriteTextFile(sFilename, fileText, True)
@@ -3425,19 +3420,15 @@ Partial Module Module1
     ''==================================================================================================================
     Public Sub SaveControlIniValue(ByVal Unit As Integer, ByVal Sitem As String, ByVal sNewValue As String)
         Try
-            Dim Literal As String = ""
             Dim startposn As Int32 = 0
             Dim endmarker As String = ""
             Dim endpos As Int32 = 0
             Dim Remainder As String = ""
-            Dim rear As String = ""
             Dim sFilename As String = ""
             Dim rawfile As String = ""
-            Dim Onesection As String = ""
-            Dim Modifiedsection As String = ""
-            Dim Nic As String = ""
-            Dim theSection As String = ""
-            Dim File1 As String = ""
+            Dim sNewSetting As String = ""
+            Dim sOldValue As String = ""
+            Dim sBeforeValue As String = ""
             Dim fileText As String = ""
 
             'determine configuration file to read from
@@ -3475,18 +3466,18 @@ Partial Module Module1
                 Exit Sub
             End If
             'Isolate the front part
-            File1 = Mid(rawfile, 1, startposn - 1)
+            sBeforeValue = Mid(rawfile, 1, startposn - 1)
             'Isolate the current section
-            theSection = Mid(rawfile, startposn, endpos - startposn)
+            sOldValue = Mid(rawfile, startposn, endpos - startposn)
 
-            Remainder = Mid(rawfile, endpos, Len(rawfile) - (Len(File1) + Len(theSection)))
-
-
-            Nic = "="
-            Nic = Nic & sNewValue
+            Remainder = Mid(rawfile, endpos, Len(rawfile) - (Len(sBeforeValue) + Len(sOldValue)))
 
 
-            fileText = File1 & Nic & Remainder
+            sNewSetting = "="
+            sNewSetting = sNewSetting & sNewValue
+
+
+            fileText = sBeforeValue & sNewSetting & Remainder
 
 
             WriteTextFile("D:\Active\" & sFilename, fileText, True)
@@ -5302,15 +5293,15 @@ Partial Module Module1
   ''' Returns "" when the file cannot be read or parsed.
   ''' </summary>
   Public Function GetDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String) As String
-    Dim sSa, sSs, sFileLoc As String
+    Dim sFileContents, sFileLoc As String
     Dim sLoopSection As String = ""
-    sSa = ""
+    sFileContents = ""
     sFileLoc = ""
     GetDBValue = ""
     Try
       sFileLoc = "D:\Active\CONTROL" & iUnit & ".CFG"
-      sSa = ReadTextFile(sFileLoc)
-      sLoopSection = GetLoopSection(sSa, iLoop)
+      sFileContents = ReadTextFile(sFileLoc)
+      sLoopSection = GetLoopSection(sFileContents, iLoop)
       GetDBValue = GetString(sLoopSection, sSection)
       Exit Function
     Catch ex As Exception
@@ -5320,13 +5311,12 @@ Partial Module Module1
     End Try
   End Function
   Public Function GetFSValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String) As String
-    Dim sSa, sSs, sFileLoc, sLoopSection As String
+    Dim sFileContents, sFileLoc, sLoopSection As String
     Dim bFerm As Boolean
     Dim iProg As Integer
     Dim sDefault As String
-    sSa = ""
+    sFileContents = ""
     sFileLoc = ""
-    sSs = ".txt"
     GetFSValue = ""
     Try
       If UnitIni(iUnit).ControlMode = "Fermentation" Then : bFerm = True : Else : bFerm = False : End If
@@ -5355,8 +5345,8 @@ Partial Module Module1
         End Select
       End If
       sFileLoc = "C:\DORVONIA\Locked\BF610CONTROL.DEF"
-      sSa = ReadTextFile(sFileLoc)
-      sLoopSection = GetLoopSection(sSa, iLoop)
+      sFileContents = ReadTextFile(sFileLoc)
+      sLoopSection = GetLoopSection(sFileContents, iLoop)
       GetFSValue = GetString(sLoopSection, sSection)
       Exit Function
     Catch ex As Exception
@@ -5370,13 +5360,13 @@ Partial Module Module1
 #Region "ALARM ARCHIVE"
 
   Public Sub CreateAlarmFile(ByVal iUnit As Integer)
-    Dim sSex, sType, sAlmFile, sT As String
-    sSex = ".txt"
+    Dim sExt, sType, sAlmFile, sT As String
+    sExt = ".txt"
     sType = ".tmp"
 
     Try
-      sAlmFile = "D:\Active\NBSALM0" & iUnit & sSex
-      sT = "C:\DORVONIA\Locked\NBSALM0" & iUnit & sSex
+      sAlmFile = "D:\Active\NBSALM0" & iUnit & sExt
+      sT = "C:\DORVONIA\Locked\NBSALM0" & iUnit & sExt
       If DoesFileExist(sAlmFile) = True Then
       Else
         ' Close releases the handle at once, so later readers and writers can open the file. Only
@@ -5403,13 +5393,13 @@ Partial Module Module1
     End Try
   End Sub
   Public Sub CreateHistoryAlarmFile(ByVal iUnit As Integer)
-    Dim sSex, sType, sAlmFile, sT As String
-    sSex = ".txt"
+    Dim sExt, sType, sAlmFile, sT As String
+    sExt = ".txt"
     sType = ".tmp"
 
     Try
-      sAlmFile = "D:\Active\NBSHIS0" & iUnit & sSex
-      sT = "C:\DORVONIA\Locked\NBSHIS0" & iUnit & sSex
+      sAlmFile = "D:\Active\NBSHIS0" & iUnit & sExt
+      sT = "C:\DORVONIA\Locked\NBSHIS0" & iUnit & sExt
       If DoesFileExist(sAlmFile) = True Then
       Else
         File.Create(sAlmFile).Close()
@@ -5663,27 +5653,27 @@ Partial Module Module1
   ''' </summary>
   Public Function GetNewCurAlarmIndex(ByVal sfile As String) As Integer
     Dim XRd As StreamReader
-    Dim scc As String
+    Dim sLine As String
     Dim sAlmFile As String
     Dim i, coll, j As Integer
     coll = 0
     j = 0
     Try
       XRd = New StreamReader(sfile)
-      scc = XRd.ReadLine
+      sLine = XRd.ReadLine
 
-      Do Until scc = ""
-        Dim sFirst As String = Mid(scc, 1, 1)
+      Do Until sLine = ""
+        Dim sFirst As String = Mid(sLine, 1, 1)
         If sFirst = "[" Then
         Else
           Dim its As New AlarmStruct
-          its = AlarmStringToStruct(scc)
+          its = AlarmStringToStruct(sLine)
           If (its.idx > j) Then
             j = its.idx
           Else
           End If
         End If
-        scc = XRd.ReadLine
+        sLine = XRd.ReadLine
       Loop
       XRd.Close()
       GetNewCurAlarmIndex = j + 1
@@ -5834,26 +5824,26 @@ Partial Module Module1
   Public Function GetNewHisAlarmIndex(ByVal sfile As String) As Integer
     Try
       Dim XRd As StreamReader
-      Dim scc As String
+      Dim sLine As String
       Dim sAlmFile As String
       Dim i, coll, j As Integer
       coll = 0
       j = 0
       XRd = New StreamReader(gsAlmHisFile00)
-      scc = XRd.ReadLine
+      sLine = XRd.ReadLine
 
-      Do Until scc = ""
-        Dim sFirst As String = Mid(scc, 1, 1)
+      Do Until sLine = ""
+        Dim sFirst As String = Mid(sLine, 1, 1)
         If sFirst = "[" Then
         Else
           Dim its As New AlarmStruct
-          its = AlarmStringToStruct(scc)
+          its = AlarmStringToStruct(sLine)
           If (its.idx > j) Then
             j = its.idx
           Else
           End If
         End If
-        scc = XRd.ReadLine
+        sLine = XRd.ReadLine
       Loop
       XRd.Close()
       GetNewHisAlarmIndex = j + 1
@@ -8499,7 +8489,7 @@ Partial Module Module1
 
     Public Function GetDefGain(ByVal UnitType As Integer, ByVal FermMode As Boolean, ByVal LoopType As Integer, ByVal VesselSize As Integer, ByVal Gain As String) As Single
         Dim i As Integer
-        Dim Ambr As String
+        Dim sDefGains As String
         Dim Str As String = "UnitType" & UnitType & "/"
         If FermMode Then
             Str = Str & "Ferm/"
@@ -8554,18 +8544,18 @@ Partial Module Module1
         End If
 
         Str = Str & Gain & "="
-        Ambr = ReadTextFile("C:\DORVONIA\Locked\DefGains.DEF")
-        i = InStr(Ambr, Str)
+        sDefGains = ReadTextFile("C:\DORVONIA\Locked\DefGains.DEF")
+        i = InStr(sDefGains, Str)
         If i > 0 Then
             ' i now points at the "=", so Right keeps everything after it.
             i = i + Len(Str) - 1
-            Ambr = Strings.Right(Ambr, Len(Ambr) - i)
-            i = InStr(Ambr, vbCr)
+            sDefGains = Strings.Right(sDefGains, Len(sDefGains) - i)
+            i = InStr(sDefGains, vbCr)
             ' A value that is empty, runs to end of file with no CR, or is not numeric gives 0.
             If i > 1 Then
-                Ambr = Strings.Left(Ambr, i - 1)
-                If IsNumeric(Ambr) Then
-                    GetDefGain = Ambr
+                sDefGains = Strings.Left(sDefGains, i - 1)
+                If IsNumeric(sDefGains) Then
+                    GetDefGain = sDefGains
                     Exit Function
                 End If
             Else
@@ -8578,26 +8568,26 @@ Partial Module Module1
     End Function
 
     Public Sub BuildUnicodeArray(ByVal Str As String, ByRef OutArray() As Byte)
-        Dim Len_Renamed As Integer
+        Dim iLen As Integer
         Dim i As Integer
 
-        Len_Renamed = Len(Str)
+        iLen = Len(Str)
 
         ' The buffer must hold two bytes per character plus a two-byte terminator. "\\.\C:" has 6
         ' characters and needs indexes 0 to 13.
-        If UBound(OutArray) < (Len_Renamed * 2) + 1 Then
+        If UBound(OutArray) < (iLen * 2) + 1 Then
             MsgBox("Cannot fit string in buffer")
             Exit Sub
         End If
-        For i = 0 To Len_Renamed - 1
+        For i = 0 To iLen - 1
             ' Each character's code goes in the low byte and 0 in the high byte, which is UTF-16
             ' little-endian for single-byte characters.
             OutArray(i * 2) = Asc(Mid(Str, i + 1, 1))
             OutArray((i * 2) + 1) = 0
         Next i
 
-        OutArray(Len_Renamed * 2) = 0
-        OutArray((Len_Renamed * 2) + 1) = 0
+        OutArray(iLen * 2) = 0
+        OutArray((iLen * 2) + 1) = 0
 
     End Sub
 
@@ -8667,7 +8657,7 @@ Partial Module Module1
 
     Public Sub CheckEWFStatus()
         Dim SDirs As String
-        Dim blnffrd As Boolean
+        Dim blnResult As Boolean
         Dim EwfHandle, iStatus As Integer
         Dim cfg As System.IntPtr
         Dim CfgInt(4) As Integer
@@ -8681,8 +8671,8 @@ Partial Module Module1
 
             ' 900 seconds is 15 minutes. Flag 3 writes the setting to the user profile and
             ' broadcasts the change.
-            blnffrd = SystemParametersInfo(SPI_SCREENSAVETIMEOUT, 900, 0, 3)
-            blnffrd = SystemParametersInfo(SPI_SCREENSAVEACTIVE, 1, 0, 3)
+            blnResult = SystemParametersInfo(SPI_SCREENSAVETIMEOUT, 900, 0, 3)
+            blnResult = SystemParametersInfo(SPI_SCREENSAVEACTIVE, 1, 0, 3)
 
             'Remove the ELO Touch PORT mapping from the registry if it exists.
             'delete the LegacyPorts\\Com4 key from ELOTouchScreen in the Registry if it exists.
@@ -8734,7 +8724,7 @@ Partial Module Module1
                 MsgForm.Message = "EwfGetProtectedVolumeConfig returned a null pointer."
                 MsgForm.ShowDialog()
                 MsgForm = Nothing
-                blnffrd = EwfMgrClose(EwfHandle)
+                blnResult = EwfMgrClose(EwfHandle)
                 Exit Sub
             End If
 
@@ -8761,9 +8751,9 @@ Partial Module Module1
                 If File.Exists("D:\Active\EwfDisabled.txt") Then
                     File.Delete("D:\Active\EwfDisabled.txt")
                 End If
-                blnffrd = EwfMgrClose(EwfHandle)
-                blnffrd = CheckTSCalibration()
-                If blnffrd Then
+                blnResult = EwfMgrClose(EwfHandle)
+                blnResult = CheckTSCalibration()
+                If blnResult Then
                     ' We just finished a TouchScreen Calibration - reboot to save the changes that were protected.
                     MsgBox("The system will re-boot to commit the TouchScreen calibration changes.")
                     RebootComputer()
@@ -8777,23 +8767,23 @@ Partial Module Module1
                     MsgForm.Message = "Ewf Enable did not work. - Contact Velrora"
                     MsgForm.ShowDialog()
                     MsgForm = Nothing
-                    blnffrd = EwfMgrClose(EwfHandle)
+                    blnResult = EwfMgrClose(EwfHandle)
                     Exit Sub
                 Else
                     'First time in - Enable EWF and reboot
                     Dim t As StreamWriter = File.CreateText("D:\Active\EwfDisabled.txt")
                     t.Write("Ewf found disabled.")
                     t.Close()
-                    blnffrd = EwfMgrEnable(EwfHandle)
-                    If Not blnffrd Then
+                    blnResult = EwfMgrEnable(EwfHandle)
+                    If Not blnResult Then
                         MsgForm = New frmMsgTimeout
                         MsgForm.Message = "EwfMgrEnable Returned False"
                         MsgForm.ShowDialog()
                         MsgForm = Nothing
-                        blnffrd = EwfMgrClose(EwfHandle)
+                        blnResult = EwfMgrClose(EwfHandle)
                         Exit Sub
                     Else
-                        blnffrd = EwfMgrClose(EwfHandle)
+                        blnResult = EwfMgrClose(EwfHandle)
                         MsgForm = New frmMsgTimeout
                         MsgForm.Message = "Ewf was found disabled - The system will re-boot to enable it."
                         MsgForm.ShowDialog()
