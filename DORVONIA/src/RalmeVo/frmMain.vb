@@ -866,9 +866,9 @@ Panel_Setup:
 
     Private Sub GetTime()
         Try
-            Dim KRYON As DateTime = DateTime.Now
+            Dim dtNow As DateTime = DateTime.Now
             ' dd = 2-digit day #, MMM = 3-character abbrev month, HH:mm = 24-hour format hrs:min
-            Dim strout As String = KRYON.ToString("dd MMM yyyy   HH:mm", System.Globalization.DateTimeFormatInfo.InvariantInfo)
+            Dim strout As String = dtNow.ToString("dd MMM yyyy   HH:mm", System.Globalization.DateTimeFormatInfo.InvariantInfo)
             P2LabelTime.Text = strout
 
         Catch ex As System.Exception

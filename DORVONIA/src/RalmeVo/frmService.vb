@@ -2177,7 +2177,7 @@ Partial Public Class frmService
         Dim HdwMod As clsB310HdwModule
         Dim sp As Integer
         Dim hdw As Integer
-        Dim curranodevalue As Single
+        Dim fPumpOutPct As Single
 
         'If not on screen then get out of here.
         If objController(mUnit) Is Nothing Then Exit Sub
@@ -2192,19 +2192,19 @@ Partial Public Class frmService
             ' A missing module leaves the whole routine. The pumps after it keep their previous
             ' text until a later tick finds the module.
             If HdwMod Is Nothing Then Exit Sub
-            curranodevalue = HdwMod.GetSPWMOutPct(sp)
+            fPumpOutPct = HdwMod.GetSPWMOutPct(sp)
             ' The label shows a scaled value, not the raw PWM percent. Up to 5 the value is
             ' doubled, and above 5 it gets 5 added. Both branches give 10 at a raw value of 5. Raw
             ' 3 shows 6.0, raw 40 shows 45.0, and raw 97 would give 102 and is capped at 100.0.
-            If curranodevalue <= 5 Then
-                curranodevalue = curranodevalue * 2.0F
+            If fPumpOutPct <= 5 Then
+                fPumpOutPct = fPumpOutPct * 2.0F
             Else
-                curranodevalue = curranodevalue + 5.0F
+                fPumpOutPct = fPumpOutPct + 5.0F
             End If
-            If curranodevalue > 100.0 Then
-                curranodevalue = 100.0F
+            If fPumpOutPct > 100.0 Then
+                fPumpOutPct = 100.0F
             End If
-            lblFSP1Out.Text = Format(curranodevalue, "##0.0")
+            lblFSP1Out.Text = Format(fPumpOutPct, "##0.0")
         End If
 
         If CType(lblFSP2Out.Tag, Integer) > 0 Then
@@ -2212,16 +2212,16 @@ Partial Public Class frmService
             sp = CType(lblFSP2Out.Tag, Integer) Mod 256
             HdwMod = objController(mUnit).HdwModules(hdw)
             If HdwMod Is Nothing Then Exit Sub
-            curranodevalue = HdwMod.GetSPWMOutPct(sp)
-            If curranodevalue <= 5 Then
-                curranodevalue = curranodevalue * 2.0F
+            fPumpOutPct = HdwMod.GetSPWMOutPct(sp)
+            If fPumpOutPct <= 5 Then
+                fPumpOutPct = fPumpOutPct * 2.0F
             Else
-                curranodevalue = curranodevalue + 5.0F
+                fPumpOutPct = fPumpOutPct + 5.0F
             End If
-            If curranodevalue > 100 Then
-                curranodevalue = 100.0F
+            If fPumpOutPct > 100 Then
+                fPumpOutPct = 100.0F
             End If
-            lblFSP2Out.Text = Format(curranodevalue, "##0.0")
+            lblFSP2Out.Text = Format(fPumpOutPct, "##0.0")
         End If
 
         If CType(lblFSP3Out.Tag, Integer) > 0 Then
@@ -2229,19 +2229,19 @@ Partial Public Class frmService
             sp = CType(lblFSP3Out.Tag, Integer) Mod 256
             HdwMod = objController(mUnit).HdwModules(hdw)
             If HdwMod Is Nothing Then Exit Sub
-            curranodevalue = HdwMod.GetSPWMOutPct(sp)
+            fPumpOutPct = HdwMod.GetSPWMOutPct(sp)
             ' Pump 3 breaks at 1 instead of 5. Raw 0.5 shows 1.0, raw 1 shows 2.0 and raw 40 shows
             ' 41.0. Both branches give 2 at the break point, so the scale has no jump.
-            If curranodevalue <= 1 Then
-                curranodevalue = curranodevalue * 2.0F
+            If fPumpOutPct <= 1 Then
+                fPumpOutPct = fPumpOutPct * 2.0F
             Else
-                curranodevalue = curranodevalue + 1.0F
+                fPumpOutPct = fPumpOutPct + 1.0F
             End If
 
-            If curranodevalue > 100 Then
-                curranodevalue = 100.0F
+            If fPumpOutPct > 100 Then
+                fPumpOutPct = 100.0F
             End If
-            lblFSP3Out.Text = Format(curranodevalue, "##0.0")
+            lblFSP3Out.Text = Format(fPumpOutPct, "##0.0")
         End If
 
     End Sub

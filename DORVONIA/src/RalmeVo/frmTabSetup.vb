@@ -4027,11 +4027,11 @@ Partial Public Class frmTabSetup
     Dim lpos As Integer
     Dim brBrush As Brush
     Dim bgBrush As Brush
-    Dim Fred As Drawing.Font
+    Dim OurFont As Drawing.Font
     Dim tname As String, sname As String
     Dim MRect As Rectangle
     ' The font and both brushes are created on every draw and disposed at the end of the handler.
-    Fred = New Drawing.Font("Arial", 9, FontStyle.Bold)
+    OurFont = New Drawing.Font("Arial", 9, FontStyle.Bold)
     If Unit1Modules.GetSelected(eventArgs.Index) Then
       brBrush = New SolidBrush(Color.White)
       bgBrush = New SolidBrush(Color.Blue)
@@ -4043,37 +4043,37 @@ Partial Public Class frmTabSetup
     MRect = eventSender.GetItemRectangle(eventArgs.Index)
     eventArgs.Graphics.FillRectangle(bgBrush, MRect)
     If eventArgs.Index = 0 Then
-      eventArgs.Graphics.DrawString("Module", Fred, brBrush, MRect.Left + 2, MRect.Top)
-      eventArgs.Graphics.DrawString("Status", Fred, brBrush, MRect.Left + 122, MRect.Top)
-      eventArgs.Graphics.DrawString("Good", Fred, brBrush, MRect.Left + 182, MRect.Top)
-      eventArgs.Graphics.DrawString("Errors", Fred, brBrush, MRect.Left + 232, MRect.Top)
+      eventArgs.Graphics.DrawString("Module", OurFont, brBrush, MRect.Left + 2, MRect.Top)
+      eventArgs.Graphics.DrawString("Status", OurFont, brBrush, MRect.Left + 122, MRect.Top)
+      eventArgs.Graphics.DrawString("Good", OurFont, brBrush, MRect.Left + 182, MRect.Top)
+      eventArgs.Graphics.DrawString("Errors", OurFont, brBrush, MRect.Left + 232, MRect.Top)
     ElseIf eventArgs.Index < Unit1Modules.Items.Count Then
       sname = Unit1Modules.Items.Item(eventArgs.Index)
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 2, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 2, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 122, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 122, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 182, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 182, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 242, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 242, MRect.Top)
       End If
     End If
-    Fred.Dispose()
+    OurFont.Dispose()
     brBrush.Dispose()
     bgBrush.Dispose()
   End Sub
@@ -4086,10 +4086,10 @@ Partial Public Class frmTabSetup
     Dim lpos As Integer
     Dim brBrush As Brush
     Dim bgBrush As Brush
-    Dim Fred As Drawing.Font
+    Dim OurFont As Drawing.Font
     Dim tname As String, sname As String
     Dim MRect As Rectangle
-    Fred = New Drawing.Font("Arial", 9, FontStyle.Bold)
+    OurFont = New Drawing.Font("Arial", 9, FontStyle.Bold)
     If Unit2Modules.GetSelected(eventArgs.Index) Then
       brBrush = New SolidBrush(Color.White)
       bgBrush = New SolidBrush(Color.Blue)
@@ -4100,37 +4100,37 @@ Partial Public Class frmTabSetup
     MRect = eventSender.GetItemRectangle(eventArgs.Index)
     eventArgs.Graphics.FillRectangle(bgBrush, MRect)
     If eventArgs.Index = 0 Then
-      eventArgs.Graphics.DrawString("Module", Fred, brBrush, MRect.Left + 2, MRect.Top)
-      eventArgs.Graphics.DrawString("Status", Fred, brBrush, MRect.Left + 122, MRect.Top)
-      eventArgs.Graphics.DrawString("Good", Fred, brBrush, MRect.Left + 182, MRect.Top)
-      eventArgs.Graphics.DrawString("Errors", Fred, brBrush, MRect.Left + 232, MRect.Top)
+      eventArgs.Graphics.DrawString("Module", OurFont, brBrush, MRect.Left + 2, MRect.Top)
+      eventArgs.Graphics.DrawString("Status", OurFont, brBrush, MRect.Left + 122, MRect.Top)
+      eventArgs.Graphics.DrawString("Good", OurFont, brBrush, MRect.Left + 182, MRect.Top)
+      eventArgs.Graphics.DrawString("Errors", OurFont, brBrush, MRect.Left + 232, MRect.Top)
     ElseIf eventArgs.Index < Unit2Modules.Items.Count Then
       sname = Unit2Modules.Items.Item(eventArgs.Index)
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 2, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 2, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 122, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 122, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 182, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 182, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 242, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 242, MRect.Top)
       End If
     End If
-    Fred.Dispose()
+    OurFont.Dispose()
     brBrush.Dispose()
     bgBrush.Dispose()
   End Sub
@@ -4143,10 +4143,10 @@ Partial Public Class frmTabSetup
     Dim lpos As Integer
     Dim brBrush As Brush
     Dim bgBrush As Brush
-    Dim Fred As Drawing.Font
+    Dim OurFont As Drawing.Font
     Dim tname As String, sname As String
     Dim MRect As Rectangle
-    Fred = New Drawing.Font("Arial", 9, FontStyle.Bold)
+    OurFont = New Drawing.Font("Arial", 9, FontStyle.Bold)
     If Unit3Modules.GetSelected(eventArgs.Index) Then
       brBrush = New SolidBrush(Color.White)
       bgBrush = New SolidBrush(Color.Blue)
@@ -4157,37 +4157,37 @@ Partial Public Class frmTabSetup
     MRect = eventSender.GetItemRectangle(eventArgs.Index)
     eventArgs.Graphics.FillRectangle(bgBrush, MRect)
     If eventArgs.Index = 0 Then
-      eventArgs.Graphics.DrawString("Module", Fred, brBrush, MRect.Left + 2, MRect.Top)
-      eventArgs.Graphics.DrawString("Status", Fred, brBrush, MRect.Left + 122, MRect.Top)
-      eventArgs.Graphics.DrawString("Good", Fred, brBrush, MRect.Left + 182, MRect.Top)
-      eventArgs.Graphics.DrawString("Errors", Fred, brBrush, MRect.Left + 232, MRect.Top)
+      eventArgs.Graphics.DrawString("Module", OurFont, brBrush, MRect.Left + 2, MRect.Top)
+      eventArgs.Graphics.DrawString("Status", OurFont, brBrush, MRect.Left + 122, MRect.Top)
+      eventArgs.Graphics.DrawString("Good", OurFont, brBrush, MRect.Left + 182, MRect.Top)
+      eventArgs.Graphics.DrawString("Errors", OurFont, brBrush, MRect.Left + 232, MRect.Top)
     ElseIf eventArgs.Index < Unit3Modules.Items.Count Then
       sname = Unit3Modules.Items.Item(eventArgs.Index)
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 2, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 2, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 122, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 122, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 182, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 182, MRect.Top)
         sname = Microsoft.VisualBasic.Right(sname, Len(sname) - lpos)
       End If
       lpos = InStr(sname, "|")
       If lpos > 1 Then
         tname = Microsoft.VisualBasic.Left(sname, lpos - 1)
-        eventArgs.Graphics.DrawString(tname, Fred, brBrush, MRect.Left + 242, MRect.Top)
+        eventArgs.Graphics.DrawString(tname, OurFont, brBrush, MRect.Left + 242, MRect.Top)
       End If
     End If
-    Fred.Dispose()
+    OurFont.Dispose()
     brBrush.Dispose()
     bgBrush.Dispose()
   End Sub

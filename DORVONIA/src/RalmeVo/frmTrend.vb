@@ -1054,7 +1054,7 @@ Public Class frmTrend
         Dim LogInterval As Long
         Dim TempTime As Long
         Dim TrendValue As String
-        Dim StartTime_Renamed As Long
+        Dim lLastSampleTime As Long
         Dim TrendYPos As Single
         Dim MaxScale, MinScale As Single
         LogInterval = moLogger.GetLogInterval(miUnitNumber, LpNum)
@@ -1071,7 +1071,7 @@ Public Class frmTrend
         ' point for AppendTrace.
         LastX(LpPos) = -1
         LastY(LpPos) = -1
-        StartTime_Renamed = 0
+        lLastSampleTime = 0
 
         Dim TrendXPos As Integer = 1
 
@@ -1081,7 +1081,7 @@ Public Class frmTrend
         TempTime = ((Start - (Width * TrendXPos) \ FinalX) \ LogInterval) * LogInterval
         Do While TempTime > 0 And TrendXPos < FinalX
             ' Neighbouring pixels that map to the same TempTime are not fetched or drawn again.
-            If TempTime <> StartTime_Renamed Then
+            If TempTime <> lLastSampleTime Then
                 If moLogger.TrendSettings.TrendParam(miUnitNumber, LpPos) = 0 Then
                     TrendValue = moLogger.GetLoggerData(miUnitNumber, LpNum, TempTime)
                 Else
@@ -1109,7 +1109,7 @@ Public Class frmTrend
                     LastY(LpPos) = -1
 
                 End If
-                StartTime_Renamed = TempTime
+                lLastSampleTime = TempTime
 
             End If
             TrendXPos += 1
