@@ -117,7 +117,7 @@ Public Class clsB310ControlBus
             Catch excpt As System.Exception
                 If Not (ActivityLog.Logger Is Nothing) _
                     Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-                     clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+                     clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
             End Try
 
         End Set
@@ -166,7 +166,7 @@ Public Class clsB310ControlBus
             Catch excpt As System.Exception
                 If Not (ActivityLog.Logger Is Nothing) _
                     Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-                     clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+                     clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
             End Try
 
         End Set
@@ -401,7 +401,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub 'New
@@ -472,7 +472,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) Then _
             ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub 'Dispose
@@ -613,7 +613,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
         ' Reached only after an exception; the function then returns the default False.
@@ -737,7 +737,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
 
             mbCommPauseReq = False
             mbCommPauseAck = False
@@ -869,7 +869,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub
@@ -900,7 +900,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
 
@@ -943,7 +943,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
 
@@ -1471,7 +1471,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub
@@ -1546,7 +1546,7 @@ Public Class clsB310ControlBus
             Catch excpt As System.Exception
                 If Not (ActivityLog.Logger Is Nothing) Then _
                     ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-                        clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+                        clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
             End Try
             mbInTimer = False
         End If
@@ -1580,7 +1580,7 @@ Public Class clsB310ControlBus
 
                 If Not (ActivityLog.Logger Is Nothing) _
                        Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                            clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInfo Unit " & CType(0, String) & ", Mod " & CType(iModCount, String))
+                            clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInfo Unit " & "0" & ", Mod " & CType(iModCount, String))
 
                 DoModbusFunction(0, 0, objHdw)
 
@@ -1612,7 +1612,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) Then _
             ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-            clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+            clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
 
@@ -1640,7 +1640,7 @@ Public Class clsB310ControlBus
 
                     If Not (ActivityLog.Logger Is Nothing) Then _
                            ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                                clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInputs Unit " & CType(0, String) & ", Mod " & CType(iModCount, String))
+                                clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInputs Unit " & "0" & ", Mod " & CType(iModCount, String))
 
                     DoModbusFunction(1, 0, objHdw)
 
@@ -1683,7 +1683,7 @@ Public Class clsB310ControlBus
                     mbHdwActiveFlag = True
                     If Not (ActivityLog.Logger Is Nothing) Then _
                     ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                    clsQUAVOVEXEventLogger.LogTargets.FILE, "SetOutputs Unit " & CType(0, String) & ", Mod " & CType(iModCount, String))
+                    clsQUAVOVEXEventLogger.LogTargets.FILE, "SetOutputs Unit " & "0" & ", Mod " & CType(iModCount, String))
                     DoModbusFunction(2, 0, objHdw)
 
                     If Not (ActivityLog.Logger Is Nothing) _
@@ -1991,7 +1991,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
 
@@ -2037,7 +2037,7 @@ Public Class clsB310ControlBus
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub
@@ -2051,21 +2051,21 @@ Public Class clsB310ControlBus
 
         Dim enterticks As Long
         Dim frequency As Long
-        Dim tickcount As Integer
+        Dim iResult As Integer
         Dim counter As Long
 
         Try
 
-            tickcount = QueryPerformanceFrequency(frequency)
+            iResult = QueryPerformanceFrequency(frequency)
 
-            If tickcount = 0 Then
+            If iResult = 0 Then
                 MsgBox("High performance timer not supported.")
                 Exit Sub
             End If
 
             ' Get the enter ticks
-            tickcount = QueryPerformanceCounter(enterticks)
-            If tickcount = 0 Then
+            iResult = QueryPerformanceCounter(enterticks)
+            If iResult = 0 Then
                 Exit Sub
             End If
 
@@ -2073,14 +2073,14 @@ Public Class clsB310ControlBus
             enterticks = enterticks + ((frequency \ 1000) * DelayTime)
 
             Do
-                tickcount = QueryPerformanceCounter(counter)
+                iResult = QueryPerformanceCounter(counter)
             Loop While enterticks > counter
 
 
         Catch excpt As System.Exception
             If Not (ActivityLog.Logger Is Nothing) _
             Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
-             clsQUAVOVEXEventLogger.LogTargets.FILE, (CType(excpt.ToString(), String) & " " & excpt.StackTrace))
+             clsQUAVOVEXEventLogger.LogTargets.FILE, (excpt.ToString() & " " & excpt.StackTrace))
         End Try
 
     End Sub

@@ -1702,17 +1702,17 @@ Public Class clsB310Loop
     End Sub
 
     Private Sub ScaleInput()
-        Dim mod_Renamed As clsB310HdwModule
+        Dim oHdwMod As clsB310HdwModule
         Dim RTDTemp As Single
         Dim CalTemp As Single
         Dim Temperature As Single
-        Dim log10 As Double
+        Dim dRatio As Double
         Try
             ' Only module indexes 0-7 are looked up here. Any other index counts as no module.
             If miInpModule >= 0 And miInpModule < 8 Then
-                mod_Renamed = moController.HdwModules(miInpModule)
+                oHdwMod = moController.HdwModules(miInpModule)
             Else
-                mod_Renamed = Nothing
+                oHdwMod = Nothing
             End If
             If meLpType = LpType.LT_AUXOUT Then
                 'Auxilary loops are always on and Fully Open
@@ -1724,9 +1724,9 @@ Public Class clsB310Loop
             If meInType = InType.IT_SERIAL Or meInType = InType.IT_GSESCALE Then
                 'Serial loops and gse loops are always on.
             Else
-                If mod_Renamed Is Nothing = False Then
+                If oHdwMod Is Nothing = False Then
                     ' An inactive module zeroes both values and returns before the filter.
-                    If mod_Renamed.Active = False Then
+                    If oHdwMod.Active = False Then
                         mfCurrVal = 0
                         mfFilterValue = 0
                         Return
@@ -1809,12 +1809,12 @@ Public Class clsB310Loop
                         mfCurrVal = 0
                     End If
                 Case InType.IT_RTD      'temp loop - RTD scale in Celsius and convert if new temp sensor flag is false
-                    miRawInput = mod_Renamed.RTDCount
+                    miRawInput = oHdwMod.RTDCount
                     ' Counts scale to RTDTemp. When CalTemp is below 500 that value is
                     ' corrected from the CalCount channel, and a piecewise-linear table then
                     ' converts it to Celsius.
                     RTDTemp = CSng(miRawInput * 0.0023842)
-                    CalTemp = CSng(mod_Renamed.CalCount * 0.0096)
+                    CalTemp = CSng(oHdwMod.CalCount * 0.0096)
                     If CalTemp < 500 Then RTDTemp = CSng(RTDTemp * (1 + 0.8679 / (99.98 + CalTemp)))
                     ' Each segment starts at a breakpoint and has its own slope. Example:
                     ' RTDTemp 110 falls in the 108.19 segment, giving 20 + 1.81 * 2.571 =
@@ -1841,23 +1841,23 @@ Public Class clsB310Loop
                     End If
                     mfCurrVal = Temperature
                 Case InType.IT_TACH         'agitator loop - input in RPM
-                    miRawInput = mod_Renamed.TachFreq
+                    miRawInput = oHdwMod.TachFreq
                     ' Linear calibration: (raw - InputOffset) * CalGain + CalZero. With the
                     ' tach defaults from AssignInputDev (offset 0, gain 0.12), a raw 1000
                     ' reads 120.
                     mfCurrVal = (miRawInput - miInputOffset) * mfCalGain + mfCalZero
 
                 Case InType.IT_PH
-                    miRawInput = mod_Renamed.pHFreq
+                    miRawInput = oHdwMod.pHFreq
                     ' With the pH defaults (offset 5100, zero 7, gain -0.001675042), a raw
                     ' 5697 gives 7 - 1.0 = 6.0.
                     mfCurrVal = (miRawInput - miInputOffset) * mfCalGain + mfCalZero
                 Case InType.IT_DO
-                    miRawInput = mod_Renamed.DOFreq
+                    miRawInput = oHdwMod.DOFreq
                     ' With the DO defaults (offset 880, gain 0.025), a raw 4880 gives 100.
                     mfCurrVal = (miRawInput - miInputOffset) * mfCalGain + mfCalZero
                 Case InType.IT_COND
-                    miRawInput = mod_Renamed(miInpDev)
+                    miRawInput = oHdwMod(miInpDev)
                     ' Any raw count of 1 or more reads 100; anything else reads 0.
                     If miRawInput >= 1 Then
                         mfCurrVal = 100
@@ -1865,14 +1865,14 @@ Public Class clsB310Loop
                         mfCurrVal = 0
                     End If
                 Case InType.IT_DIGITAL
-                    miRawInput = mod_Renamed(miInpDev)
+                    miRawInput = oHdwMod(miInpDev)
                     If miRawInput >= 1 Then
                         mfCurrVal = 100
                     Else
                         mfCurrVal = 0
                     End If
                 Case InType.IT_ANALOG
-                    miRawInput = mod_Renamed.AnalogIn(miInpDev)
+                    miRawInput = oHdwMod.AnalogIn(miInpDev)
                     'Analog loops have a scale factor (OnModeScale) so the Gas flow can change on/off.
                     If meLpType = LpType.LT_ANALOG Then
                         ' Analog loops are multiplied by OnModeScale, and SetSpan divides
@@ -1895,21 +1895,21 @@ Public Class clsB310Loop
                     ' SS loops. Floating division by zero yields infinity or NaN rather than
                     ' throwing. Those results, and ratios outside 6e-7 .. 1.5e6, are pinned to
                     ' 0 or 14.
-                    log10 = (miRawInput - mfAgitBoostStart) / (mfAgitBoostInc - miRawInput)
-                    If Double.IsPositiveInfinity(log10) Then
+                    dRatio = (miRawInput - mfAgitBoostStart) / (mfAgitBoostInc - miRawInput)
+                    If Double.IsPositiveInfinity(dRatio) Then
                         mfCurrVal = 14
-                    ElseIf Double.IsNegativeInfinity(log10) Then
+                    ElseIf Double.IsNegativeInfinity(dRatio) Then
                         mfCurrVal = 0
-                    ElseIf Double.IsInfinity(log10) Then
+                    ElseIf Double.IsInfinity(dRatio) Then
                         mfCurrVal = 14
-                    ElseIf Double.IsNaN(log10) Then
+                    ElseIf Double.IsNaN(dRatio) Then
                         mfCurrVal = 0
-                    ElseIf log10 <= 0.0000006 Then
+                    ElseIf dRatio <= 0.0000006 Then
                         mfCurrVal = 0
-                    ElseIf log10 >= 1500000 Then
+                    ElseIf dRatio >= 1500000 Then
                         mfCurrVal = 14
                     Else
-                        mfCurrVal = CSng(mfCalZero + Math.Log(log10))
+                        mfCurrVal = CSng(mfCalZero + Math.Log(dRatio))
                     End If
                 Case InType.IT_SSDO
                     If moSerDriver IsNot Nothing Then
@@ -1986,7 +1986,7 @@ Public Class clsB310Loop
         'Use local constants 0=low limit of percent output and 100 = high limit
         'Unless it is an agitator loop in partial
         Dim curMode As ContMode
-        Dim mod_Renamed As clsB310HdwModule
+        Dim oHdwMod As clsB310HdwModule
         Dim LowLimit As Single
         Dim WetOnFlag As Boolean
         Dim temp As Single
@@ -2019,28 +2019,28 @@ Public Class clsB310Loop
                     Case ContMode.CM_4GAS
                         'Manage all 4 gases from pH and DO loop outputs
                         moController.SetOvlTMFC(True)
-                        Dim Carbx As Single
-                        Carbx = moController.pHOut
-                        Dim Oxyx As Single
-                        Oxyx = moController.DOOut
+                        Dim fpHOut As Single
+                        fpHOut = moController.pHOut
+                        Dim fDOOut As Single
+                        fDOOut = moController.DOOut
                         Dim CarbP As Single 'Carbon Dioxide Percent
                         ' Worked example: pHOut -50 and OvlCO2Max 20 give CO2 10 %. DOOut -30
                         ' then gives N2 = 30 - 10 = 20 %, O2 = 0.25 * (-30 + 10), which is
                         ' below 0 and becomes 0 %, and air = 100 - 0 - 20 - 10 = 70 %. A
                         ' positive pH output gives no CO2.
-                        CarbP = CSng(-0.01 * Carbx * moController.OvlCO2Max)
+                        CarbP = CSng(-0.01 * fpHOut * moController.OvlCO2Max)
                         If CarbP < 0 Then CarbP = 0
                         Dim NitP As Single      'Nitrogen percent 
-                        NitP = CSng(-1 * Oxyx - CarbP)
+                        NitP = CSng(-1 * fDOOut - CarbP)
                         If NitP < 0 Then NitP = 0
                         Dim OxyP As Single  'Oxygen Percent
                         ' A positive DO output gives oxygen equal to that output plus a
                         ' quarter of the CO2 share. O2 plus CO2 is capped at 100, and air
                         ' takes what is left, never below 0.
-                        If Oxyx > 0 Then
-                            OxyP = CSng(Oxyx + 0.25 * CarbP)
+                        If fDOOut > 0 Then
+                            OxyP = CSng(fDOOut + 0.25 * CarbP)
                         Else
-                            OxyP = CSng(0.25 * (Oxyx + CarbP))
+                            OxyP = CSng(0.25 * (fDOOut + CarbP))
                             If OxyP < 0 Then OxyP = 0
                         End If
                         If OxyP + CarbP > 100 Then OxyP = 100 - CarbP
@@ -2072,10 +2072,10 @@ Public Class clsB310Loop
                         ' Foam on level input 0 of module 2 turns overlay mixing on, with 100
                         ' % to the air channel and 0 % to the others. No foam turns mixing
                         ' off.
-                        mod_Renamed = moController.HdwModules(2)
-                        If Not (mod_Renamed Is Nothing) Then
+                        oHdwMod = moController.HdwModules(2)
+                        If Not (oHdwMod Is Nothing) Then
                             'Lvl1 wet/Anti-foam mixing control
-                            If (mod_Renamed(0) > 0) Then
+                            If (oHdwMod(0) > 0) Then
                                 'Foaming - Mix Total being used.
                                 moController.SetOvlTMFC(True)
                                 If (miOutADev = 4) Then
@@ -2096,11 +2096,11 @@ Public Class clsB310Loop
                         mfOutPcnt = mfSetPt
                     Case ContMode.CM_WET_ON
                         'Level 2 or 3 Mix control
-                        mod_Renamed = moController.HdwModules(2)
-                        If Not (mod_Renamed Is Nothing) Then
+                        oHdwMod = moController.HdwModules(2)
+                        If Not (oHdwMod Is Nothing) Then
                             ' Same pattern as foam, keyed on level 2. The CM_LVL3_WET case
                             ' below is keyed on level 3.
-                            If mod_Renamed(1) > 0 Then
+                            If oHdwMod(1) > 0 Then
                                 'Level 2 sensed - Mix Total being used
                                 moController.SetOvlTMFC(True)
                                 If miOutADev = 4 Then
@@ -2120,9 +2120,9 @@ Public Class clsB310Loop
                         mfCurrVal = mfSetPt
                         mfOutPcnt = mfSetPt
                     Case ContMode.CM_LVL3_WET
-                        mod_Renamed = moController.HdwModules(2)
-                        If Not (mod_Renamed Is Nothing) Then
-                            If mod_Renamed(2) > 0 Then
+                        oHdwMod = moController.HdwModules(2)
+                        If Not (oHdwMod Is Nothing) Then
+                            If oHdwMod(2) > 0 Then
                                 'Level 3 sensed - Mix total being used
                                 moController.SetOvlTMFC(True)
                                 If miOutADev = 4 Then
@@ -2269,10 +2269,10 @@ Public Class clsB310Loop
                             Exit Sub
                         End If
 
-                        Dim Carbx As Single
-                        Carbx = moController.pHOut
-                        Dim Oxyx As Single
-                        Oxyx = moController.DOOut
+                        Dim fpHOut As Single
+                        fpHOut = moController.pHOut
+                        Dim fDOOut As Single
+                        fDOOut = moController.DOOut
                         Dim CarbP As Single
                         If meContMode = ContMode.CM_4GAS Or meContMode = ContMode.CM_SPARGE _
                                    Or meContMode = ContMode.CM_COA Or meContMode = ContMode.CM_COASPG Then
@@ -2280,10 +2280,10 @@ Public Class clsB310Loop
                             ' the negative side, e.g. pHOut -40 with CO2Mult 25 gives 10 %.
                             ' NH3OA uses the positive side, and the remaining modes use no
                             ' CO2.
-                            CarbP = CSng(-0.01 * Carbx * moController.CO2Mult)
+                            CarbP = CSng(-0.01 * fpHOut * moController.CO2Mult)
                             If CarbP < 0 Then CarbP = 0
                         ElseIf meContMode = ContMode.CM_NH3OA Then
-                            CarbP = CSng(0.01 * Carbx * moController.CO2Mult)
+                            CarbP = CSng(0.01 * fpHOut * moController.CO2Mult)
                             If CarbP < 0 Then CarbP = 0
                         Else
                             CarbP = 0
@@ -2294,14 +2294,14 @@ Public Class clsB310Loop
                             ' NH3OA, COA and COASPG supply no nitrogen.
                             NitP = 0
                         Else
-                            NitP = CSng(-1 * Oxyx - CarbP)
+                            NitP = CSng(-1 * fDOOut - CarbP)
                             If NitP < 0 Then NitP = 0
                         End If
                         Dim OxyP As Single
-                        If Oxyx > 0 Then
-                            OxyP = CSng(Oxyx + 0.25 * CarbP)
+                        If fDOOut > 0 Then
+                            OxyP = CSng(fDOOut + 0.25 * CarbP)
                         Else
-                            OxyP = CSng(0.25 * (Oxyx + CarbP))
+                            OxyP = CSng(0.25 * (fDOOut + CarbP))
                             If OxyP < 0 Then OxyP = 0
                         End If
                         If OxyP + CarbP > 100 Then OxyP = 100 - CarbP
@@ -2373,15 +2373,15 @@ Public Class clsB310Loop
                 LowLimit = -100
             End If
             If miInpModule >= 0 And miInpModule < 8 Then
-                mod_Renamed = moController.HdwModules(miInpModule)
+                oHdwMod = moController.HdwModules(miInpModule)
             Else
-                mod_Renamed = Nothing
+                oHdwMod = Nothing
             End If
             'This is a control loop that has an input module but it is not active
-            If Not (mod_Renamed Is Nothing) Then
+            If Not (oHdwMod Is Nothing) Then
                 ' An input module that exists but is inactive idles the loop and clears
                 ' integral and derivative, so control restarts from zero.
-                If mod_Renamed.Active = False Then
+                If oHdwMod.Active = False Then
                     mfOutPcnt = 0
                     mfIntegral = 0
                     mfDerivative = 0
@@ -2980,12 +2980,12 @@ Public Class clsB310Loop
         End Try
     End Sub
     Private Sub SendOutputs()
-        Dim mod_Renamed As clsB310HdwModule
+        Dim oHdwMod As clsB310HdwModule
         Dim RawOut As Integer
         Try
             ' Outputs A and B share one Try, so an exception while sending A leaves B unsent
             ' for this cycle.
-            mod_Renamed = moController.HdwModules(miOutAModule)
+            oHdwMod = moController.HdwModules(miOutAModule)
             Select Case meOutTypeA
                 Case OutType.OT_SERIAL
                     'If this is a Serial device there is a serial port manager for it.
@@ -2996,22 +2996,22 @@ Public Class clsB310Loop
                     ' scale 0 -100% to a value of 0-1023.
                     RawOut = CInt(mfTransOutA * 10.23)
                     ' CInt rounds halves to even, so 50 % gives 511.5, which becomes 512.
-                    mod_Renamed.SetFPWM(miOutADev, RawOut)
+                    oHdwMod.SetFPWM(miOutADev, RawOut)
                 Case OutType.OT_ANALOG_V
                     ' scale 0 -100% to a value of 0-4095.
                     RawOut = CInt(mfTransOutA * 40.95)
-                    mod_Renamed.SetAnalogOut(miOutADev, RawOut)
+                    oHdwMod.SetAnalogOut(miOutADev, RawOut)
                 Case OutType.OT_ANALOG_I
                     If mbmAmp020 Then
                         ' scale 0 -100% to a value of 0-4095.
                         RawOut = CInt(mfTransOutA * 40.95)
-                        mod_Renamed.SetAnalogOut(miOutADev, RawOut)
+                        oHdwMod.SetAnalogOut(miOutADev, RawOut)
                     Else
                         ' scale 0 -100% to a value of 819-4095.
                         RawOut = CInt(mfTransOutA * 32.76) + 819
                         ' 819 is one fifth of 4095, so 0 % still sends a fifth of full scale,
                         ' and 100 % gives 819 + 3276 = 4095.
-                        mod_Renamed.SetAnalogOut(miOutADev, RawOut)
+                        oHdwMod.SetAnalogOut(miOutADev, RawOut)
                     End If
                 Case OutType.OT_SPWM
                     If meLpType = LpType.LT_GAS Then
@@ -3045,7 +3045,7 @@ Public Class clsB310Loop
                         ' Other loops use their own period, and the duty is the on-time within
                         ' it.
                         RawOut = CInt(mfTransOutA * 0.01 * miPWMPeriod)
-                        mod_Renamed.SetSPWM(miOutADev, miPWMPeriod, RawOut)
+                        oHdwMod.SetSPWM(miOutADev, miPWMPeriod, RawOut)
                     End If
                 Case OutType.OT_ACPHASE
                     'This output condition was treated as a SPWM type of output
@@ -3065,34 +3065,34 @@ Public Class clsB310Loop
                     Else
                         RawOut = CInt(40 * (mfTransOutA))
                     End If
-                    mod_Renamed.SetSPWM(miOutADev, miPWMPeriod, RawOut)
+                    oHdwMod.SetSPWM(miOutADev, miPWMPeriod, RawOut)
             End Select
 
             ' Output B is sent in the same cycle. OT_SERIAL and OT_ACPHASE have no B path
             ' here.
-            mod_Renamed = moController.HdwModules(miOutBModule)
+            oHdwMod = moController.HdwModules(miOutBModule)
             Select Case meOutTypeB
                 Case OutType.OT_FPWM
                     ' scale 0 -100% to a value of 0-1023.
                     RawOut = CInt(mfTransOutB * 10.23)
-                    mod_Renamed.SetFPWM(miOutBDev, RawOut)
+                    oHdwMod.SetFPWM(miOutBDev, RawOut)
                 Case OutType.OT_ANALOG_V
                     ' scale 0 -100% to a value of 0-4095.
                     RawOut = CInt(mfTransOutB * 40.95)
-                    mod_Renamed.SetAnalogOut(miOutBDev, RawOut)
+                    oHdwMod.SetAnalogOut(miOutBDev, RawOut)
                 Case OutType.OT_ANALOG_I
                     If mbmAmp020 Then
                         ' scale 0 -100% to a value of 0-4095.
                         RawOut = CInt(mfTransOutB * 40.95)
-                        mod_Renamed.SetAnalogOut(miOutBDev, RawOut)
+                        oHdwMod.SetAnalogOut(miOutBDev, RawOut)
                     Else
                         ' scale 0 -100% to a value of 819-4095.
                         RawOut = CInt(mfTransOutB * 32.76) + 819
-                        mod_Renamed.SetAnalogOut(miOutBDev, RawOut)
+                        oHdwMod.SetAnalogOut(miOutBDev, RawOut)
                     End If
                 Case OutType.OT_SPWM
                     RawOut = CInt(mfTransOutB * 0.01 * miPWMPeriod)
-                    mod_Renamed.SetSPWM(miOutBDev, miPWMPeriod, RawOut)
+                    oHdwMod.SetSPWM(miOutBDev, miPWMPeriod, RawOut)
             End Select
         Catch ex As Exception
             If ActivityLog.Logger IsNot Nothing Then
