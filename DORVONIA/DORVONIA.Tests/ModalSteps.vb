@@ -23,7 +23,7 @@ Friend NotInheritable Class ModalSteps
         TheProgram.MainForm.EndInvoke(click)
     End Sub
 
-    ''' <summary>Waits for a message box, presses its button of that caption and returns the box's text.</summary>
+    ''' <summary>Waits for a message box, presses its button of that caption, waits for it to close and returns its text.</summary>
     Public Shared Function Answer(ByVal buttonText As String) As String
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim until = Now.AddSeconds(WAIT_S)
@@ -32,8 +32,13 @@ Friend NotInheritable Class ModalSteps
             If box IsNot Nothing Then
                 Dim buttons = CType(box.GetType().GetField("buttons", flags).GetValue(box), Button())
                 Dim button = buttons.First(Function(b) b IsNot Nothing AndAlso b.Text = buttonText)
+                Dim text = CStr(box.GetType().GetField("msgbox_text", flags).GetValue(box))
                 box.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
-                Return CStr(box.GetType().GetField("msgbox_text", flags).GetValue(box))
+                ' The box closes on the program's thread; a busy thread takes a while.
+                Do While box.Visible And Now < until
+                    Thread.Sleep(50)
+                Loop
+                Return text
             End If
             Assert.True(Now < until, "no message box opened in " & WAIT_S & " s")
             Thread.Sleep(100)
