@@ -89,7 +89,7 @@ for _ in $(seq 50); do [ -e COM1 ] && [ -e HW ] && break; sleep 0.1; done
 mono "$sim" HW --unit-type "${UNIT_TYPE:-1}" >hardware.log 2>&1 &
 pids="$pids $!"
 
-# Mono 6.8 draws no text in a Label whose one line is taller than the label (mono/mono 13384): Arial
+# Mono 6.8 draws no text in a Label whose one line is taller than the label: Arial
 # (Liberation Sans here) is drawn at 0.85 of its size so that the small Arial labels draw, and keeps
 # its name on the font it gets, which Mono's drawing asks fontconfig for again.
 printf '<?xml version="1.0"?>\n<fontconfig>\n<include ignore_missing="yes">/etc/fonts/fonts.conf</include>\n<alias binding="same"><family>Microsoft Sans Serif</family><prefer><family>Liberation Sans</family></prefer></alias>\n<match target="font"><test target="pattern" name="family" qual="first"><string>Arial</string></test><edit name="family" mode="prepend"><string>Arial</string></edit><edit name="pixelsize"><times><name>pixelsize</name><double>0.85</double></times></edit></match>\n</fontconfig>\n' >fonts.conf

@@ -48,11 +48,8 @@ Friend Class TCPSCADAComm
             moPortObj = oPort
             TCPPort = iTCPPort
 
-            'Listen on all local IP Addresses
-            Dim LocalIP As IPAddress = IPAddress.Any
-
-            'Set up listener
-            objListener = New TcpListener(LocalIP, miTCPPort)
+            'Set up listener on all local IP Addresses
+            objListener = New TcpListener(IPAddress.Any, miTCPPort)
 
             'Start a background process to handle listener
             If Not objListener Is Nothing Then

@@ -500,11 +500,10 @@ Partial Public Class clsRS232
             Try
                 If mHandleCom <> INVALID_HANDLE_VALUE Then
                     If NewValue Then
-                        ' 5 and 6 are the SETDTR and CLEARDTR codes from Lines. A closed port
-                        ' ignores the call.
-                        EscapeCommFunction(mHandleCom, 5)
+                        ' A closed port ignores the call.
+                        EscapeCommFunction(mHandleCom, Lines.SETDTR)
                     Else
-                        EscapeCommFunction(mHandleCom, 6)
+                        EscapeCommFunction(mHandleCom, Lines.CLEARDTR)
                     End If
                 End If
             Catch ex As Exception
@@ -566,11 +565,10 @@ Partial Public Class clsRS232
             Try
                 If mHandleCom <> INVALID_HANDLE_VALUE Then
                     If NewValue Then
-                        ' 3 and 4 are the SETRTS and CLEARRTS codes from Lines. A closed port
-                        ' ignores the call.
-                        EscapeCommFunction(mHandleCom, 3)
+                        ' A closed port ignores the call.
+                        EscapeCommFunction(mHandleCom, Lines.SETRTS)
                     Else
-                        EscapeCommFunction(mHandleCom, 4)
+                        EscapeCommFunction(mHandleCom, Lines.CLEARRTS)
                     End If
                 End If
             Catch ex As Exception

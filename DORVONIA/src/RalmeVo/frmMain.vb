@@ -77,7 +77,6 @@ Public Class frmMain
             ' is opened.
             If isQUAVOVEXRunning Then
                 End
-                Exit Sub
             End If
 
             Dim myproc As Process()
