@@ -176,7 +176,7 @@ Partial Public Class clsSequencer
   Private Sub CheckPhaseTrigger()
     Dim Lp As Integer
     Dim Sp As Single
-    Dim AlarmStr As String
+    Dim sPhaseName As String
     Dim Val As Single, Chk As String
     Dim I As Integer
     Dim J As Integer
@@ -199,8 +199,8 @@ Partial Public Class clsSequencer
         End If
         'Special case: AlarmLow on phase STERIL
         'This will abort sequence if WTH is below set-point
-        AlarmStr = If(mPhaseNum >= 1 And mPhaseNum <= UBound(mPhases) + 1, UCase(mPhases(mPhaseNum - 1).Name), "")
-        If AlarmStr = "STERIL" Then
+        sPhaseName = If(mPhaseNum >= 1 And mPhaseNum <= UBound(mPhases) + 1, UCase(mPhases(mPhaseNum - 1).Name), "")
+        If sPhaseName = "STERIL" Then
           ' With no heater loop among loops 0 to 31, Lp stays -1 and the check is skipped.
           Lp = -1
           For J = 0 To 31
@@ -579,12 +579,12 @@ Partial Public Class clsSequencer
   End Function
 
   Public Sub WriteSeqConfig(ByVal SeqCfgFile As String)
-    Dim mFilePath As String, p As Integer, oldPtr As Integer
+    Dim sFolder As String, p As Integer, oldPtr As Integer
     Dim XmlWriter As System.Xml.XmlTextWriter
     'If output file directory does not exist, then create it
     If File.Exists(SeqCfgFile) = False Then
       'If directory not found, create it
-      mFilePath = ""
+      sFolder = ""
       ' Finds the last backslash, so the folder part is kept with its trailing separator. Example:
       ' "C:\Seq\cfg.xml" gives "C:\Seq\".
       p = InStr(SeqCfgFile, "\")
@@ -593,8 +593,8 @@ Partial Public Class clsSequencer
         oldPtr = p
         p = InStr(oldPtr + 1, SeqCfgFile, "\")
       Loop
-      mFilePath = Left(SeqCfgFile, oldPtr)
-      Directory.CreateDirectory(mFilePath)
+      sFolder = Left(SeqCfgFile, oldPtr)
+      Directory.CreateDirectory(sFolder)
     End If
     'Create the writer
     Try
@@ -689,7 +689,7 @@ Partial Public Class clsSequencer
     writer.WriteEndElement()  'del PhaseList section
   End Sub
   Private Sub WritePhaseInfo(ByVal writer As System.Xml.XmlTextWriter, ByVal I As Integer)
-    Dim bLoop As String = "None"
+    Dim sLoopName As String = "None"
     Dim pPhase As clsPhase = mPhases(I)
     writer.WriteStartElement("Phase" & CType(I + 1, String))
     AddXMLItem(writer, "PhaseName", pPhase.Name)    'read name
@@ -698,10 +698,10 @@ Partial Public Class clsSequencer
     ' 31 or there is no controller.
     If pPhase.TrigLoop >= 0 And pPhase.TrigLoop < 32 Then
       If Not mCtrlrObj Is Nothing Then
-        bLoop = mCtrlrObj.Loops(pPhase.TrigLoop).LpName
+        sLoopName = mCtrlrObj.Loops(pPhase.TrigLoop).LpName
       End If
     End If
-    AddXMLItem(writer, "TriggerLoop", bLoop)    'read name of loop to watch for next phase start.
+    AddXMLItem(writer, "TriggerLoop", sLoopName)    'read name of loop to watch for next phase start.
     AddXMLItem(writer, "TriggerValue", CType(pPhase.TrigValue, String))  'read value to watch for to start next phase.
     AddXMLItem(writer, "TriggerMode", CType(pPhase.TrigMode, String))    'read type of trigger
     AddXMLItem(writer, "NextPhase", CType(pPhase.NextPhase, String))     'read next phase number

@@ -302,7 +302,7 @@ Public Class BF610Synoptic
         Dim GI As Integer
         Dim Vlv As BF510Valve
         Dim ValveName As String, OutName As String
-        Dim iO As SequenceController.clsOutputCtrl
+        Dim oOutput As SequenceController.clsOutputCtrl
 
         'convert ini names to upper case
 
@@ -338,14 +338,14 @@ Public Class BF610Synoptic
             ' hidden.
             If Not (gobjSeq(0) Is Nothing) And UnitIni(0).UnitType > 0 Then
                 For GI = 1 To gobjSeq(0).GetNumOutputs
-                    iO = gobjSeq(0).Output(GI)
-                    If Not (iO Is Nothing) Then
-                        OutName = UCase$(iO.Name)
+                    oOutput = gobjSeq(0).Output(GI)
+                    If Not (oOutput Is Nothing) Then
+                        OutName = UCase$(oOutput.Name)
                         ' Output names are matched by prefix on outputs 1..GetNumOutputs. Valves
                         ' sharing a Tag, such as valTY5L and valTY5M, bind to the same output.
                         If InStr(OutName, ValveName) = 1 Then
-                            Vlv.ModNum = iO.OutMod
-                            Vlv.DevNum = iO.OutDev
+                            Vlv.ModNum = oOutput.OutMod
+                            Vlv.DevNum = oOutput.OutDev
                             Exit For
                         End If
                     End If
@@ -396,12 +396,12 @@ Public Class BF610Synoptic
         OutName = "P-5A"
         If Not (gobjSeq(0) Is Nothing) And UnitIni(0).UnitType > 0 Then
             For GI = 1 To gobjSeq(0).GetNumOutputs
-                iO = gobjSeq(0).Output(GI)
-                If Not (iO Is Nothing) Then
-                    ValveName = UCase$(iO.Name)
+                oOutput = gobjSeq(0).Output(GI)
+                If Not (oOutput Is Nothing) Then
+                    ValveName = UCase$(oOutput.Name)
                     If InStr(ValveName, OutName) = 1 Then
-                        mCircPumpMod = iO.OutMod
-                        mCircPumpDev = iO.OutDev
+                        mCircPumpMod = oOutput.OutMod
+                        mCircPumpDev = oOutput.OutDev
                         Exit For
                     End If
                 End If

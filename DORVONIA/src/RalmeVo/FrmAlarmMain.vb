@@ -277,10 +277,10 @@ Public Class FrmAlarmMain
             Dim iAlmLp As Integer
             Dim sLpName As String, sLpNum As String
             Dim iLp As Integer, iVLp As Integer
-            Dim sAlmEn As Boolean
-            Dim sAudEn As Boolean
-            Dim sDevEn As Boolean
-            Dim sDevAudEn As Boolean
+            Dim bAlmEn As Boolean
+            Dim bAudEn As Boolean
+            Dim bDevEn As Boolean
+            Dim bDevAudEn As Boolean
             Dim dHighAL As Double
             Dim dLowAL As Double
             Dim dHighDev As Double
@@ -371,12 +371,12 @@ Public Class FrmAlarmMain
                                     sLpName = goLoops(iUnit, iLp + iLpIdx).LpName
                                     dHighAL = goLoops(iUnit, iLp + iLpIdx).ABSHighLimit
                                     dLowAL = goLoops(iUnit, iLp + iLpIdx).ABSLowLimit
-                                    sAlmEn = goLoops(iUnit, iLp + iLpIdx).ABSEnable
-                                    sAudEn = goLoops(iUnit, iLp + iLpIdx).ABSAudible
+                                    bAlmEn = goLoops(iUnit, iLp + iLpIdx).ABSEnable
+                                    bAudEn = goLoops(iUnit, iLp + iLpIdx).ABSAudible
                                     dHighDev = goLoops(iUnit, iLp + iLpIdx).DEVHighLimit
                                     dLowDev = goLoops(iUnit, iLp + iLpIdx).DEVLowLimit
-                                    sDevEn = goLoops(iUnit, iLp + iLpIdx).DEVEnable
-                                    sDevAudEn = goLoops(iUnit, iLp + iLpIdx).DEVAudible
+                                    bDevEn = goLoops(iUnit, iLp + iLpIdx).DEVEnable
+                                    bDevAudEn = goLoops(iUnit, iLp + iLpIdx).DEVAudible
 
                                     Dim oButton As Button = GetButton(iX)
                                     If Not oButton Is Nothing Then
@@ -403,9 +403,9 @@ Public Class FrmAlarmMain
                                     If Not oLabel Is Nothing Then
                                         ' The audible flag alone shows InActive; Audible also
                                         ' needs the alarm enabled.
-                                        If sAlmEn = True And sAudEn = True Then
+                                        If bAlmEn = True And bAudEn = True Then
                                             oLabel.Text = "Audible"
-                                        ElseIf sAlmEn = True Then
+                                        ElseIf bAlmEn = True Then
                                             oLabel.Text = "Active"
                                         Else
                                             oLabel.Text = "InActive"
@@ -424,9 +424,9 @@ Public Class FrmAlarmMain
                                     End If
                                     oLabel = GetDevEn(iX)
                                     If Not oLabel Is Nothing Then
-                                        If sDevEn = True And sDevAudEn = True Then
+                                        If bDevEn = True And bDevAudEn = True Then
                                             oLabel.Text = "Audible"
-                                        ElseIf sDevEn = True Then
+                                        ElseIf bDevEn = True Then
                                             oLabel.Text = "Active"
                                         Else
                                             oLabel.Text = "InActive"
