@@ -313,6 +313,9 @@ Public Class frmOvrly
 
             Message = RM.Rs("OVRLY") & " " & RM.Rs("CO2")
             fInNum.SetExistingValue(Message, txtCO2.Text)
+            ' The refresh stops while the pad is open, so that it cannot overwrite the entry
+            ' before it is read back below; activation starts it again.
+            Timer1.Enabled = False
             fInNum.ShowDialog()
 
             ' The new value is read back from the text box that was passed to SetMasterCtl.
@@ -352,6 +355,7 @@ Public Class frmOvrly
 
             Message = RM.Rs("OVRLY") & " " & RM.Rs("N2")
             fInNum.SetExistingValue(Message, txtN2.Text)
+            Timer1.Enabled = False
             fInNum.ShowDialog()
 
             N2 = CSng(txtN2.Text)
@@ -389,6 +393,7 @@ Public Class frmOvrly
 
             Message = RM.Rs("OVRLY") & " " & RM.Rs("O2")
             fInNum.SetExistingValue(Message, txtO2.Text)
+            Timer1.Enabled = False
             fInNum.ShowDialog()
 
             O2 = CSng(txtO2.Text)
@@ -426,6 +431,7 @@ Public Class frmOvrly
 
         Message = RM.Rs("OVRLY") & " " & RM.Rs("MXCO2")
         fInNum.SetExistingValue(Message, txtMaxCO2.Text)
+        Timer1.Enabled = False
         fInNum.ShowDialog()
 
         ' A non-numeric entry leaves the multiplier unchanged. The CO2 limit is stored as
@@ -448,6 +454,7 @@ Public Class frmOvrly
 
         Message = RM.Rs("OVRLY") & " " & RM.Rs("PWM")
         fInNum.SetExistingValue(Message, txtPWMPer.Text)
+        Timer1.Enabled = False
         fInNum.ShowDialog()
 
         If IsNumeric(txtPWMPer.Text) Then
