@@ -1580,7 +1580,7 @@ Public Class clsB310ControlBus
 
                 If Not (ActivityLog.Logger Is Nothing) _
                        Then ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                            clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInfo Unit " & "0" & ", Mod " & CType(iModCount, String))
+                            clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInfo Unit 0, Mod " & CType(iModCount, String))
 
                 DoModbusFunction(0, 0, objHdw)
 
@@ -1640,7 +1640,7 @@ Public Class clsB310ControlBus
 
                     If Not (ActivityLog.Logger Is Nothing) Then _
                            ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                                clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInputs Unit " & "0" & ", Mod " & CType(iModCount, String))
+                                clsQUAVOVEXEventLogger.LogTargets.FILE, "GetInputs Unit 0, Mod " & CType(iModCount, String))
 
                     DoModbusFunction(1, 0, objHdw)
 
@@ -1683,7 +1683,7 @@ Public Class clsB310ControlBus
                     mbHdwActiveFlag = True
                     If Not (ActivityLog.Logger Is Nothing) Then _
                     ActivityLog.Logger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, _
-                    clsQUAVOVEXEventLogger.LogTargets.FILE, "SetOutputs Unit " & "0" & ", Mod " & CType(iModCount, String))
+                    clsQUAVOVEXEventLogger.LogTargets.FILE, "SetOutputs Unit 0, Mod " & CType(iModCount, String))
                     DoModbusFunction(2, 0, objHdw)
 
                     If Not (ActivityLog.Logger Is Nothing) _
