@@ -25,7 +25,6 @@ Public Class clsB310Controller
     Private moPHoldEndPres As Object = Nothing
     Private miControlNumber As Integer
     Private moSCADAPort As clsSCADAPort
-    Private Shared miScadaUsers As Integer = 0
     Private mbScadaAdded As Boolean = False
     Private mbActive As Boolean
     Private mbAudAlarm As Boolean
@@ -573,7 +572,6 @@ Public Class clsB310Controller
                 End If
                 ScadaPort.mSCADAPort.AddController()
                 mbScadaAdded = True
-                Threading.Interlocked.Increment(miScadaUsers)
             End If
 
 
@@ -685,7 +683,7 @@ Exit001:
             If mbScadaAdded AndAlso (Not (ScadaPort.mSCADAPort Is Nothing)) Then
                 mbScadaAdded = False
                 ScadaPort.mSCADAPort.RmvController()
-                If Threading.Interlocked.Decrement(miScadaUsers) <= 0 Then ScadaPort.mSCADAPort = Nothing
+                If ScadaPort.mSCADAPort.ConnCount = 0 Then ScadaPort.mSCADAPort = Nothing
             End If
 
             If (Not (objAFSSlave Is Nothing)) Then

@@ -269,6 +269,12 @@ Public Class clsSCADAPort
         miConnCount += 1
     End Sub
 
+    Friend ReadOnly Property ConnCount() As Integer
+        Get
+            Return miConnCount
+        End Get
+    End Property
+
     ''' <summary>
     ''' Extra calls at zero do nothing. Addresses and controller slots are kept after the links
     ''' close.
