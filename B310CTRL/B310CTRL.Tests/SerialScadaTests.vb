@@ -1,7 +1,7 @@
 <Collection("Serial lines")>
 Public Class SerialScadaTests
     ''' <summary>A Modbus RTU frame: the bytes and their CRC-16, low byte first.</summary>
-    Private Shared Function Frame(ParamArray bytes() As Byte) As Byte()
+    Friend Shared Function Frame(ParamArray bytes() As Byte) As Byte()
         Dim crc = Crc16(bytes, bytes.Length)
         Return bytes.Concat({CByte(crc And &HFF), CByte(crc >> 8)}).ToArray()
     End Function

@@ -79,8 +79,8 @@ Public Class clsSerialDevice
     Private mbPauseCommThread As Boolean = False
     Private mbCommWasOpen As Boolean = False
 
-    Private Declare Sub CpySngToInt Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Short, ByRef Source As Single, ByVal Length As Long)
-    Private Declare Sub CpyIntToSng Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Single, ByRef Source As UShort, ByVal Length As Long)
+    Private Declare Sub CpySngToInt Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Short, ByRef Source As Single, ByVal Length As IntPtr)
+    Private Declare Sub CpyIntToSng Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As Single, ByRef Source As UShort, ByVal Length As IntPtr)
 
     Public ReadOnly Property PV() As Single
         Get
@@ -620,7 +620,8 @@ Public Class clsSerialDevice
                                 End If
 
                                 If (msProtocol = "ASCII") Or (msProtocol = "Modbus") Then
-                                    If moSerDevMgr.WaitForCommMutex(msCommPort) Then
+                                    bComm2Open = moSerDevMgr.WaitForCommMutex(msCommPort)
+                                    If bComm2Open Then
                                         ' The port number is shared through moSerDevMgr with
                                         ' devices that may use other settings. So for every
                                         ' exchange the port is closed, given this device's baud
@@ -664,6 +665,7 @@ Public Class clsSerialDevice
 
                                         'The comm port is open so close it and allow other devices to use it
                                         moSerDevMgr.ReleaseCommMutex(msCommPort)
+                                        bComm2Open = False
                                     End If
                                 End If
 
@@ -681,9 +683,11 @@ Public Class clsSerialDevice
 
                     'Assemble the polling string to be sent next and build the string (Request)
                     msWorkingString = msReqStr
-                    ' Starts as Nothing. If no request bytes are built, the response read below is
-                    ' skipped and no failure is counted.
+                    ' Both start as Nothing. If no request bytes are built, the response read below
+                    ' is skipped and no failure is counted; a request whose port was not obtained
+                    ' has no response and counts as a failure.
                     baCmd = Nothing
+                    baResp = Nothing
                     If msWorkingString <> "" Then
                         Do
                             If msProtocol = "ASCII" Then
@@ -830,6 +834,13 @@ Public Class clsSerialDevice
                     If miRetries > 3 Then
                         miRetries = 3
                         mfReadValue = 0
+                    End If
+                    ' A port still held from this cycle is closed and handed back, so the other
+                    ' devices on it are not kept waiting.
+                    If bComm2Open Then
+                        moRS232.Close()
+                        moSerDevMgr.ReleaseCommMutex(msCommPort)
+                        bComm2Open = False
                     End If
                     ' The exception may or may not have come while this thread held the edge-port
                     ' mutex. ReleaseMutex throws when the mutex is not owned, so that error is
@@ -1701,7 +1712,7 @@ Public Class clsSerialDevice
         Else
             ' Integer results are stored in a Single, so values above 2^24 lose their lowest
             ' digits: 16777217 reads as 16777216.
-            lValue = System.Convert.ToInt32(iValue(1)) * 65536
+            lValue = System.Convert.ToInt32(iValue(1)) << 16
             lValue = lValue + System.Convert.ToInt32(iValue(0))
             mfReadValue = lValue
         End If
@@ -1768,8 +1779,7 @@ Public Class clsSerialDevice
     End Sub
     ''' <summary>
     ''' Reads in 100-byte chunks and stops only when a read leaves ReceiveData as Nothing. An
-    ''' exception is shown in a message box, which holds up the calling thread until it is closed,
-    ''' and is not rethrown.
+    ''' exception hands the edge-port mutex back and goes on to the caller.
     ''' </summary>
     Private Sub EmptyReceiveBuffer(ByVal objPort As clsRS232)
         Dim baTemp() As Byte
@@ -1783,7 +1793,8 @@ Public Class clsSerialDevice
                 ScadaPort.mEdgePortMutex.ReleaseMutex()
             Loop While Not baTemp Is Nothing
         Catch ex
-            MsgBox("Empty Receive Buffer " + ex.ToString)
+            ScadaPort.mEdgePortMutex.ReleaseMutex()
+            Throw
         End Try
     End Sub
     ''' <summary>
