@@ -152,6 +152,38 @@ Public Class TrendTests
         End Try
     End Sub
 
+    ''' <summary>Pen 4 alone on its axis, on loop 25, which the setup dialog lists too, in red.</summary>
+    <Fact>
+    Public Sub APenOnALoopAbove19HasItsScaleOnItsAxis()
+        TheProgram.Start()
+        Dim settings = Logger().TrendSettings
+        Try
+            TheProgram.OnUi(
+                Sub()
+                    settings.SelectedLoopNumber(0, 4) = 25
+                    settings.DisplayColor(0, 4) = Color.Red
+                    settings.VerticalAxisMode(0) = 4
+                End Sub)
+            Dim trend = OpenTrend()
+            ' The scale's labels stand left of the axis line at x 42.
+            Dim labelled = TheProgram.OnUi(
+                Function()
+                    Using shot As New Bitmap(trend.Width, trend.Height), g = Graphics.FromImage(shot)
+                        GetType(Control).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(trend, {New PaintEventArgs(g, trend.ClientRectangle)})
+                        Return Enumerable.Range(0, 42 * trend.Height).Count(Function(i) shot.GetPixel(i Mod 42, i \ 42).A > 0)
+                    End Using
+                End Function)
+            Assert.True(labelled > 0, "loop 25's axis has no scale")
+        Finally
+            TheProgram.OnUi(
+                Sub()
+                    settings.SelectedLoopNumber(0, 4) = -1
+                    settings.DisplayColor(0, 4) = Color.Empty
+                End Sub)
+            Leave()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TheSampleRateStepsBetween5And60AndTheTimeAxisBetween30MinutesAnd6Days()
         Dim trend = OpenTrend()
@@ -227,6 +259,12 @@ Public Class TrendTests
         ring.LogInterval = 10
         ' 10 and 30 s back as before; the oldest, 43200 s back, is the last the ring still holds.
         Assert.Equal({"8642.0", "8638.0", "4.0", "No Data"}, {ring.GetLoggerData(10), ring.GetLoggerData(30), ring.GetLoggerData(43200), ring.GetLoggerData(43210)})
+        ' To 15 s and back, neither a whole multiple of the other: 30 and 60 s back stay the samples
+        ' then.
+        ring.LogInterval = 15
+        Assert.Equal({"8638.0", "8632.0"}, {ring.GetLoggerData(30), ring.GetLoggerData(60)})
+        ring.LogInterval = 10
+        Assert.Equal({"8638.0", "8632.0"}, {ring.GetLoggerData(30), ring.GetLoggerData(60)})
         ring.LogInterval = 5
         Assert.Equal({"8642.0", "8642.0", "8638.0"}, {ring.GetLoggerData(5), ring.GetLoggerData(10), ring.GetLoggerData(30)})
     End Sub

@@ -139,7 +139,7 @@ Friend Class clsDataArray
             LogInterval = miLogInterval
         End Get
         Set(ByVal Value As Integer)
-            Dim iMult, iNewLogInterval As Integer
+            Dim iNewLogInterval As Integer
             Dim iOldPos, iNewPos As Integer
             Dim iCounter As Integer
 
@@ -167,22 +167,20 @@ Friend Class clsDataArray
                 '1/1 + 1/(x) = 1/X+1
                 '8640 / iMult + l = 8640 => 8640/iMult + x+l/x
                 '*************************************************************
-                iMult = iNewLogInterval \ miLogInterval
-                ' k must ascend: the source at distance k*iMult is read before anything that far
+                ' k must ascend: the source at distance k*new\old is read before anything that far
                 ' back is overwritten, because writes have only reached distance k. Example: 5 to
-                ' 10 s gives iMult 2, and slot 3 back (30 s) takes old slot 6 back (30 s). iMult
-                ' is an integer quotient, so a new interval that is not a whole multiple of the
-                ' old uses the truncated factor.
-                For iCounter = 1 To 8640 \ iMult
+                ' 10 s, slot 3 back (30 s) takes old slot 6 back (30 s); 10 to 15 s, slot 2 back
+                ' (30 s) takes old slot 3 back (30 s).
+                For iCounter = 1 To 8640 * miLogInterval \ iNewLogInterval
                     iOldPos = miLogPosition - iCounter
                     If iOldPos < 0 Then iOldPos = iOldPos + 8640
-                    iNewPos = miLogPosition - iCounter * iMult
+                    iNewPos = miLogPosition - iCounter * iNewLogInterval \ miLogInterval
                     If iNewPos < 0 Then iNewPos = iNewPos + 8640
                     masDataArray(iOldPos) = masDataArray(iNewPos)
                 Next iCounter
 
                 'void values for time beyond retention from the first (possible) new value
-                For iCounter = 8640 \ iMult + 1 To 8639
+                For iCounter = 8640 * miLogInterval \ iNewLogInterval + 1 To 8639
                     iOldPos = miLogPosition - iCounter
                     If iOldPos < 0 Then iOldPos = iOldPos + 8640
                     masDataArray(iOldPos) = 1.0E+20
@@ -199,11 +197,10 @@ Friend Class clsDataArray
                 '1/1 + 1/(x) = 1/X+1
                 '8640 / divisor / (l = 8640) 
                 '*************************************************************
-                iMult = miLogInterval \ iNewLogInterval
-                ' Distance d = 8640 - iCounter runs from 8639 down to 1, so the source at d \
-                ' iMult, never further back than d, is read before it is overwritten. Example: 10
-                ' to 5 s gives iMult 2, and slot 7 back (35 s) takes old slot 3 back (30 s). Each
-                ' old value fills iMult new slots, and the oldest old values drop out. The newest
+                ' Distance d = 8640 - iCounter runs from 8639 down to 1, so the source at d*new\old,
+                ' never further back than d, is read before it is overwritten. Example: 10 to 5 s,
+                ' slot 7 back (35 s) takes old slot 3 back (30 s). Each old value fills the new
+                ' slots of its age, and the oldest old values drop out. The newest
                 ' slots, under one old interval back, take old slot 1: slot 0 is the write
                 ' position, which holds the oldest value.
                 For iCounter = 1 To 8639
@@ -214,8 +211,8 @@ Friend Class clsDataArray
                     iOldPos = miLogPosition - ((8639 + 1) - iCounter)
                     If iOldPos < 0 Then iOldPos = iOldPos + 8640
                     ' Integer division binds before subtraction, so the offset is (8640 -
-                    ' iCounter) \ iMult.
-                    iNewPos = miLogPosition - Math.Max(1, ((8639 + 1) - iCounter) \ iMult)
+                    ' iCounter) * new \ old.
+                    iNewPos = miLogPosition - Math.Max(1, ((8639 + 1) - iCounter) * iNewLogInterval \ miLogInterval)
                     If iNewPos < 0 Then iNewPos = iNewPos + 8640
                     masDataArray(iOldPos) = masDataArray(iNewPos)
 

@@ -111,7 +111,7 @@ Public Class frmTrend
         Dim index As Integer
         Dim lpnum As Integer = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, LoopPos)
 
-        If lpnum >= 0 And lpnum < 20 Then
+        If lpnum >= 0 And lpnum < 32 Then
             Dim lp As clsB310Loop = moLogger.TrendLp(miUnitNumber, lpnum)
             Dim HorizPos As Integer
             Dim VertPos As Integer
@@ -184,7 +184,8 @@ Public Class frmTrend
 
         Dim stFileName As String
         Dim stFinishFileName As String = ""
-        Dim fpExport As System.IO.StreamWriter
+        Dim fpExport As System.IO.StreamWriter = Nothing
+        Dim frmStat As frmProgress = Nothing
         Try
             Dim ffile As New frmFile
 
@@ -212,6 +213,120 @@ Public Class frmTrend
             IO.File.Delete(stFinishFileName)
 
             mbRefGraph = True
+            ' The export runs on the UI thread, so the button is disabled to block a second export
+            ' while it runs.
+            cmdExport.Text = "Busy"
+            cmdExport.BackColor = clrcmdOffBack
+            cmdExport.Enabled = False
+
+            Try
+                ' The data is written to a fixed per-unit working file, overwritten on each export, and
+                ' copied to the chosen name only after it is closed.
+                stFileName = "D:\Active\TrendData0" & miUnitNumber & ".txt"
+
+                If IO.File.Exists(stFileName) Then
+                    IO.File.Delete(stFileName)
+                End If
+
+                fpExport = IO.File.CreateText(stFileName)
+
+
+                LogTime = Now
+                fpExport.WriteLine(UnitIni(miUnitNumber).UnitName & " Trend Data Export")
+                fpExport.WriteLine("Data Exported " & LogTime)
+
+
+                For lp = 0 To 7
+                    If moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp) >= 0 Then
+                        lpnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp)
+
+                        If moLogger.TrendSettings.TrendParam(miUnitNumber, lp) = 0 Then
+                            stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & vbTab
+                        Else
+                            stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & ".SP" & vbTab
+                        End If
+                        TrendRate(lp) = moLogger.GetLogInterval(miUnitNumber, lpnum)
+                        strLine = strLine & "Smpl Rate" & vbTab & TrendRate(lp) & vbTab
+                    End If
+                    tlSamples(lp) = 0
+                Next
+                fpExport.WriteLine(stHeadings)
+                fpExport.WriteLine(strLine)
+
+                frmStat = New frmProgress
+                frmStat.Text = RM.Rs("EXPD")
+
+                frmStat.lblStatus.Text = RM.Rs("EXPL") & " 1"
+                frmStat.pbProgress.Minimum = 0
+                frmStat.pbProgress.Maximum = 8640
+                frmStat.pbProgress.Value = 0
+
+                Dim intProgressCount As Long = 0
+                frmStat.Show()
+                frmStat.Refresh()
+
+                ' At most 8640 rows are written. Each row takes the next available sample for every
+                ' selected loop, and each column pair carries its own timestamp because loops can log at
+                ' different rates.
+                For Minutes = 0 To 1440 * 6
+                    stHeadings = ""
+                    FinishFile = True
+                    For lp = 0 To 7
+                        If moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp) >= 0 Then
+                            lpnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp)
+                            sValue = "No Data"
+                            ' Samples are read oldest first. Index n lies (8640 − n) × rate seconds back,
+                            ' so at rate 5 the first is 43200 s ago. "No Data" samples are skipped until a
+                            ' value is found or all 8640 are used.
+                            Do While sValue = "No Data" And tlSamples(lp) < 8640
+                                TempTime = (8640 - tlSamples(lp)) * TrendRate(lp)
+                                If moLogger.TrendSettings.TrendParam(miUnitNumber, lp) = 0 Then
+                                    sValue = moLogger.GetLoggerData(miUnitNumber, lpnum, TempTime)
+                                Else
+                                    sValue = moLogger.GetSPData(miUnitNumber, lpnum, TempTime)
+                                End If
+                                tlSamples(lp) += 1
+                            Loop
+                            ' The export finishes only when every selected loop has used up its 8640
+                            ' samples.
+                            If tlSamples(lp) < 8640 Then
+                                FinishFile = False
+                            End If
+                            If sValue = "No Data" Then
+                                stHeadings = stHeadings & "   " & vbTab & "   " & vbTab
+                            Else
+                                ' All timestamps are measured back from the single LogTime taken at the
+                                ' start, so every row uses the same reference.
+                                stHeadings = stHeadings & DateAdd(DateInterval.Second, -TempTime, LogTime) & vbTab
+                                stHeadings = stHeadings & sValue & vbTab
+                            End If
+                        End If
+
+                    Next
+                    fpExport.WriteLine(stHeadings)
+                    If FinishFile Then Exit For 'end export
+                    ' The progress bar and status are refreshed every 120 rows.
+                    If Minutes Mod 120 = 0 Then
+                        frmStat.pbProgress.Value = CInt(Minutes)
+                        frmStat.lblStatus.Text = RM.Rs("EXPL") & " " & Minutes
+                        frmStat.Refresh()
+                    End If
+                Next
+                fpExport.Flush()
+                fpExport.Close()
+                FileCopy(stFileName, stFinishFileName)
+            Finally
+                ' Whatever ended the export, the progress window goes, the working file is closed
+                ' and the button is free again.
+                If frmStat IsNot Nothing Then
+                    frmStat.Visible = False
+                    frmStat.Hide()
+                End If
+                If fpExport IsNot Nothing Then fpExport.Close()
+                cmdExport.Enabled = True
+                cmdExport.Text = "Export"
+                cmdExport.BackColor = clrInnerButtonBack
+            End Try
         Catch e As Exception
             MsgBox(e.Message, MsgBoxStyle.Critical, "ERROR:Trend - Export")
             If EvLogger IsNot Nothing Then
@@ -222,112 +337,6 @@ Public Class frmTrend
         Finally
 
         End Try
-        ' The export runs on the UI thread, so the button is disabled to block a second export
-        ' while it runs.
-        cmdExport.Text = "Busy"
-        cmdExport.BackColor = clrcmdOffBack
-        cmdExport.Enabled = False
-
-        ' The data is written to a fixed per-unit working file, overwritten on each export, and
-        ' copied to the chosen name only after it is closed.
-        stFileName = "D:\Active\TrendData0" & miUnitNumber & ".txt"
-
-        If IO.File.Exists(stFileName) Then
-            IO.File.Delete(stFileName)
-        End If
-
-        fpExport = IO.File.CreateText(stFileName)
-
-
-        LogTime = Now
-        fpExport.WriteLine(UnitIni(miUnitNumber).UnitName & " Trend Data Export")
-        fpExport.WriteLine("Data Exported " & LogTime)
-
-
-        For lp = 0 To 7
-            If moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp) >= 0 Then
-                lpnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp)
-
-                If moLogger.TrendSettings.TrendParam(miUnitNumber, lp) = 0 Then
-                    stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & vbTab
-                Else
-                    stHeadings = stHeadings & "Time" & vbTab & moLogger.TrendLp(miUnitNumber, lpnum).LpName & ".SP" & vbTab
-                End If
-                TrendRate(lp) = moLogger.GetLogInterval(miUnitNumber, lpnum)
-                strLine = strLine & "Smpl Rate" & vbTab & TrendRate(lp) & vbTab
-            End If
-            tlSamples(lp) = 0
-        Next
-        fpExport.WriteLine(stHeadings)
-        fpExport.WriteLine(strLine)
-
-        Dim frmStat As New frmProgress
-        frmStat.Text = RM.Rs("EXPD")
-
-        frmStat.lblStatus.Text = RM.Rs("EXPL") & " 1"
-        frmStat.pbProgress.Minimum = 0
-        frmStat.pbProgress.Maximum = 8640
-        frmStat.pbProgress.Value = 0
-
-        Dim intProgressCount As Long = 0
-        frmStat.Show()
-        frmStat.Refresh()
-
-        ' At most 8640 rows are written. Each row takes the next available sample for every
-        ' selected loop, and each column pair carries its own timestamp because loops can log at
-        ' different rates.
-        For Minutes = 0 To 1440 * 6
-            stHeadings = ""
-            FinishFile = True
-            For lp = 0 To 7
-                If moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp) >= 0 Then
-                    lpnum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, lp)
-                    sValue = "No Data"
-                    ' Samples are read oldest first. Index n lies (8640 − n) × rate seconds back,
-                    ' so at rate 5 the first is 43200 s ago. "No Data" samples are skipped until a
-                    ' value is found or all 8640 are used.
-                    Do While sValue = "No Data" And tlSamples(lp) < 8640
-                        TempTime = (8640 - tlSamples(lp)) * TrendRate(lp)
-                        If moLogger.TrendSettings.TrendParam(miUnitNumber, lp) = 0 Then
-                            sValue = moLogger.GetLoggerData(miUnitNumber, lpnum, TempTime)
-                        Else
-                            sValue = moLogger.GetSPData(miUnitNumber, lpnum, TempTime)
-                        End If
-                        tlSamples(lp) += 1
-                    Loop
-                    ' The export finishes only when every selected loop has used up its 8640
-                    ' samples.
-                    If tlSamples(lp) < 8640 Then
-                        FinishFile = False
-                    End If
-                    If sValue = "No Data" Then
-                        stHeadings = stHeadings & "   " & vbTab & "   " & vbTab
-                    Else
-                        ' All timestamps are measured back from the single LogTime taken at the
-                        ' start, so every row uses the same reference.
-                        stHeadings = stHeadings & DateAdd(DateInterval.Second, -TempTime, LogTime) & vbTab
-                        stHeadings = stHeadings & sValue & vbTab
-                    End If
-                End If
-
-            Next
-            fpExport.WriteLine(stHeadings)
-            If FinishFile Then Exit For 'end export
-            ' The progress bar and status are refreshed every 120 rows.
-            If Minutes Mod 120 = 0 Then
-                frmStat.pbProgress.Value = CInt(Minutes)
-                frmStat.lblStatus.Text = RM.Rs("EXPL") & " " & Minutes
-                frmStat.Refresh()
-            End If
-        Next
-        frmStat.Visible = False
-        frmStat.Hide()
-        fpExport.Flush()
-        fpExport.Close()
-        cmdExport.Enabled = True
-        cmdExport.Text = "Export"
-        cmdExport.BackColor = clrInnerButtonBack
-        FileCopy(stFileName, stFinishFileName)
 
     End Sub
     Private Sub frmTrend_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
@@ -757,7 +766,7 @@ Public Class frmTrend
 
                 End If
             End If
-        Catch ex As ApplicationException
+        Catch ex As Exception
             MsgBox("Error Trend timer tick. " & ex.ToString)
             If EvLogger IsNot Nothing Then
                 EvLogger.LogEvent(LogType.LOG_ERROR, LogTargets.All, ex.Message & ex.StackTrace)
